@@ -34,7 +34,7 @@ Partial Class ucCDM
     Public WithEvents Label5 As System.Windows.Forms.Label
     Public WithEvents Label6 As System.Windows.Forms.Label
     Public WithEvents fmeFrequency As System.Windows.Forms.GroupBox
-    Public WithEvents cmdDefineResults As Quasi97.CheckedButton
+    Public WithEvents cmdDefineResults As CheckedButton
     Public WithEvents Label2 As System.Windows.Forms.Label
     Public WithEvents Label4 As System.Windows.Forms.Label
     Public WithEvents Label7 As System.Windows.Forms.Label
@@ -66,7 +66,7 @@ Partial Class ucCDM
         Me.Label1 = New System.Windows.Forms.Label
         Me.Label5 = New System.Windows.Forms.Label
         Me.Label6 = New System.Windows.Forms.Label
-        Me.cmdDefineResults = New Quasi97.CheckedButton
+        Me.cmdDefineResults = New CheckedButton
         Me.Label2 = New System.Windows.Forms.Label
         Me.Label4 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label

@@ -136,8 +136,8 @@ Partial Public Class FrmDiagnostics
             ReDim XY_Array2(1, UBound(XY_Array, 2))
 
             For i = 0 To UBound(XY_Array, 2)
-                XY_Array2(0, i) = XY_Array(1, i)
-                XY_Array2(1, i) = YArray(i)
+                XY_Array2(1, i) = XY_Array(1, i)
+                XY_Array2(0, i) = YArray(i)
             Next
 
             PlotData(XY_Array2)
