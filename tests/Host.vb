@@ -7,12 +7,12 @@ Module Host
     Public ReadOnly AppData As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & "/DalviDor Int'l/VELVOVO2010"
     Public ReadOnly IniPath As String = AppData & "/ExtSpectrumSetup.ini"
 
-    ''' <summary>A fresh stand-in host with the analyzer option "FMR2" registered and started.</summary>
-    Function StartAnalyzer(ByVal instance As String, Optional ByVal analyzers As String = "18:E4440A") As Object
+    ''' <summary>A fresh stand-in host with the analyzer option "FMR2" registered and started (on the default INI unless keepIni).</summary>
+    Function StartAnalyzer(ByVal instance As String, Optional ByVal analyzers As String = "18:E4440A", Optional ByVal keepIni As Boolean = False) As Object
         Environment.SetEnvironmentVariable("FMR_BENCH_GPIB", analyzers)
         Bench.Reload()
         IO.Directory.CreateDirectory(AppData)
-        If Not IO.File.Exists(IniPath) Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Defaults.ini"), IniPath)
+        If Not keepIni Then IO.File.Copy(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Defaults.ini"), IniPath, True)
         Quasi97.Application.AnswerWithoutShowing = True
         Dim qst As New Quasi97.Application
         Dim opt As Object = qst.HOptionManager.AddOption("FMR2", "SpectrumAnalyzer.clsHOption").GetHandle()

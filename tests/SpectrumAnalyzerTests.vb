@@ -63,12 +63,11 @@ Public Class SpectrumAnalyzerTests
         Assert.Equal("True", GetDataFromIniFile(IniPath, "Options", "DoNotUseInternalPreAmp"))
         Assert.Equal("2.5", GetDataFromIniFile(IniPath, "Options", "VideoBandwith"))
         opt.Dispose()
-        opt = StartAnalyzer("18;E4440A")
+        opt = StartAnalyzer("18;E4440A", keepIni:=True)
         Assert.True(curHDW.DoNotUseInternalPreAmp)
         Assert.False(curHDW.MatchAveragesToTestRBW)
         Assert.Equal(2.5F, curHDW.VideoBandWidth)
         Assert.Equal(0.3F, curHDW.ResolutionBandWidth)
-        IO.File.Delete(IniPath)
     End Sub
 
     <Fact>
