@@ -198,7 +198,7 @@ Public Class FMRSTest
                 End If
             End If
 
-            Dim NumAvg As Integer = gFMRSettings.diagShowAll
+            Dim NumAvg As Integer = CInt(gFMRSettings.diagShowAll)
 
 
         Catch ex As Exception

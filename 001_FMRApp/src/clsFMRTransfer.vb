@@ -102,7 +102,7 @@ Public Class clsFMRTransfer
             FieldFrom = mvarFieldFrom
         End Get
         Set(ByVal Value As Single)
-            If ValidateItem(Value, -FldCntrl.MaxField, FldCntrl.MaxField, "FieldFrom") Then mvarFieldFrom = Value
+            If ValidateItem(Value, -FldCntrl.MaxField(0, 0), FldCntrl.MaxField(0, 0), "FieldFrom") Then mvarFieldFrom = Value
         End Set
     End Property
     Public Property FieldTo() As Single
@@ -110,7 +110,7 @@ Public Class clsFMRTransfer
             FieldTo = mvarFieldTo
         End Get
         Set(ByVal Value As Single)
-            If ValidateItem(Value, -FldCntrl.MaxField, FldCntrl.MaxField, "FieldTo") Then mvarFieldTo = Value
+            If ValidateItem(Value, -FldCntrl.MaxField(0, 0), FldCntrl.MaxField(0, 0), "FieldTo") Then mvarFieldTo = Value
         End Set
     End Property
 
@@ -120,7 +120,7 @@ Public Class clsFMRTransfer
         End Get
         Set(ByVal Value As Single)
             ' The largest allowed step is the full span from -MaxField to MaxField.
-            If ValidateItem(Value, 1.0F, FldCntrl.MaxField * 2, "FieldInc") Then mvarFieldInc = Value
+            If ValidateItem(Value, 1.0F, FldCntrl.MaxField(0, 0) * 2, "FieldInc") Then mvarFieldInc = Value
         End Set
     End Property
 

@@ -117,7 +117,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
         Set(ByVal value As Single)
             With FldCntrl
                 ' The range is symmetric because each cycle also applies the negated field.
-                If ValidateItem(value, -.MaxField, .MaxField, "Field") Then
+                If ValidateItem(value, -.MaxField(0, 0), .MaxField(0, 0), "Field") Then
                     mvarfield = value
                 Else
                     Exit Property

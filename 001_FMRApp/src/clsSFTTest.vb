@@ -81,7 +81,7 @@ Public Class clsSFTTest
                 End If
             Else
                 ' With an external spectrum source, fixed limits replace the analyzer limits.
-                If ValidateItem(Value, 0.2, 20000, "Frequency Step") Then
+                If ValidateItem(Value, 0.2F, 20000, "Frequency Step") Then
                     mvarFreqInc = Value
                 End If
             End If
@@ -192,14 +192,14 @@ Public Class clsSFTTest
             ' must be set before this one. Its sign must follow the sweep direction, with a
             ' magnitude between 0.1 and the span. Equal endpoints force the step to 0.
             If mvarFieldTo > mvarFieldFrom Then
-                If ValidateItem(Value, 0.1, FieldTo - FieldFrom, "FieldInc") Then
+                If ValidateItem(Value, 0.1F, FieldTo - FieldFrom, "FieldInc") Then
                     mvarFieldInc = Value
                 End If
             Else
                 If mvarFieldTo = mvarFieldFrom Then
                     mvarFieldInc = 0
                 Else
-                    If ValidateItem(Value, FieldTo - FieldFrom, -0.1, "FieldInc") Then
+                    If ValidateItem(Value, FieldTo - FieldFrom, -0.1F, "FieldInc") Then
                         mvarFieldInc = Value
                     End If
                 End If

@@ -111,3 +111,9 @@ Public NotInheritable Class Grading
 End Class
 Public NotInheritable Class qstUtil
 End Class
+
+''' <summary>Stand-in: the VB6 colour constants the host's library makes visible to its plug-ins.</summary>
+Public Module VBColorConstants
+    Public Const vbRed As Integer = &HFF
+    Public Const vbBlue As Integer = &HFF0000
+End Module

@@ -181,7 +181,7 @@ Public Class ucGenericTestForm
         grfdata.Invalidate()
     End Sub
 
-    Private Sub RefreshGrids()
+    Protected Sub RefreshGrids()
         If Test Is Nothing Then Return
         Refreshing = True
         grdStats.DataSource = If(Test.colResults.Count > 0, Test.colResults(0).Results, Nothing)

@@ -1,0 +1,189 @@
+Imports Gigasoft.ProEssentials
+
+''' <summary>
+''' The two-chart test form of the sweep tests: the host's generic test form, with the raw-data
+''' chart (grfdata) above a results chart (grfResults) in one splitter. Besides the host form's
+''' joins it plots the test's NewStatChartPoint on grfResults through AddStatSubset, marks the peaks
+''' of the shown runs (LookupRawDataHighlight) and of a selected result (LookUpSelResultHighlight).
+''' </summary>
+Public Class ucGenericForm
+    Inherits Quasi97.ucGenericTestForm
+
+    Protected pnlInfoPlot As SplitContainer
+    ''' <summary>The splitter between grfdata and grfResults (the same control as pnlInfoPlot).</summary>
+    Protected splDualChart As SplitContainer
+    Protected grfResults As Pesgo
+    Protected SubsetRsltCrossRef As New List(Of Quasi97.ResultNet)
+    Protected SubsetRsltCrossRef2 As New List(Of Quasi97.ResultNet)
+    Protected grfDataRefreshed As Boolean
+    Protected ResetStatColumnsNeeded As Boolean
+    ''' <summary>Plotting method of a results-chart subset: (1-based result number, row) to method.</summary>
+    Protected GetPlottingMethod As Func(Of Integer, Integer, Enums.SGraphPlottingMethod)
+
+    Private OwnerSuiteTest As FMRSuiteTest
+
+    Public Sub New()
+        MyBase.New()
+        pnlInfoPlot = New SplitContainer With {.Name = "pnlInfoPlot", .Dock = DockStyle.Fill, .Orientation = Orientation.Horizontal}
+        splDualChart = pnlInfoPlot
+        grfResults = New Pesgo With {.Name = "grfResults", .Dock = DockStyle.Fill}
+        pnlMain.Panel1.Controls.Remove(grfdata)
+        pnlInfoPlot.Panel1.Controls.Add(grfdata)
+        pnlInfoPlot.Panel2.Controls.Add(grfResults)
+        pnlMain.Panel1.Controls.Add(pnlInfoPlot)
+        AddHandler grdStats.CellClick, AddressOf StatsCellClick
+    End Sub
+
+    Public Overrides Sub RunTimeInit(ByRef OwnerTestptr As Quasi97.clsQSTTestNET)
+        Detach()
+        MyBase.RunTimeInit(OwnerTestptr)
+        OwnerSuiteTest = TryCast(OwnerTestptr, FMRSuiteTest)
+        If OwnerSuiteTest Is Nothing Then Return
+        AddHandler OwnerSuiteTest.NewStatChartPoint, AddressOf OnNewStatChartPoint
+        AddHandler OwnerSuiteTest.ResultsCleared, AddressOf OnResultsCleared
+        AddHandler OwnerSuiteTest.NewResultsAvailable, AddressOf OnNewResults
+    End Sub
+
+    Private Sub Detach()
+        If OwnerSuiteTest Is Nothing Then Return
+        RemoveHandler OwnerSuiteTest.NewStatChartPoint, AddressOf OnNewStatChartPoint
+        RemoveHandler OwnerSuiteTest.ResultsCleared, AddressOf OnResultsCleared
+        RemoveHandler OwnerSuiteTest.NewResultsAvailable, AddressOf OnNewResults
+        OwnerSuiteTest = Nothing
+    End Sub
+
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then Detach()
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private Sub OnUi(ByVal a As MethodInvoker)
+        If IsDisposed Then Return
+        If InvokeRequired Then Invoke(a) Else a()
+    End Sub
+    Private Sub OnNewStatChartPoint(ByVal ColResultsCount As Integer, ByVal RowIDX As Integer, ByVal CycleIDX As Integer, ByVal Subsnum As Integer, ByVal subsLabel As String)
+        OnUi(Sub() AddStatSubset(ColResultsCount, RowIDX, CycleIDX, Subsnum, subsLabel))
+    End Sub
+    Private Sub OnResultsCleared(ByVal doRefreshPlot As Boolean)
+        OnUi(Sub() ClearResults(doRefreshPlot))
+    End Sub
+    Private Sub OnNewResults(ByVal CycNums As Integer())
+        If Not ResetStatColumnsNeeded Then Return
+        ResetStatColumnsNeeded = False
+        OnUi(Sub() Quasi97.clsQSTTestNET.RefreshStatColumns(grdStats, OwnerSuiteTest.StatsToHide))
+    End Sub
+
+    Public Overrides Sub AddSubset(ByVal ColResultsCount As Integer, ByVal colIDX As Integer, Optional ByVal DataPointNum As Integer = -1, Optional ByVal subsnum As Short = -1)
+        AddSubset(ColResultsCount, colIDX, DataPointNum, CInt(subsnum))
+    End Sub
+
+    ''' <summary>Plots Data column colIDX of the result that was number ColResultsCount on grfdata.</summary>
+    Public Overridable Overloads Sub AddSubset(ByVal ColResultsCount As Integer, ByVal colIDX As Integer, Optional ByVal DataPointNum As Integer = -1, Optional ByVal subsnum As Integer = -1)
+        MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, CShort(subsnum))
+    End Sub
+
+    ''' <summary>Plots row RowIDX of the result that was number ColResultsCount on grfResults.</summary>
+    Public Overridable Sub AddStatSubset(ByVal ColResultsCount As Integer, ByVal RowIDX As Integer, ByVal CycleIDX As Integer, ByVal Subsnum As Integer, ByVal subsLabel As String)
+        If OwnerSuiteTest Is Nothing Then Return
+        Dim rsltnum0 As Integer = OwnerSuiteTest.colResults.Count - ColResultsCount
+        If rsltnum0 < 0 OrElse rsltnum0 >= OwnerSuiteTest.colResults.Count Then Return
+        Dim rslt As Quasi97.ResultNet = OwnerSuiteTest.colResults(rsltnum0)
+        Dim xvals() As Single = Nothing, yvals() As Single = Nothing
+        Dim name As String = ParseRawResultColumns(rslt, RowIDX, xvals, yvals)
+        If subsLabel = "" Then subsLabel = name
+        If Subsnum < 0 Then Subsnum = RowIDX - 1
+        Dim plottedsubset As Integer, refreshed As Boolean
+        PlotSubset(grfResults, Subsnum, rslt, xvals, yvals, OwnerSuiteTest.colResults.Count > 1, plottedsubset, refreshed, SubsetRsltCrossRef2)
+        DecorateSubset(grfResults, CShort(OwnerSuiteTest.colResults.Count - (1 + rsltnum0)), RowIDX, plottedsubset, Subsnum, subsLabel)
+        grfResults.PeString.YAxisLabel = name
+        grfResults.PeFunction.ReinitializeResetImage()
+        grfResults.Invalidate()
+        grfDataRefreshed = False
+    End Sub
+
+    ''' <summary>Labels and colours a subset and puts it among the subsets drawn.</summary>
+    Public Overridable Sub DecorateSubset(ByVal grf As Pesgo, ByVal rsltNum_0 As Short, ByVal ColumnSelection As Integer, ByVal OverallSubset As Integer, ByVal PlottedSubset As Integer, ByVal subsLabel As String)
+        With grf
+            .PeString.SubsetLabels(OverallSubset) = subsLabel
+            .PePlot.SubsetColors(OverallSubset) = VividColors((rsltNum_0 + ColumnSelection) Mod VividColors.Length)
+            If GetPlottingMethod IsNot Nothing Then .PePlot.Methods(OverallSubset) = GetPlottingMethod(1 + rsltNum_0, ColumnSelection)
+            .PeData.RandomSubsetsToGraph(PlottedSubset) = OverallSubset
+        End With
+    End Sub
+
+    ''' <summary>X: the first word of each value column's name (from column 8); Y: the row's values. Returns the row's name.</summary>
+    Protected Overridable Function ParseRawResultColumns(ByVal rslt As Quasi97.ResultNet, ByVal rowIDX As Integer, ByRef xVals As Single(), ByRef YVals As Single()) As String
+        Dim tbl As DataTable = rslt.Results
+        Dim xs As New List(Of Single), ys As New List(Of Single)
+        For c As Integer = 8 To tbl.Columns.Count - 1
+            Dim v As Object = tbl.Rows(rowIDX)(c)
+            If IsDBNull(v) OrElse Not IsNumeric(v) Then Exit For
+            xs.Add(CSng(Val(tbl.Columns(c).ColumnName.Split(" "c)(0))))
+            ys.Add(CSng(v))
+        Next
+        xVals = xs.ToArray
+        YVals = ys.ToArray
+        Return tbl.Rows(rowIDX)(0).ToString
+    End Function
+
+    ''' <summary>Shows the runs rslist and marks their peaks.</summary>
+    Protected Overrides Sub ShowSubsets(ByVal rslist() As Integer)
+        MyBase.ShowSubsets(rslist)
+        If OwnerSuiteTest Is Nothing OrElse rslist Is Nothing Then Return
+        Dim pts As New List(Of PointF)
+        For Each r In rslist
+            If r < 0 OrElse r >= OwnerSuiteTest.colResults.Count Then Continue For
+            For col As Integer = 1 To OwnerSuiteTest.colResults(r).Data.Columns.Count - 1
+                Dim p As PointF() = LookupRawDataHighlight(OwnerSuiteTest.colResults(r), col)
+                If p IsNot Nothing Then pts.AddRange(p)
+            Next
+        Next
+        Quasi97.ColorTransform.AnnotatePeaks(grfdata, pts.ToArray)
+    End Sub
+
+    ''' <summary>The peaks to mark for Data column dtcol of a result on grfdata.</summary>
+    Protected Overridable Function LookupRawDataHighlight(ByVal r As Quasi97.ResultNet, ByVal dtcol As Integer) As PointF()
+        Return Nothing
+    End Function
+
+    ''' <summary>The points to mark on grfResults for value column dtcol (1 = first cycle) of result row r.</summary>
+    Protected Overridable Function LookUpSelResultHighlight(ByVal r As Integer, ByVal dtcol As Integer) As PointF()
+        Return Nothing
+    End Function
+
+    Private Sub StatsCellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 8 Then Return
+        Quasi97.ColorTransform.AnnotatePeaks(grfResults, LookUpSelResultHighlight(e.RowIndex, e.ColumnIndex - 7))
+    End Sub
+
+    ''' <summary>Empties both charts; with DoRefreshMenu they and the grids are redrawn.</summary>
+    Public Overridable Sub ClearResults(Optional ByVal DoRefreshMenu As Boolean = False)
+        SubsetRsltCrossRef.Clear()
+        SubsetRsltCrossRef2.Clear()
+        For Each grf As Pesgo In {grfResults, grfdata}
+            grf.PeData.Subsets = 1
+            grf.PeData.Points = 1
+            grf.PeData.X(0, -1) = 0
+            grf.PeData.Y(0, -1) = 0
+        Next
+        If DoRefreshMenu Then
+            grfResults.PeFunction.ReinitializeResetImage()
+            grfResults.Invalidate()
+            grfdata.PeFunction.ReinitializeResetImage()
+            grfdata.Invalidate()
+            grfDataRefreshed = False
+            DisplayInfo()
+            DisplayResults()
+        End If
+    End Sub
+
+    ''' <summary>Refreshes the run list.</summary>
+    Protected Sub DisplayInfo()
+        RefreshGrids()
+    End Sub
+
+    ''' <summary>Refreshes the results grid.</summary>
+    Protected Sub DisplayResults()
+        RefreshGrids()
+    End Sub
+End Class
