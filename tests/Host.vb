@@ -35,8 +35,61 @@ Module Host
         Return n
     End Function
 
-    ''' <summary>What a user's leaving a text box does (its LostFocus handler).</summary>
-    Sub LeaveBox(ByVal box As Control)
-        GetType(Control).GetMethod("OnLostFocus", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
+    ''' <summary>What a user's leaving a text box raises: its LostFocus, or with how = "OnLeave" its Leave.</summary>
+    Sub LeaveBox(ByVal box As Control, Optional ByVal how As String = "OnLostFocus")
+        GetType(Control).GetMethod(how, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
     End Sub
+
+    Public ReadOnly SetupDB As String = IO.Path.Combine(IO.Path.GetTempPath(), "fmrapp-tests.db")
+    Public ReadOnly Tables As New Dictionary(Of String, String) From {{"FMRS", "FMRS"}, {"CDM", "CDM"}, {"FMRSweep", "FMRAngleSweep"},
+        {"FMR Transfer", "FMRTransfer"}, {"RPL Stability", "RPLTStab"}, {"RPLT", "RPLT"}, {"RPLT2", "RPLT2"}, {"SFT", "SFT"}}
+
+    ''' <summary>
+    ''' The FMRApp module started as the host example starts it, on a new setup database made from
+    ''' FMRApp.sql and a fresh stand-in host (FMRApp.qst) with the internal analyzer and the magnet.
+    ''' </summary>
+    Function StartModule() As FMRApp.Application
+        Environment.SetEnvironmentVariable("FMR_BENCH_GPIB", "18:E4440A")
+        Bench.Reload()
+        Quasi97.Application.AnswerWithoutShowing = True
+        Dim host As New Quasi97.Application
+        host.HOptionManager.AddOption("FMR", "ISI2010Lib.clsHOption")
+        host.HOptionManager.AddOption("FSB", "QPSSplitLib.clsHOption")
+        IO.File.Delete(SetupDB)
+        For Each statement In IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FMRApp.sql")).Split(";"c)
+            If statement.Trim() <> "" Then Query(statement)
+        Next
+        Dim app As FMRApp.Application = Quasi97.HostOptionManager.CreateByProgID("FMRApp.Application")
+        app.Initialize(host, SetupDB)
+        Return app
+    End Function
+
+    ''' <summary>Adds the test TestID to setup 1 as the host example does.</summary>
+    Function AddTest(ByVal app As FMRApp.Application, ByVal TestID As String) As Quasi97.clsQSTTestNET
+        Dim icon As Drawing.Icon = Nothing
+        Dim test = app.CreateTest(TestID, TestID, icon)
+        test.Setup = 1
+        test.SetDBase(SetupDB)
+        test.RestoreParameters()
+        FMRApp.qst.QuasiParameters.AddTest(TestID, New Quasi97.TestShell With {.ModuleID = "FMRApp.Application", .TestPtr = test})
+        Return test
+    End Function
+
+    ''' <summary>The test's form in a shown window, as the host example opens it.</summary>
+    Function OpenForm(ByVal app As FMRApp.Application, ByVal test As Quasi97.clsQSTTestNET) As Quasi97.ucGenericTestForm
+        Dim form = app.CreateForm(test)
+        Dim w As New Form
+        w.Controls.Add(form)
+        w.Show()
+        System.Windows.Forms.Application.DoEvents()
+        Return form
+    End Function
+
+    ''' <summary>Runs SQL on the setup database; returns the first column of the first row.</summary>
+    Function Query(ByVal sql As String) As Object
+        Using db As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & SetupDB), cmd As New Mono.Data.Sqlite.SqliteCommand(sql, db)
+            db.Open()
+            Return cmd.ExecuteScalar()
+        End Using
+    End Function
 End Module

@@ -234,9 +234,14 @@ Public Class HostOptionManager
 
     ''' <summary>Creates the object of the ProgID and registers it under FunctionName (host side).</summary>
     Public Function AddOption(ByVal FunctionName As String, ByVal ProgID As String) As clsHardwareOption
+        Return AddOption(FunctionName, ProgID, CreateByProgID(ProgID))
+    End Function
+
+    ''' <summary>Creates the object of a ProgID (host side: options and test modules).</summary>
+    Public Shared Function CreateByProgID(ByVal ProgID As String) As Object
         Dim t = FindType(ProgID)
         If t Is Nothing Then Throw New TypeLoadException("No class for ProgID " & ProgID)
-        Return AddOption(FunctionName, ProgID, Activator.CreateInstance(t))
+        Return Activator.CreateInstance(t)
     End Function
 
     ''' <summary>Registers an already made object under FunctionName (host side).</summary>
