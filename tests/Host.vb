@@ -20,13 +20,14 @@ Module Host
         Return opt
     End Function
 
-    ''' <summary>Runs an action and closes each message box it shows; returns how many there were.</summary>
-    Function DismissingBoxes(ByVal action As Action) As Integer
+    ''' <summary>Runs an action and hands each window it opens meanwhile (a dialog) to answer; returns how many.</summary>
+    Function Answering(ByVal action As Action, ByVal answer As Action(Of Form)) As Integer
+        Dim before = System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToList()
         Dim n As Integer
         Dim t As New Timer With {.Interval = 200}
         AddHandler t.Tick, Sub()
-                               For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form).ToArray()
-                                   If f.GetType().Name.Contains("MessageBox") Then n += 1 : f.Close()
+                               For Each f In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Except(before).ToArray()
+                                   n += 1 : answer(f) : before.Add(f)
                                Next
                            End Sub
         t.Start()

@@ -77,7 +77,7 @@ Public Class SpectrumAnalyzerTests
         IO.File.Delete(IO.Path.Combine(My.Application.Info.DirectoryPath, "ExtSpectrumSetup.ini"))
         curHDW = New ClsExtHardware With {.VideoBandWidth = 0}
         Dim restored As Boolean = True
-        Assert.Equal(1, DismissingBoxes(Sub() restored = RestoreParameters()))
+        Assert.Equal(1, Answering(Sub() restored = RestoreParameters(), Sub(box) box.Close()))
         Assert.False(restored)
         Assert.True(curHDW.MatchAveragesToTestRBW)
         Assert.False(curHDW.DoNotUseInternalPreAmp)

@@ -370,6 +370,9 @@ nextITEM:
                 .Clear()
                 .Add("Freq (GHz)", GetType(Single))
                 .Add("Amp" & Unit, GetType(Single))
+                For cycle = 2 To CType(Cycles, Short)
+                    .Add("Amp" & Unit & " " & cycle, GetType(Single)).DefaultValue = 0.0F
+                Next
             End With
 
             ' Read once before the field is applied; the same value is passed to every sweep and
@@ -424,7 +427,7 @@ nextITEM:
 
                 ResultDefs.AddNativeResult(RsltSet, myNV.BaselineNoise, xx.ToString("F4"), cycle)
 
-                RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
+                RaiseNewDataAvailable(colResults.Count, cycle, -1, cycle - 1)
             Next
 
             FldCntrl.RestoreFieldAngle(ModeSave)

@@ -174,7 +174,7 @@ Public Class ucResultDefinition
             ' A False result from ValidateResultParameter cancels validation and keeps focus in
             ' the grid.
             e.Cancel = Not ownerObj.ValidateResultParameter(typeValue, paramValue)
-            grdUserResults.Text = paramValue
+            row.ResultParameters = paramValue
 
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "grdUserResults Validating")

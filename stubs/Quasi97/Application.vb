@@ -63,7 +63,10 @@ Public Class HostParameters
         Return s
     End Function
 
+    ''' <summary>The tests whose results were logged, by TestID.</summary>
+    Public ReadOnly Logged As New List(Of String)
     Public Sub LogResults(ByVal Test As clsQSTTestNET, Optional ByVal a As Integer = 1, Optional ByVal b As Integer = 1, Optional ByVal c As Integer = 1, Optional ByVal d As Boolean = True)
+        Logged.Add(Test.TestID)
     End Sub
 End Class
 
@@ -117,17 +120,25 @@ Public Class HostHardware
     End Sub
 End Class
 
+''' <summary>Records the calls, as "Call TestID".</summary>
 Public Class HostNormalization
+    Public ReadOnly Calls As New List(Of String)
     Public Sub InitTest(ByVal TestID As String, Optional ByVal SetupNum As Short = -1)
+        Calls.Add("InitTest " & TestID)
     End Sub
     Public Sub GetAdaptParam(ByVal TestID As String, ByVal SetupNum As Short, Optional ByVal s As String = "", Optional ByVal n As Integer = 0)
+        Calls.Add("GetAdaptParam " & TestID)
     End Sub
     Public Sub AddResultforRecordNET(ByVal TestID As String, ByVal SetupNum As Short, ByVal s As String, ByVal Rslt As ResultNet)
+        Calls.Add("AddResultforRecordNET " & TestID)
     End Sub
 End Class
 
 Public Class HostGrading
+    ''' <summary>The tests graded, by TestID.</summary>
+    Public ReadOnly Graded As New List(Of String)
     Public Sub GradeTestNet(ByVal Test As clsQSTTestNET, Optional ByVal n As Integer = 0)
+        Graded.Add(Test.TestID)
     End Sub
 End Class
 

@@ -1,6 +1,6 @@
 ' Stand-in, not the real host: the host's small WinForms helpers the plug-ins use: a DataGridView
-' column whose editor is a combo box with suggestions (clsDGVSuggestColumn, dgvEditControl), a
-' button with a checked state (CheckedButton) and paste support for grids (clsGridCopyPaste).
+' column whose editor is a combo box with suggestions (clsDGVSuggestColumn, dgvEditControl) and
+' paste support for grids (clsGridCopyPaste).
 Imports System.Drawing
 Imports System.Windows.Forms
 
@@ -98,25 +98,6 @@ Public Class dgvEditControl
     Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
         MyBase.OnVisibleChanged(e)
         If Visible AndAlso Text = "" Then Text = Initial
-    End Sub
-End Class
-
-''' <summary>A button showing a check box glyph for its Checked state.</summary>
-Public Class CheckedButton
-    Inherits Button
-    Private mChecked As Boolean
-    Public Property Checked As Boolean
-        Get
-            Return mChecked
-        End Get
-        Set(value As Boolean)
-            mChecked = value
-            Invalidate()
-        End Set
-    End Property
-    Protected Overrides Sub OnPaint(ByVal e As PaintEventArgs)
-        MyBase.OnPaint(e)
-        ControlPaint.DrawCheckBox(e.Graphics, New Rectangle(4, (Height - 13) \ 2, 13, 13), If(mChecked, ButtonState.Checked, ButtonState.Normal))
     End Sub
 End Class
 

@@ -1,6 +1,7 @@
 ' Stand-in, not the real host: the result set of one test run (ResultNet) and the small host types a
 ' test uses with it: ResultName, clsTestParam, clsStress, CStopWatchMM.
 Imports System.Data
+Imports System.Windows.Forms
 
 Public Class ResultNet
     Private Shared ReadOnly StatNames As String() = {"Mean", "StdDev", "Min", "Max", "Range", "Median", "Count"}
@@ -115,26 +116,52 @@ Public Class clsTestParam
 End Class
 
 ''' <summary>A stress sequence (e.g. preconditioning). The stand-in host has no stress items, so there is nothing to run.</summary>
+''' <summary>
+''' A test's stress settings: one switch, "stress items enabled", edited in ShowForm and kept per
+''' test and setup in a file beside the setup database. RunStress records the modes it is run with.
+''' </summary>
 Public Class clsStress
     Public Property ID As String = ""
     Public Property OwnerSetupNumber As Short
     Public Property OwnerTestID As String = ""
+    Public Property Enabled As Boolean
+    Public ReadOnly Runs As New List(Of Short)
+    Private StoreFile As String = ""
 
     Public Function HasEnabledStressItems() As Boolean
-        Return False
+        Return Enabled
     End Function
     Public Sub RunStress(ByVal Mode As Short)
-    End Sub
-    Public Sub DeleteStressFromDB()
+        Runs.Add(Mode)
     End Sub
     Public Sub SetDBase(ByRef NewDBase As String, Optional ByRef voidParam As Object = Nothing)
+        StoreFile = NewDBase & ".stress"
     End Sub
+    Private Function Stored() As List(Of String)
+        Return If(IO.File.Exists(StoreFile), IO.File.ReadAllLines(StoreFile).ToList(), New List(Of String))
+    End Function
     Public Sub RestoreParameters(ByVal TestID As String, ByVal SetupNum As Short)
+        Enabled = Stored().Contains(TestID & ":" & SetupNum)
     End Sub
     Public Sub StoreParametersNew(ByVal TestID As String, ByVal SetupNum As Short)
+        Dim keys = Stored()
+        keys.Remove(TestID & ":" & SetupNum)
+        If Enabled Then keys.Add(TestID & ":" & SetupNum)
+        If StoreFile <> ".stress" Then IO.File.WriteAllLines(StoreFile, keys)
     End Sub
+    Public Sub DeleteStressFromDB()
+        Enabled = False
+        StoreParametersNew(OwnerTestID, OwnerSetupNumber)
+    End Sub
+    ''' <summary>The host's stress settings window (modal).</summary>
     Public Sub ShowForm()
-        System.Windows.Forms.MessageBox.Show("The stand-in host has no stress items for " & ID & ".", ID)
+        Using f As New Form With {.Text = ID, .Size = New Drawing.Size(260, 110), .StartPosition = FormStartPosition.CenterScreen}
+            Dim chk As New CheckBox With {.Text = "Stress items enabled", .Checked = Enabled, .Dock = DockStyle.Top}
+            Dim ok As New Button With {.Text = "OK", .Dock = DockStyle.Bottom, .DialogResult = DialogResult.OK}
+            f.Controls.AddRange({chk, ok})
+            f.AcceptButton = ok
+            If f.ShowDialog() = DialogResult.OK Then Enabled = chk.Checked
+        End Using
     End Sub
 End Class
 
