@@ -47,13 +47,15 @@ Module Host
 
     ''' <summary>
     ''' The FMRApp module started as the host example starts it, on a new setup database made from
-    ''' FMRApp.sql and a fresh stand-in host (FMRApp.qst) with the internal analyzer and the magnet.
+    ''' FMRApp.sql and a fresh stand-in host (FMRApp.qst) with the internal analyzer and the magnet;
+    ''' with an analyzer instance string, the external analyzer "FMR2" is started first.
     ''' </summary>
-    Function StartModule() As FMRApp.Application
-        Environment.SetEnvironmentVariable("FMR_BENCH_GPIB", "18:E4440A")
+    Function StartModule(Optional ByVal analyzer As String = Nothing, Optional ByVal analyzers As String = "18:E4440A") As FMRApp.Application
+        Environment.SetEnvironmentVariable("FMR_BENCH_GPIB", analyzers)
         Bench.Reload()
         Quasi97.Application.AnswerWithoutShowing = True
         Dim host As New Quasi97.Application
+        If analyzer IsNot Nothing Then StartAnalyzer(analyzer, analyzers) : host = SpectrumAnalyzer.QST
         host.HOptionManager.AddOption("FMR", "ISI2010Lib.clsHOption")
         host.HOptionManager.AddOption("FSB", "QPSSplitLib.clsHOption")
         IO.File.Delete(SetupDB)
