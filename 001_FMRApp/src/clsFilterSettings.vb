@@ -129,9 +129,9 @@ Public Class ClsFilterSettings
         Try
             dbPtr.Open()
             'filter settings
-            FC = ReadFMRSetting(RecordSetPrefix & "Filtering", "FC", 10)
-            fs = ReadFMRSetting(RecordSetPrefix & "Filtering", "FS", 20)
-            Fl = ReadFMRSetting(RecordSetPrefix & "Filtering", "FL", 2)
+            FC = ReadFMRSetting(RecordSetPrefix & "Filtering", "FC", 10.0)
+            fs = ReadFMRSetting(RecordSetPrefix & "Filtering", "FS", 20.0)
+            Fl = ReadFMRSetting(RecordSetPrefix & "Filtering", "FL", 2.0)
             Ripple = ReadFMRSetting(RecordSetPrefix & "Filtering", "Ripple", 0.5)
             Order = ReadFMRSetting(RecordSetPrefix & "Filtering", "Order", 7)
             WindType = ReadFMRSetting(RecordSetPrefix & "Filtering", "WindowType", 1)
@@ -140,9 +140,9 @@ Public Class ClsFilterSettings
             FilterType = ReadFMRSetting(RecordSetPrefix & "Filtering", "FilterType", CShort(0))
             MedianFilter = ReadFMRSetting(RecordSetPrefix & "Filtering", "MedFilterKernel", 1)
             DerivDF = ReadFMRSetting(RecordSetPrefix & "Filtering", "PkDetFreq", CShort(500))
-            minPeakArea = ReadFMRSetting(RecordSetPrefix & "Filtering", "PkDetMinArea", 50)
+            minPeakArea = ReadFMRSetting(RecordSetPrefix & "Filtering", "PkDetMinArea", 50.0F)
             ShowOption = ReadFMRSetting(RecordSetPrefix & "Filtering", "ShowOption", CShort(1))
-            GaussSigma = ReadFMRSetting(RecordSetPrefix & "Filtering", "GaussSigma", 25)
+            GaussSigma = ReadFMRSetting(RecordSetPrefix & "Filtering", "GaussSigma", 25.0F)
             GaussEnable = ReadFMRSetting(RecordSetPrefix & "Filtering", "GaussEnable", True)
 
             ScaleResults = ReadFMRSetting(RecordSetPrefix & "Scaling", "Enable", False)

@@ -137,7 +137,7 @@ Friend Class frmFilter
 	''' <summary>
 	''' Both analyzers are restored, then the load routine repopulates every control from them.
 	''' </summary>
-	Private Sub cmdReset_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdReset.Click
+	Private Sub cmdReset_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdReset.Click, Command2.Click
         IntFMRSettings.RestoreSettings()
         ExtFMRSettings.RestoreSettings()
         frmFilter_Load(Me, New System.EventArgs())
@@ -146,7 +146,7 @@ Friend Class frmFilter
     ''' <summary>
     ''' Both settings sets are stored, whichever one is on screen.
     ''' </summary>
-    Private Sub cmdSaveSettings_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveSettings.Click
+    Private Sub cmdSaveSettings_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdSaveSettings.Click, Command1.Click
         IntFMRSettings.StoreSettings()
         ExtFMRSettings.StoreSettings()
     End Sub
@@ -296,19 +296,27 @@ Friend Class frmFilter
     End Sub
 
     Private Sub txtDefACGain_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDefACGain.Leave
-        ' Single.Parse uses the current culture and throws on empty or non-numeric text.
-        frmFMRSettings.DefACGain = Single.Parse(txtDefACGain.Text)
-        If SAPresent Then
-            ' The gain reaches the hardware only while an analyzer is present. Otherwise it is
-            ' only kept in the settings.
-            SA.FMRHDW.ACGaindB = frmFMRSettings.DefACGain
-        End If
+        Try
+            ' Single.Parse uses the current culture and throws on empty or non-numeric text.
+            frmFMRSettings.DefACGain = Single.Parse(txtDefACGain.Text)
+            If SAPresent Then
+                ' The gain reaches the hardware only while an analyzer is present. Otherwise it is
+                ' only kept in the settings.
+                SA.FMRHDW.ACGaindB = frmFMRSettings.DefACGain
+            End If
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtDefACGain")
+        End Try
 
     End Sub
 	
 	Private Sub txtDf_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDf.Leave
         ' Int16.Parse accepts only whole numbers from -32768 to 32767, so "1.5" throws.
-        frmFMRSettings.DerivDF = Int16.Parse(txtDf.Text)
+        Try
+            frmFMRSettings.DerivDF = Int16.Parse(txtDf.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtDf")
+        End Try
     End Sub
 	
 	Private Sub txtfc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtfc.Leave
@@ -321,7 +329,11 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtFineScanRange_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineScanRange.Leave
-        frmFMRSettings.FineScanRangeMhz = Single.Parse(txtFineScanRange.Text)
+        Try
+            frmFMRSettings.FineScanRangeMhz = Single.Parse(txtFineScanRange.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFineScanRange")
+        End Try
     End Sub
 	
 	Private Sub txtFL_leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFL.Leave
@@ -364,7 +376,11 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtHeadCapacitance_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtHeadCapacitance.Leave
-        frmFMRSettings.HeadCapacitance = Single.Parse(txtHeadCapacitance.Text)
+        Try
+            frmFMRSettings.HeadCapacitance = Single.Parse(txtHeadCapacitance.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtHeadCapacitance")
+        End Try
 
     End Sub
 	
@@ -373,7 +389,11 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtMinPeakArea_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMinPeakArea.Leave
-        frmFMRSettings.minPeakArea = Single.Parse(txtMinPeakArea.Text)
+        Try
+            frmFMRSettings.minPeakArea = Single.Parse(txtMinPeakArea.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtMinPeakArea")
+        End Try
     End Sub
 	
 	Private Sub txtorder_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtorder.Leave

@@ -133,7 +133,7 @@ Module modMain
                     tst = Test.TestPtr
                     rc = tst.colResultNames.Count
                     If rc <> 0 Then
-                        For ic = 1 To rc
+                        For ic = 0 To rc - 1
                             curnamem = tst.colResultNames.item(ic).ResultID
                             ' This renames, for example, "Amp (nV)" to "Amp (dB)" and "Area
                             ' (nV*MHz)" to "Area (dB*MHz)". Names with neither suffix are left as
@@ -157,6 +157,18 @@ Module modMain
                                     .NativeResults(i).Name = curnamem
                                 End If
                             Next
+                            ' The test adds its results under its myNV names, looked up in NRDict, so
+                            ' those are renamed too.
+                            Dim nv As Object = tst.GetType().GetField("myNV").GetValue(tst)
+                            For Each f In nv.GetType().GetFields()
+                                curnamem = f.GetValue(nv)
+                                If Microsoft.VisualBasic.Right(curnamem, Len(prevuname)) = prevuname Then
+                                    f.SetValue(nv, Microsoft.VisualBasic.Left(curnamem, Len(curnamem) - Len(prevuname)) & uname)
+                                ElseIf Microsoft.VisualBasic.Right(curnamem, Len(prevuname2)) = prevuname2 Then
+                                    f.SetValue(nv, Microsoft.VisualBasic.Left(curnamem, Len(curnamem) - Len(prevuname2)) & uname2)
+                                End If
+                            Next
+                            .RebuildNRDict()
                         End With
                         ' The renamed results are saved back so the new names persist.
                         tst.StoreParameters()
@@ -169,6 +181,8 @@ Module modMain
         ' and UnitMHz strings stay unchanged.
         If bret = True Then
             FilterSettings.AmpUnit = UnitName
+            ' The result names are shared by both analyzers, so both sets take the unit.
+            IntFMRSettings.AmpUnit = UnitName : ExtFMRSettings.AmpUnit = UnitName
             Unit = uname
             UnitMHz = uname2
         End If
@@ -215,6 +229,8 @@ Module modMain
                         AmpData(maprow) = 20 * Math.Log(minamp) / Math.Log(10)
                     Next
                 End If
+                ' The offset is reported as the baseline noise, in the same unit.
+                If Offset > 0 Then Offset = 20 * Math.Log(Offset) / Math.Log(10)
 
             Case "nV^2" 'calculate amp squared
 
@@ -225,6 +241,7 @@ Module modMain
                     AmpData(i) = AmpData(i) ^ 2 - (Offset ^ 2)
                     If AmpData(i) < 0 Then AmpData(i) = 0
                 Next
+                Offset = Offset ^ 2
         End Select
     End Sub
 
