@@ -59,6 +59,7 @@ Module Host
         host.HOptionManager.AddOption("FMR", "ISI2010Lib.clsHOption")
         host.HOptionManager.AddOption("FSB", "QPSSplitLib.clsHOption")
         IO.File.Delete(SetupDB)
+        IO.File.Delete(SetupDB & ".stress")
         For Each statement In IO.File.ReadAllText(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "FMRApp.sql")).Split(";"c)
             If statement.Trim() <> "" Then Query(statement)
         Next

@@ -1,5 +1,6 @@
 -- The setup database's tables that FMRApp reads and writes. A new setup row is inserted with
--- only Setup and read back, so every other column has a default.
+-- only Setup and read back, so every other column has a default (the sweep parameter names
+-- start NULL: the code then takes Read Bias and Field).
 CREATE TABLE FMRS (Setup INTEGER NOT NULL PRIMARY KEY, Averages SMALLINT DEFAULT 16, XYAngle REAL DEFAULT 0,
   XZAngle REAL DEFAULT 0, Field REAL DEFAULT 0, FreqFrom REAL DEFAULT 0.5, FreqTo REAL DEFAULT 18, RBW REAL DEFAULT 50);
 CREATE TABLE CDM (Setup INTEGER NOT NULL PRIMARY KEY, Averages SMALLINT DEFAULT 16, Field REAL DEFAULT 0,
@@ -9,10 +10,10 @@ CREATE TABLE CDM (Setup INTEGER NOT NULL PRIMARY KEY, Averages SMALLINT DEFAULT 
 CREATE TABLE FMRAngleSweep (Setup INTEGER NOT NULL PRIMARY KEY, Field REAL DEFAULT 0, FreqFrom REAL DEFAULT 0.5,
   FreqTo REAL DEFAULT 18, RBW REAL DEFAULT 50, Averages SMALLINT DEFAULT 16, PlotMode SMALLINT DEFAULT 0,
   TopPlotPercent REAL DEFAULT 50,
-  Sweep1ParamText VARCHAR(255) DEFAULT '', Sweep1From VARCHAR(50) DEFAULT '', Sweep1To VARCHAR(50) DEFAULT '',
+  Sweep1ParamText VARCHAR(255), Sweep1From VARCHAR(50) DEFAULT '', Sweep1To VARCHAR(50) DEFAULT '',
   Sweep1Inc VARCHAR(50) DEFAULT '', Sweep1Discrete VARCHAR(255) DEFAULT '', Sweep1Enable BIT DEFAULT 0,
   Sweep1DiscreteEnable BIT DEFAULT 0,
-  Sweep2ParamText VARCHAR(255) DEFAULT '', Sweep2From VARCHAR(50) DEFAULT '', Sweep2To VARCHAR(50) DEFAULT '',
+  Sweep2ParamText VARCHAR(255), Sweep2From VARCHAR(50) DEFAULT '', Sweep2To VARCHAR(50) DEFAULT '',
   Sweep2Inc VARCHAR(50) DEFAULT '', Sweep2Discrete VARCHAR(255) DEFAULT '', Sweep2Enable BIT DEFAULT 0,
   Sweep2DiscreteEnable BIT DEFAULT 0);
 CREATE TABLE FMRTransfer (Setup INTEGER NOT NULL PRIMARY KEY, Averages SMALLINT DEFAULT 16, FieldFrom REAL DEFAULT -500,

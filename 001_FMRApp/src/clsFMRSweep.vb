@@ -407,6 +407,7 @@ Public Class clsFMRSweep
             ' The run count is the expected number of data columns that the progress percentage is
             ' based on.
             EstimatedDataColumnCount = GenerateRunSequence(True)
+            If Sweep.Exists(Function(s) s.RunSequence.Count > 0 AndAlso s.RunSequence(0) = "") Then MyMesgBox("Check sweep parameters") : Exit Sub
 
             stress_present = PreConditioning.HasEnabledStressItems()
             If stress_present Then
@@ -457,7 +458,7 @@ Public Class clsFMRSweep
 
 
             ' The settings returned here are put back by RestoreFieldAngle after the sweep.
-            FldSettings = FldCntrl.SetFieldAndAngle(TestID, CSng(1000000), CSng(1000000), CSng(1000000))
+            FldSettings = FldCntrl.SetFieldAndAngle(TestID, mvarFieldMagn, CSng(1000000), CSng(1000000))
 
             SingleRslt = New ResultNet
 
@@ -502,7 +503,7 @@ Public Class clsFMRSweep
 
             'setting read error
             If gFMRSettings.ScaleResults Then
-                ResultDefs.AddNativeResult(SingleRslt, myNV.Cap, CStr(gFMRSettings.HeadCapacitance), i)
+                ResultDefs.AddNativeResult(SingleRslt, myNV.Cap, CStr(gFMRSettings.HeadCapacitance), 1)
             End If
 
             Dim MinMax As List(Of String())
@@ -543,7 +544,7 @@ Public Class clsFMRSweep
                 ResultDefs.AddNativeResult(SingleRslt, myNV.Maxsw2, Val(MinMax.Item(maxsw)(1)).ToString, 1)
             End If
 
-            ResultDefs.AddNativeResult(SingleRslt, myNV.bln, (AvgBaseLineOffset / SingleRslt.Data.Columns.Count).ToString("F4"), 1)
+            ResultDefs.AddNativeResult(SingleRslt, myNV.bln, (AvgBaseLineOffset / (SingleRslt.Data.Columns.Count - 1)).ToString("F4"), 1)
 
             qst.GradingParameters.GradeTestNet(Me, 0)
             qst.Normalization.AddResultforRecordNET(TestID, Me.Setup, "", SingleRslt)

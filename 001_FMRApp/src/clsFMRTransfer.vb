@@ -151,8 +151,8 @@ Public Class clsFMRTransfer
         Next
         For i = 0 To ResultDefs.UserResults.Count - 1 Step 1
             If ResultDefs.UserResults(i).Enable Then
-                colResultNames.Add(New Quasi97.ResultName(ResultDefs.UserResults(i).Prefix & "-For"))
-                colResultNames.Add(New Quasi97.ResultName(ResultDefs.UserResults(i).Prefix & "-Rev"))
+                colResultNames.Add(New Quasi97.ResultName(ResultDefs.UserResults(i).Prefix & "-FOR"))
+                colResultNames.Add(New Quasi97.ResultName(ResultDefs.UserResults(i).Prefix & "-REV"))
             End If
         Next
     End Sub
@@ -237,6 +237,7 @@ Public Class clsFMRTransfer
             If runSeq.Count = 0 Then
                 MyMesgBox("Check field sweep parameters", , "FMRApp") : Exit Sub
             End If
+            Dim stp As Single = If(mvarFieldTo >= mvarFieldFrom, 1, -1) * Math.Abs(mvarFieldInc)
 
             rslt = New ResultNet
             ' Fto receives the start frequency, raised to SA.MinFrequency if needed, and freq
@@ -278,7 +279,7 @@ Public Class clsFMRTransfer
             ' Moving to one increment before the first point means the field reaches runSeq(0) by
             ' a single step in the sweep direction, like every later step. For example, with
             ' runSeq -100, -50, 0 it goes to -150 first.
-            FldCntrl.SetFieldAndAngle(TestID, runSeq(0) - (runSeq(1) - runSeq(0)), mvarXYAngle, 10 ^ 6)
+            FldCntrl.SetFieldAndAngle(TestID, runSeq(0) - stp, mvarXYAngle, 10 ^ 6)
 
             ' This must run before either sweep, because both loops write spectra by column index.
             ' The layout is column 0 for frequency, 1..N for the forward points in runSeq order,
@@ -349,7 +350,7 @@ Public Class clsFMRTransfer
             ' Moves one increment past the last point, so the first reverse step also arrives by a
             ' single step, now in the reverse direction. For example, with runSeq -100, -50, 0 the
             ' field goes to 50 before 0 is measured.
-            FldCntrl.Field = runSeq(runSeq.Count - 1) + (runSeq(runSeq.Count - 1) - runSeq(runSeq.Count - 2))
+            FldCntrl.Field = runSeq(runSeq.Count - 1) + stp
             AveTime /= runSeq.Count
             For j = runSeq.Count - 1 To 0 Step -1
                 If AbortTest Then Exit For
@@ -658,7 +659,7 @@ Public Class clsFMRTransfer
 
             Call PreConditioning.RestoreParameters(TestID, Setup)
             Call ResultDefs.RestoreParameters()
-            ResultDefs.RegisterResults(colResultNames)
+            myRegisterResults()
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RestoreParameters")
         Finally

@@ -638,6 +638,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
         Try
             Dadapter.Update(MyDataSet)
             ResultDefs.StoreParameters()
+            PreConditioning.StoreParametersNew(TestID, Setup)
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "StoreParameters2")
         Finally

@@ -316,13 +316,13 @@ Public Class clsRPLT2
 
             ' Index of the last field step. For example, From -100, To 100 and Inc 50 give 4, so
             ' the sweep has 5 field columns (indexes 0 to 4).
-            FieldIdxMax = (Math.Abs(FieldTo - FieldFrom) / FieldInc)
+            FieldIdxMax = If(FieldInc = 0, 0, Math.Abs((FieldTo - FieldFrom) / FieldInc))
 
             FieldData.Clear()
             If (mvarFieldFrom <= mvarFieldTo) Then
-                fsteps = FieldInc
+                fsteps = Math.Abs(FieldInc)
             Else
-                fsteps = -FieldInc
+                fsteps = -Math.Abs(FieldInc)
             End If
 
             rl.Results.Columns.RemoveAt(rl.Results.Columns.Count - 1)
@@ -353,6 +353,7 @@ Public Class clsRPLT2
 
             For colIDX = 0 To FieldIdxMax
                 mvarfield = FieldData.Item(colIDX)
+                FldCntrl.SetFieldAndAngle(TestID, mvarfield, mvarXYAngle)
                 fmrCalc.RunFMRSTest(MinFreq, MaxFreq, mvarFreqInc, mvarAverages, MrRes, BaseNoise)
                 BaseNoiseSum = BaseNoiseSum + BaseNoise
                 fmrCalc.CalcFMRSResults(myResult)

@@ -259,6 +259,7 @@ Public Class clsSFTTest
             If SA.CheckCalibration(0) <> 0 Then
                 Exit Sub
             End If
+            If EnabDiscrete AndAlso DiscreteFields.Trim = "" Then MyMesgBox("Check field sweep parameters") : Exit Sub
 
             ' Earlier runs are cleared before this run is inserted, so this run ends up at index
             ' 0.
@@ -385,7 +386,7 @@ Public Class clsSFTTest
             ResultDefs.AddNativeResult(locresult, myNV.MRRes, mrres.ToString("F2"), 1)
 
             If gFMRSettings.ScaleResults Then
-                ResultDefs.AddNativeResult(locresult, myNV.Capacitance, gFMRSettings.HeadCapacitance, ErrorCode)
+                ResultDefs.AddNativeResult(locresult, myNV.Capacitance, gFMRSettings.HeadCapacitance, 1)
             End If
 
             ' The noise sum has one term per step, and it is averaged over the steps times Cycles.
@@ -585,10 +586,10 @@ Public Class clsSFTTest
             ' The point count is the span divided by the step, plus one. For example, from -1000
             ' to 1000 by 100 gives 2000 / 100 + 1 = 21 swept points, so 22 entries with the
             ' leading zero.
-            Dim Numpts As Integer = CType(Math.Abs(FieldTo - FieldFrom) / FieldInc, Short) + 1
+            Dim Numpts As Integer = If(FieldInc = 0, 0, CType(Math.Abs((FieldTo - FieldFrom) / FieldInc), Short)) + 1
             lst.Add(0)
             For i = 0 To Numpts - 1
-                lst.Add(mvarFieldFrom + FieldInc * i)
+                lst.Add(mvarFieldFrom + Math.Sign(FieldTo - FieldFrom) * Math.Abs(FieldInc) * i)
             Next
         End If
 

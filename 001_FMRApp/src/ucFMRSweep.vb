@@ -67,7 +67,7 @@ Friend Class ucFMRSweep
     Private Sub cmbPlotOpt_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPlotOpt.Leave
         ' The entry must begin with a number, which is a 1-based row. Text after the first space
         ' is ignored, so "3 xyz" gives PlotMode 2.
-        OwnerTest.PlotMode = Short.Parse(ParseNext(cmbPlotOpt.Text, " ")) - 1
+        OwnerTest.PlotMode = Short.Parse(ParseNext((cmbPlotOpt.Text), " ")) - 1
         showrowhint(OwnerTest.PlotMode)
     End Sub
 

@@ -47,7 +47,7 @@ Friend Class ucFMRTC
         ' This runs when the editor is disposed. The button shows checked while a non-default
         ' result set is selected, and the result names are registered again.
         cmdDefineResults.Checked = Not (OwnerTest.ResultDefs.DefaultSelected)
-        OwnerTest.ResultDefs.RegisterResults(OwnerTest.colResultNames)
+        OwnerTest.myRegisterResults()
     End Sub
 
 

@@ -3,8 +3,9 @@ Imports Gigasoft.ProEssentials
 ''' <summary>
 ''' The two-chart test form of the sweep tests: the host's generic test form, with the raw-data
 ''' chart (grfdata) above a results chart (grfResults) in one splitter. Besides the host form's
-''' joins it plots the test's NewStatChartPoint on grfResults through AddStatSubset, marks the peaks
-''' of the shown runs (LookupRawDataHighlight) and of a selected result (LookUpSelResultHighlight).
+''' joins it plots the test's NewStatChartPoint on grfResults through AddStatSubset; for the runs
+''' shown (the newest, or those selected in the run list) it marks their peaks on grfdata
+''' (LookupRawDataHighlight) and their points on grfResults (LookUpSelResultHighlight).
 ''' </summary>
 Public Class ucGenericForm
     Inherits Quasi97.ucGenericTestForm
@@ -21,6 +22,8 @@ Public Class ucGenericForm
     Protected GetPlottingMethod As Func(Of Integer, Integer, Enums.SGraphPlottingMethod)
 
     Private OwnerSuiteTest As FMRSuiteTest
+    ''' <summary>grfResults' subset count before the marks were added (-1: no marks).</summary>
+    Private UnmarkedSubsets As Integer = -1
 
     Public Sub New()
         MyBase.New()
@@ -31,7 +34,6 @@ Public Class ucGenericForm
         pnlInfoPlot.Panel1.Controls.Add(grfdata)
         pnlInfoPlot.Panel2.Controls.Add(grfResults)
         pnlMain.Panel1.Controls.Add(pnlInfoPlot)
-        AddHandler grdStats.CellClick, AddressOf StatsCellClick
     End Sub
 
     Public Overrides Sub RunTimeInit(ByRef OwnerTestptr As Quasi97.clsQSTTestNET)
@@ -62,10 +64,20 @@ Public Class ucGenericForm
         If InvokeRequired Then Invoke(a) Else a()
     End Sub
     Private Sub OnNewStatChartPoint(ByVal ColResultsCount As Integer, ByVal RowIDX As Integer, ByVal CycleIDX As Integer, ByVal Subsnum As Integer, ByVal subsLabel As String)
-        OnUi(Sub() AddStatSubset(ColResultsCount, RowIDX, CycleIDX, Subsnum, subsLabel))
+        OnUi(Sub()
+                 Unmark()
+                 AddStatSubset(ColResultsCount, RowIDX, CycleIDX, Subsnum, subsLabel)
+             End Sub)
     End Sub
     Private Sub OnResultsCleared(ByVal doRefreshPlot As Boolean)
+        UnmarkedSubsets = -1
         OnUi(Sub() ClearResults(doRefreshPlot))
+    End Sub
+
+    ''' <summary>Removes the marks from grfResults.</summary>
+    Private Sub Unmark()
+        If UnmarkedSubsets >= 0 AndAlso UnmarkedSubsets <= grfResults.PeData.Subsets Then grfResults.PeData.Subsets = UnmarkedSubsets
+        UnmarkedSubsets = -1
     End Sub
     Private Sub OnNewResults(ByVal CycNums As Integer())
         If Not ResetStatColumnsNeeded Then Return
@@ -126,19 +138,32 @@ Public Class ucGenericForm
         Return tbl.Rows(rowIDX)(0).ToString
     End Function
 
-    ''' <summary>Shows the runs rslist and marks their peaks.</summary>
+    ''' <summary>Shows the runs rslist and marks their peaks on grfdata and their points on grfResults.</summary>
     Protected Overrides Sub ShowSubsets(ByVal rslist() As Integer)
         MyBase.ShowSubsets(rslist)
         If OwnerSuiteTest Is Nothing OrElse rslist Is Nothing Then Return
-        Dim pts As New List(Of PointF)
+        Dim pts As New List(Of PointF), marks As New List(Of PointF)
+        Unmark()
         For Each r In rslist
             If r < 0 OrElse r >= OwnerSuiteTest.colResults.Count Then Continue For
-            For col As Integer = 1 To OwnerSuiteTest.colResults(r).Data.Columns.Count - 1
-                Dim p As PointF() = LookupRawDataHighlight(OwnerSuiteTest.colResults(r), col)
+            Dim rslt As Quasi97.ResultNet = OwnerSuiteTest.colResults(r)
+            Dim first As Integer = SubsetRsltCrossRef2.IndexOf(rslt)
+            For col As Integer = 1 To rslt.Data.Columns.Count - 1
+                Dim p As PointF() = LookupRawDataHighlight(rslt, col)
                 If p IsNot Nothing Then pts.AddRange(p)
+                p = If(first < 0, Nothing, LookUpSelResultHighlight(first, col))
+                If p IsNot Nothing Then marks.AddRange(p)
             Next
         Next
         Quasi97.ColorTransform.AnnotatePeaks(grfdata, pts.ToArray)
+        If marks.Count = 0 Then Return
+        ' The marks are drawn after the newest result's subsets, which start the graph list.
+        UnmarkedSubsets = grfResults.PeData.Subsets
+        Dim listed As Integer = UnmarkedSubsets - (SubsetRsltCrossRef2.Count - 1)
+        Quasi97.ColorTransform.AnnotatePeaks(grfResults, marks.ToArray)
+        For s As Integer = UnmarkedSubsets To grfResults.PeData.Subsets - 1
+            grfResults.PeData.RandomSubsetsToGraph(listed + s - UnmarkedSubsets) = s
+        Next
     End Sub
 
     ''' <summary>The peaks to mark for Data column dtcol of a result on grfdata.</summary>
@@ -146,15 +171,15 @@ Public Class ucGenericForm
         Return Nothing
     End Function
 
-    ''' <summary>The points to mark on grfResults for value column dtcol (1 = first cycle) of result row r.</summary>
+    ''' <summary>
+    ''' The point to mark on grfResults for Data column dtcol of the result whose first subset there is r:
+    ''' by default point (dtcol - 1) of its subsets taken one after another.
+    ''' </summary>
     Protected Overridable Function LookUpSelResultHighlight(ByVal r As Integer, ByVal dtcol As Integer) As PointF()
-        Return Nothing
+        Dim n As Integer = grfResults.PeData.Points, s As Integer = r + (dtcol - 1) \ n, p As Integer = (dtcol - 1) Mod n
+        If s >= grfResults.PeData.Subsets Then Return Nothing
+        Return {New PointF(grfResults.PeData.X(s, p), grfResults.PeData.Y(s, p))}
     End Function
-
-    Private Sub StatsCellClick(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
-        If e.RowIndex < 0 OrElse e.ColumnIndex < 8 Then Return
-        Quasi97.ColorTransform.AnnotatePeaks(grfResults, LookUpSelResultHighlight(e.RowIndex, e.ColumnIndex - 7))
-    End Sub
 
     ''' <summary>Empties both charts; with DoRefreshMenu they and the grids are redrawn.</summary>
     Public Overridable Sub ClearResults(Optional ByVal DoRefreshMenu As Boolean = False)
