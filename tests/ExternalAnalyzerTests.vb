@@ -31,11 +31,6 @@ Public Class ExternalAnalyzerTests
         Next
     End Sub
 
-    Private Function Ask(ByVal command As String) As String
-        IBWrt(command)
-        Return TrimMe(IBRead())
-    End Function
-
     <Fact>
     Public Sub ChoosingTheExternalAnalyzerSwitchesToThePlugInAndItsSettings()
         Dim app = StartWithAnalyzer("18;E4440A")

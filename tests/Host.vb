@@ -36,6 +36,12 @@ Module Host
         Return n
     End Function
 
+    ''' <summary>The analyzer's reply to a query, through the plug-in's GPIB helpers.</summary>
+    Function Ask(ByVal command As String) As String
+        SpectrumAnalyzer.IBWrt(command)
+        Return SpectrumAnalyzer.TrimMe(SpectrumAnalyzer.IBRead())
+    End Function
+
     ''' <summary>What a user's leaving a text box raises: its LostFocus, or with how = "OnLeave" its Leave.</summary>
     Sub LeaveBox(ByVal box As Control, Optional ByVal how As String = "OnLostFocus")
         GetType(Control).GetMethod(how, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty})

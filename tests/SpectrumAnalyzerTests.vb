@@ -10,11 +10,6 @@ Public Class SpectrumAnalyzerTests
         If opt IsNot Nothing Then opt.Dispose()
     End Sub
 
-    Private Function Ask(ByVal command As String) As String
-        IBWrt(command)
-        Return TrimMe(IBRead())
-    End Function
-
     <Fact>
     Public Sub StartConnectsIdentifiesAndSetsTestDefaults()
         opt = StartAnalyzer("18;E4440A")

@@ -59,10 +59,6 @@ Public Class ucGenericForm
         MyBase.Dispose(disposing)
     End Sub
 
-    Private Sub OnUi(ByVal a As MethodInvoker)
-        If IsDisposed Then Return
-        If InvokeRequired Then Invoke(a) Else a()
-    End Sub
     Private Sub OnNewStatChartPoint(ByVal ColResultsCount As Integer, ByVal RowIDX As Integer, ByVal CycleIDX As Integer, ByVal Subsnum As Integer, ByVal subsLabel As String)
         OnUi(Sub()
                  Unmark()

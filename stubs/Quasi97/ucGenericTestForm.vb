@@ -84,7 +84,8 @@ Public Class ucGenericTestForm
         MyBase.Dispose(disposing)
     End Sub
 
-    Private Sub OnUi(ByVal a As MethodInvoker)
+    ''' <summary>Runs a on the form's thread (the test may raise its events on another).</summary>
+    Protected Sub OnUi(ByVal a As MethodInvoker)
         If IsDisposed Then Return
         If InvokeRequired Then Invoke(a) Else a()
     End Sub
