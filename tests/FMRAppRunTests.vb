@@ -49,24 +49,54 @@ Public Class FMRAppRunTests
     End Sub
 
     <Fact>
+    Public Sub FmrsUserResultsComeFromEachCyclesCurve()
+        Dim test As FMRSTest = Opened("FMRS", Nothing)
+        test.Cycles = 3
+        test.ResultDefs.UserResults.Add(New clsResultsDefinition.UsrResultItem With {.Prefix = "M", .ResultType = "Marker", .ResultParameters = "4"})
+        test.ResultDefs.UserResults.Add(New clsResultsDefinition.UsrResultItem With {.Prefix = "N", .ResultType = "Integral Noise", .ResultParameters = "1;3"})
+        Dim biases = New Queue(Of Double)({60.0, 140.0})
+        AddHandler test.NewDataAvailable, Sub() If biases.Count > 0 Then SimulatedBench.Bench.ReadBias = biases.Dequeue()
+        test.RunTest()
+        Dim r = test.colResults(0)
+        ' A 25 MHz Gaussian filter over 50 MHz steps keeps the 60 nV peak over its 5 nV baseline.
+        Assert.InRange(Value(r, test.myNV.MaxPeakA), 63.0, 64.2)
+        Assert.InRange(Value(r, test.myNV.MaxPeakW), 0.2, 0.22)
+        Dim row = r.Data.Rows.Cast(Of DataRow).Last(Function(d) CDbl(d(0)) <= 4)
+        For c = 1 To 3
+            Assert.Equal(CDbl(row(c)), Value(r, "M", c), 3)
+        Next
+        Assert.True(Value(r, "N", 2) < Value(r, "N", 1) AndAlso Value(r, "N", 1) < Value(r, "N", 3))
+    End Sub
+
+    <Fact>
     Public Sub OverlayPeakDetectAddsTheDerivativeAndItsPeaks()
         Dim form As ucGenericTestForm = Nothing
         Dim test As FMRSTest = Opened("FMRS", form)
         test.RunTest()
+        ' The run has one curve, whatever Cycles is now.
+        test.Cycles = 3
         Dim info As DataGridView = form.Controls.Find("grdInfo", True)(0)
         info.CurrentCell = info.Rows(0).Cells(0)
         Click(form, "cmdOverlayPeakDet")
         Assert.Equal(2, test.colResults.Count)
+        Assert.Equal(2, test.colResults(0).Data.Columns.Count)
         Assert.InRange(Value(test.colResults(0), test.myNV.MaxPeakF), 3.95, 4.05)
         Assert.NotEqual(test.colResults(1).Data.Rows(80)(1), test.colResults(0).Data.Rows(80)(1))
     End Sub
 
     <Fact>
-    Public Sub CdmGivesCriticalDimensionsFromTheWaveVelocityAndThePeaks()
-        Dim test As clsCDMTest = Opened("CDM", Nothing)
+    Public Sub CdmGivesCriticalDimensionsFromTheWaveVelocityAndThePeaksAndChartsThem()
+        Dim form As ucGenericTestForm = Nothing
+        Dim test As clsCDMTest = Opened("CDM", form)
         test.WaveVelocity = 2
+        test.PreTestXZAngle = 30
         test.RunTest()
         Dim r = test.colResults(0)
+        Dim info As DataGridView = form.Controls.Find("grdInfo", True)(0)
+        Assert.Contains("Pre-Test XZ Angle (deg) = 30", CStr(info.Rows(0).Cells("Parameters").Value))
+        Dim grf As Gigasoft.ProEssentials.Pesgo = form.Controls.Find("grfdata", True)(0)
+        Assert.Equal(Gigasoft.ProEssentials.Enums.ManualScaleControl.None, grf.PeGrid.Configure.ManualScaleControlY)
+        Assert.Equal(Value(r, test.myNV.MaxPeakA), Enumerable.Range(0, grf.PeData.Points).Max(Function(p) grf.PeData.Y(0, p)), 2)
         Assert.Equal(2 / Math.Sqrt(4 * (81 - 16)), Value(r, "Critical Dimension (2)"), 3)
         Assert.Equal(2 / Math.Sqrt(4 * (196 - 16)), Value(r, "Critical Dimension (3)"), 3)
     End Sub
@@ -89,10 +119,10 @@ Public Class FMRAppRunTests
     End Sub
 
     <Theory>
-    <InlineData("FMRS", "Marker", "Integral Noise")>
-    <InlineData("CDM", "Marker", "Integral Noise")>
-    <InlineData("RPLT", "Marker-Pos", "Integral Noise-Pos")>
-    Public Sub UserDefinedResultsAreComputedAndKept(ByVal id As String, ByVal marker As String, ByVal noise As String)
+    <InlineData("FMRS", "Marker", "Integral Noise", 63.6)>
+    <InlineData("CDM", "Marker", "Integral Noise", 63.6)>
+    <InlineData("RPLT", "Marker-Pos", "Integral Noise-Pos", 21.3)>
+    Public Sub UserDefinedResultsAreComputedAndKept(ByVal id As String, ByVal marker As String, ByVal noise As String, ByVal markerValue As Double)
         Dim form As ucGenericTestForm = Nothing
         Dim test = Opened(id, form)
         Click(form, "cmdDefineResults")
@@ -104,7 +134,7 @@ Public Class FMRAppRunTests
         test.RunTest()
         Dim r = test.colResults(0)
         Assert.Null(r.Results.Rows.Find(native.Name))
-        Assert.InRange(Value(r, "M"), 20, 60)
+        Assert.InRange(Value(r, "M"), markerValue - 1, markerValue + 1)
         Assert.InRange(Value(r, "N"), 1, 30)
         form.FindForm().Close()
         form = OpenForm(app, test)

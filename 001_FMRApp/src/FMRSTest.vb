@@ -134,17 +134,18 @@ Public Class FMRSTest
             If Not AddnotSub And colResults.Count > 1 Then
                 colResults.RemoveAt(0)
             End If
+            RsltSet = colResults(rsltNum)
+            ' One filtered curve for each curve of the selected run, whatever Cycles is now.
+            Dim curves As Integer = RsltSet.Data.Columns.Count - 1
             Dim rtn2 As New ResultNet
-            For c = 2 To Cycles
+            For c = 2 To curves
                 rtn2.Results.Columns.Add("C" & c.ToString, GetType(Single))
             Next
 
-            For c = 1 To Cycles
+            For c = 1 To curves
                 rtn2.Data.Columns.Add("C" & c.ToString, GetType(Single))
             Next
             rtn2.AddParameters(colParameters)
-
-            RsltSet = colResults(rsltNum)
 
             ' fmrCalc works on its shared FreqData and AmpData arrays. FreqData is set once for
             ' all cycles, and AmpData must be refilled before each CalcFMRSResults call.
@@ -159,7 +160,7 @@ Public Class FMRSTest
 
 
 
-            For k = 1 To CType(Cycles, Short)
+            For k = 1 To CType(curves, Short)
                 ReDim fmrCalc.AmpData(RsltSet.Data.Rows.Count - 1)
 
                 For i = 0 To CType(RsltSet.Data.Rows.Count - 1, Short)
@@ -219,6 +220,10 @@ Public Class FMRSTest
         Try
             Dim usrResults = Me.ResultDefs.UserResults
             CopyRsltData(rslt.Data, data)
+            ' CalcMarker and CalcIntegralNoise read column 1, so it takes this cycle's curve.
+            For i = 0 To CType(UBound(data), Short)
+                data(i, 1) = data(i, cyclenum)
+            Next
 
             For i = CType(0, Short) To CType(usrResults.Count - 1, Short)
 

@@ -315,8 +315,6 @@ Public Class clsCDMTest
                 NewRes.Data.Rows.Add(FreqData(i))
             Next i
 
-            RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
-
 
             mxpw50 = zRes.maxpw50
 
@@ -372,6 +370,7 @@ Public Class clsCDMTest
             Next i
 
             CalculateUserResults(NewRes, 1)
+            RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
 
             FldCntrl.RestoreFieldAngle(presetState)
 
@@ -434,7 +433,7 @@ Public Class clsCDMTest
             colParameters.Add(New clsTestParam("Frequency From (GHz)", "FreqFrom", Me, FreqFrom.GetType(), True, True, Nothing, Nothing))
             colParameters.Add(New clsTestParam("Frequency To (GHz)", "FreqTo", Me, FreqTo.GetType(), True, True, Nothing, Nothing))
             colParameters.Add(New clsTestParam("Pre-Test Field Angle (deg)", "PreTestFieldAngle", Me, PreTestField.GetType(), True, True, Nothing, Nothing))
-            colParameters.Add(New clsTestParam("Pre-Test XZ Angle (deg)", "", Me, PreTestXZAngle.GetType(), True, True, Nothing, Nothing))
+            colParameters.Add(New clsTestParam("Pre-Test XZ Angle (deg)", "PreTestXZAngle", Me, PreTestXZAngle.GetType(), True, True, Nothing, Nothing))
             colParameters.Add(New clsTestParam("Pre-Test Field (Oe)", "PreTestField", Me, PreTestField.GetType(), True, True, Nothing, Nothing))
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "New")

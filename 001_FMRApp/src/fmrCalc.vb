@@ -163,9 +163,9 @@ Module fmrCalc
 
             Dim ii As Int32
             For ii = 0 To UBound(GCoeffs)
-                ' Each coefficient depends on the offset in samples from the centre. Dividing by
+                ' Each coefficient depends on the offset in MHz from the centre. Dividing by
                 ' SumOfCoeffs later keeps a flat input flat.
-                GCoeffs(ii) = Math.Exp(-(ii - halfLen) ^ 2 / (2 * SigmaFreq ^ 2))
+                GCoeffs(ii) = Math.Exp(-((ii - halfLen) * dfFilter) ^ 2 / (2 * SigmaFreq ^ 2))
                 SumOfCoeffs += GCoeffs(ii)
             Next
 
