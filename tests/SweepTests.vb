@@ -35,6 +35,21 @@ Public Class SweepTests
         Return CDbl(r.Results.Rows.Find(name)(If(TypeOf column Is String, column, 7 + CInt(column))))
     End Function
 
+    ' The peak marks on a chart.
+    Private Shared Function Marks(chart As Pesgo) As List(Of Integer)
+        Return Enumerable.Range(0, chart.PeData.Subsets).Where(Function(s) CStr(chart.PeString.SubsetLabels(s)).StartsWith("Peak")).ToList()
+    End Function
+
+    ' One mark per spectrum of the newest run, each on a point of one of the curves drawn before the marks.
+    Private Shared Sub MarksOnDrawnCurves(chart As Pesgo, run As ResultNet)
+        Dim d = chart.PeData, m = Marks(chart)
+        Assert.Equal(run.Data.Columns.Count - 1, m.Count)
+        Dim curves = Enumerable.Range(0, d.Subsets).Select(Function(i) d.RandomSubsetsToGraph(i)).TakeWhile(Function(c) Not m.Contains(c)).ToList()
+        For Each k In m
+            Assert.Contains(curves, Function(c) Enumerable.Range(0, d.Points).Any(Function(p) d.X(c, p) = d.X(k, 0) AndAlso d.Y(c, p) = d.Y(k, 0) AndAlso d.X(c, p) <> CSng(d.NullDataValueX)))
+        Next
+    End Sub
+
     ' A frequency (GHz) against the bench's peak f0, k at the field H (Oe).
     Private Shared Sub Peak(f0 As Double, k As Double, H As Double, actual As Double)
         Assert.Equal(Math.Sqrt(f0 * f0 + k * H), actual, 0.01)
@@ -119,15 +134,18 @@ Public Class SweepTests
     End Sub
 
     <Theory>
-    <InlineData(-500, 500, 250)>
-    <InlineData(1000, 0, -250)>
-    Sub Rplt2ReportsTheSecondPeakAtEachFieldApplied(from As Single, [to] As Single, inc As Single)
+    <InlineData(-1000, 1000, 500, 5)>
+    <InlineData(1000, 0, -250, 5)>
+    <InlineData(0, 5000, 3000, 2)>
+    Sub Rplt2ReportsTheSecondPeakAtEachFieldAppliedAndMarksIt(from As Single, [to] As Single, inc As Single, points As Integer)
         Dim test As clsRPLT2 = Opened("RPLT2")
         test.FieldFrom = from : test.FieldTo = [to] : test.FieldInc = inc
         test.RunTest()
-        For c = 1 To 5
+        Assert.Equal(points + 1, test.colResults(0).Data.Columns.Count)
+        For c = 1 To points
             Peak(9, 0.002, from + (c - 1) * inc, Value(test.colResults(0), test.myNV.Max2F, c))
         Next
+        MarksOnDrawnCurves(Find(form, "grfResults"), test.colResults(0))
     End Sub
 
     <Theory>
@@ -136,6 +154,7 @@ Public Class SweepTests
     <InlineData(0, 1000, 100, "200;400;800", False, 0, "5:0.01:60:0.3", 2500)>
     <InlineData(0, 1000, 100, "", True, 0, "4:0.004:60:0.3", 4000)>
     <InlineData(0, 1000, 100, "", False, 950, "4:0.004:60:0.3", 100000)>
+    <InlineData(200, 5000, 3000, "", False, 0, "4:0.004:60:0.3", 4000)>
     Sub SftFitsTheBenchsStiffnessFieldAboveSaturation(from As Single, [to] As Single, inc As Single, discrete As String, auto As Boolean, saturation As Single, peaks As String, sft As Double)
         Environment.SetEnvironmentVariable("FMR_BENCH_PEAKS", peaks)
         Bench.Reload()
@@ -161,7 +180,13 @@ Public Class SweepTests
     Sub FormsKeepParametersOpenResultDefinitionsAndMarkTheRun(id As String, name As String, text As String)
         Dim test = Opened(id)
         If id = "FMRSweep" Then CType(test, clsFMRSweep).Sweep(0) = New clsFMRSweep.SweepFields With {.Parameter = clsFMRSweep.SwpField, .swFrom = "0", .SwTo = "500", .Inc = "250"}
+        If id = "FMRSweep" Then CType(test, clsFMRSweep).Sweep(1) = New clsFMRSweep.SweepFields With {.Parameter = clsFMRSweep.SwpReadBias, .SweepType = Types.DISCRETE, .DiscreteString = "50;100;150"}
         Box(form, name, text)
+        Dim precondition = TryCast(form.Controls.Find("btnPreConditioning", True).FirstOrDefault(), CheckedButton)
+        If precondition IsNot Nothing Then Answering(Sub() Click(form, "btnPreConditioning"), Sub(dialog)
+                                                                                             CType(dialog.Controls(0), CheckBox).Checked = True
+                                                                                             CType(dialog.Controls(1), Button).PerformClick()
+                                                                                         End Sub)
         Dim page = CType(Find(form, "tbResults"), TabControl).TabPages(0)
         Click(form, "cmdDefineResults")
         Assert.IsType(Of ucResultDefinition)(page.Controls(0))
@@ -170,36 +195,44 @@ Public Class SweepTests
         form.FindForm().Close()
         form = OpenForm(app, test)
         Assert.Equal(text, Find(form, name).Text)
+        If precondition IsNot Nothing Then Assert.True(CType(Find(form, "btnPreConditioning"), CheckedButton).Checked)
         test.RunTest()
-        ' One mark per spectrum, each on a point of the run's curves.
+        ' Every curve of the run is drawn, then its marks.
         Dim chart As Pesgo = Find(form, "grfResults"), d = chart.PeData
-        Dim marks = Enumerable.Range(0, d.Subsets).Where(Function(s) CStr(chart.PeString.SubsetLabels(s)).StartsWith("Peak")).ToList()
-        Assert.Equal(test.colResults(0).Data.Columns.Count - 1, marks.Count)
-        For Each m In marks
-            Assert.Contains(Enumerable.Range(0, d.Points), Function(p) d.X(0, p) = d.X(m, 0) AndAlso {d.Y(0, p), d.Y(1, p)}.Contains(d.Y(m, 0)))
+        Assert.Equal(Enumerable.Range(0, d.Subsets), Enumerable.Range(0, d.Subsets).Select(Function(i) d.RandomSubsetsToGraph(i)))
+        MarksOnDrawnCurves(chart, test.colResults(0))
+    End Sub
+
+    <Theory>
+    <InlineData("FMRSweep")>
+    <InlineData("FMR Transfer")>
+    Sub MarksSitOnTheRunsOwnPointsAfterALongerRun(id As String)
+        Dim test = Opened(id)
+        If id = "FMRSweep" Then CType(test, clsFMRSweep).Sweep(1) = New clsFMRSweep.SweepFields With {.Parameter = clsFMRSweep.SwpReadBias, .SweepType = Types.DISCRETE, .DiscreteString = "50;100;150"}
+        For Each [to] In {"1500", "1000"}
+            If id = "FMRSweep" Then
+                CType(test, clsFMRSweep).Sweep(0) = New clsFMRSweep.SweepFields With {.Parameter = clsFMRSweep.SwpField, .swFrom = "0", .SwTo = [to], .Inc = "500"}
+            Else
+                Box(form, "txtFieldFrom", "0") : Box(form, "txtFieldTo", [to]) : Box(form, "txtFieldInc", "500")
+            End If
+            test.RunTest()
         Next
+        MarksOnDrawnCurves(Find(form, "grfResults"), test.colResults(0))
     End Sub
 
     <Fact>
-    Sub AFieldStepOutsideTheRangeAndAnEmptyDiscreteListAreRefused()
+    Sub AFieldStepOutsideTheRangeIsRefused()
         Opened("RPLT2")
         Box(form, "txtFieldInc", "5000")
         Assert.Contains("FieldInc. 5000 is out of range", qst.LastMessage)
         Assert.Equal("100", Find(form, "txtFieldInc").Text)
-        Dim sft As clsSFTTest = Opened("SFT")
-        sft.EnabDiscrete = True
-        sft.RunTest()
-        Assert.Equal("Check field sweep parameters", qst.LastMessage)
-        Dim sweep As clsFMRSweep = Opened("FMRSweep")
-        sweep.Sweep(0).SweepType = Types.DISCRETE
-        sweep.RunTest()
-        Assert.Equal("Check sweep parameters", qst.LastMessage)
-        Assert.Empty(sft.colResults.Concat(sweep.colResults))
     End Sub
 
     <Theory>
     <InlineData("Field (Oe)", 1, "0", "10", "3", "", "0|3|6|9")>
     <InlineData("Field (Oe)", 1, "10", "0", "-3", "", "10|7|4|1")>
+    <InlineData("Field (Oe)", 1, "0", "1000", "350", "", "0|350|700")>
+    <InlineData("Read Bias (mA/mV)", 1, "50", "150", "60", "", "50|110")>
     <InlineData("Read Bias (mA/mV)", 1, "0", "40", "10", "", "30|40")>
     <InlineData("Field (Oe)", 2, "", "", "", "1;2;;3", "1|2||3")>
     Sub RunSequencesFollowTheRowsRange(param As String, type As Integer, from As String, [to] As String, inc As String, discrete As String, expected As String)

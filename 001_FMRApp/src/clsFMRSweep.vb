@@ -322,11 +322,11 @@ Public Class clsFMRSweep
                         act_inc = +Math.Abs(Single.Parse(Sweep(i).Inc))
                     End If
 
-                    ' The number of points is nn + 1, and CShort rounds the quotient (exact halves
-                    ' go to even). From 0 to 10 step 3, 3.33 rounds to 3, giving 0, 3, 6, 9. From
-                    ' 10 to 0 step 3 gives 10, 7, 4, 1. A zero step makes the quotient non-finite,
-                    ' the conversion throws, and the method returns 0.
-                    Dim nn As Short = CShort((val_to - from) / act_inc)
+                    ' The number of points is nn + 1, and Fix truncates the quotient, so the last
+                    ' point is the last one at or before val_to. From 0 to 10 step 4, 2.5 gives 2:
+                    ' 0, 4, 8. From 10 to 0 step 3 gives 10, 7, 4, 1. A zero step makes the quotient
+                    ' non-finite, the conversion throws, and the method returns 0.
+                    Dim nn As Short = CShort(Fix((val_to - from) / act_inc + 0.0001))
                     For j As Short = 0 To nn
                         Dim vv As Double = from + act_inc * j       'short cut for modifying readbias
                         ' For a read bias row with either end above 20 in magnitude, points of
@@ -407,7 +407,6 @@ Public Class clsFMRSweep
             ' The run count is the expected number of data columns that the progress percentage is
             ' based on.
             EstimatedDataColumnCount = GenerateRunSequence(True)
-            If Sweep.Exists(Function(s) s.RunSequence.Count > 0 AndAlso s.RunSequence(0) = "") Then MyMesgBox("Check sweep parameters") : Exit Sub
 
             stress_present = PreConditioning.HasEnabledStressItems()
             If stress_present Then

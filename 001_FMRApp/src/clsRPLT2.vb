@@ -316,7 +316,7 @@ Public Class clsRPLT2
 
             ' Index of the last field step. For example, From -100, To 100 and Inc 50 give 4, so
             ' the sweep has 5 field columns (indexes 0 to 4).
-            FieldIdxMax = If(FieldInc = 0, 0, Math.Abs((FieldTo - FieldFrom) / FieldInc))
+            FieldIdxMax = If(FieldInc = 0, 0, Fix(Math.Abs((FieldTo - FieldFrom) / FieldInc) + 0.0001))
 
             FieldData.Clear()
             If (mvarFieldFrom <= mvarFieldTo) Then

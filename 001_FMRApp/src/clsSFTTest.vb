@@ -259,7 +259,6 @@ Public Class clsSFTTest
             If SA.CheckCalibration(0) <> 0 Then
                 Exit Sub
             End If
-            If EnabDiscrete AndAlso DiscreteFields.Trim = "" Then MyMesgBox("Check field sweep parameters") : Exit Sub
 
             ' Earlier runs are cleared before this run is inserted, so this run ends up at index
             ' 0.
@@ -586,7 +585,7 @@ Public Class clsSFTTest
             ' The point count is the span divided by the step, plus one. For example, from -1000
             ' to 1000 by 100 gives 2000 / 100 + 1 = 21 swept points, so 22 entries with the
             ' leading zero.
-            Dim Numpts As Integer = If(FieldInc = 0, 0, CType(Math.Abs((FieldTo - FieldFrom) / FieldInc), Short)) + 1
+            Dim Numpts As Integer = If(FieldInc = 0, 0, CType(Fix(Math.Abs((FieldTo - FieldFrom) / FieldInc) + 0.0001), Short)) + 1
             lst.Add(0)
             For i = 0 To Numpts - 1
                 lst.Add(mvarFieldFrom + Math.Sign(FieldTo - FieldFrom) * Math.Abs(FieldInc) * i)

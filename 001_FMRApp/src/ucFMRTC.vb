@@ -125,6 +125,7 @@ Friend Class ucFMRTC
             Me.txtFieldInc.Text = CStr(OwnerTest.FieldInc)
             Me.cmbPlotOpt.SelectedIndex = OwnerTest.PlotMode
             cmdDefineResults.Checked = Not (OwnerTest.ResultDefs.DefaultSelected)
+            btnPreConditioning.Checked = OwnerTest.PreConditioning.HasEnabledStressItems
             Me.FillPlotOptions()
 
             ' The delegate is stored so the chart title can be rebuilt on later activation; it is
@@ -232,7 +233,7 @@ Friend Class ucFMRTC
     Protected Overrides Function LookUpSelResultHighlight(ByVal r As Integer, ByVal dtcol As Integer) As PointF()
         Dim ptlist As List(Of PointF) = New List(Of PointF)
         Dim rowIDX As Integer, subIDX As Integer, y As Integer
-        y = grfResults.PeData.Points
+        y = SubsetPoints(r)
         ' Columns past the point count belong to the reverse sweep, which sits in the next row
         ' with its points mirrored. With 10 points, column 11 maps to row r+1, index 9, and column
         ' 20 to index 0. Forward columns 1 to 10 map to indexes 0 to 9 of row r.

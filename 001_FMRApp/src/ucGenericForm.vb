@@ -153,9 +153,10 @@ Public Class ucGenericForm
         Next
         Quasi97.ColorTransform.AnnotatePeaks(grfdata, pts.ToArray)
         If marks.Count = 0 Then Return
-        ' The marks are drawn after the newest result's subsets, which start the graph list.
+        ' The marks are drawn after the newest result's subsets, which start the graph list and
+        ' close the list of results by subset.
         UnmarkedSubsets = grfResults.PeData.Subsets
-        Dim listed As Integer = UnmarkedSubsets - (SubsetRsltCrossRef2.Count - 1)
+        Dim listed As Integer = SubsetRsltCrossRef2.Count - SubsetRsltCrossRef2.IndexOf(SubsetRsltCrossRef2.Last())
         Quasi97.ColorTransform.AnnotatePeaks(grfResults, marks.ToArray)
         For s As Integer = UnmarkedSubsets To grfResults.PeData.Subsets - 1
             grfResults.PeData.RandomSubsetsToGraph(listed + s - UnmarkedSubsets) = s
@@ -172,9 +173,20 @@ Public Class ucGenericForm
     ''' by default point (dtcol - 1) of its subsets taken one after another.
     ''' </summary>
     Protected Overridable Function LookUpSelResultHighlight(ByVal r As Integer, ByVal dtcol As Integer) As PointF()
-        Dim n As Integer = grfResults.PeData.Points, s As Integer = r + (dtcol - 1) \ n, p As Integer = (dtcol - 1) Mod n
+        Dim n As Integer = SubsetPoints(r)
+        If n = 0 Then Return Nothing
+        Dim s As Integer = r + (dtcol - 1) \ n, p As Integer = (dtcol - 1) Mod n
         If s >= grfResults.PeData.Subsets Then Return Nothing
         Return {New PointF(grfResults.PeData.X(s, p), grfResults.PeData.Y(s, p))}
+    End Function
+
+    ''' <summary>The points of subset s on grfResults before its null padding: its run's own count, where PeData.Points is the longest run's.</summary>
+    Protected Function SubsetPoints(ByVal s As Integer) As Integer
+        Dim n As Integer = 0
+        While n < grfResults.PeData.Points AndAlso grfResults.PeData.X(s, n) <> CSng(grfResults.PeData.NullDataValueX)
+            n += 1
+        End While
+        Return n
     End Function
 
     ''' <summary>Empties both charts; with DoRefreshMenu they and the grids are redrawn.</summary>

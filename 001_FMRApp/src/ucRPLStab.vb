@@ -134,6 +134,7 @@ Friend Class ucRPLStab
             ' Called once here so the title is set on load, not only when the delegate is invoked.
             myActivate()
             Me.cmdDefineResults.Checked = Not Me.OwnerTest.ResultDefs.DefaultSelected
+            Me.btnPreConditioning.Checked = Me.OwnerTest.PreConditioning.HasEnabledStressItems()
 
         Catch ex As Exception ' If exceptions are found, then...
             ExceptionHandler(ex, ErrModID, "Load")

@@ -14,11 +14,11 @@ Public NotInheritable Class ColorTransform
         Return Color.FromArgb(BaseColor.A, CInt(BaseColor.R + (t - BaseColor.R) * f), CInt(BaseColor.G + (t - BaseColor.G) * f), CInt(BaseColor.B + (t - BaseColor.B) * f))
     End Function
 
-    ''' <summary>Marks each found peak (x = frequency, y = amplitude; -1000 = not found) on the chart as a
+    ''' <summary>Marks each found peak (x = frequency, y = amplitude; y = -1000: not found) on the chart as a
     ''' one-point subset (drawn as a circle) labelled with its position, after the subsets shown.</summary>
     Public Shared Sub AnnotatePeaks(ByVal Graph As Pesgo, ByVal Points As PointF())
         If Graph Is Nothing OrElse Points Is Nothing Then Return
-        Dim found = Points.Where(Function(p) p.X <> -1000 AndAlso p.Y <> -1000).ToArray()
+        Dim found = Points.Where(Function(p) p.Y <> -1000).ToArray()
         If found.Length = 0 Then Return
         With Graph.PeData
             Dim first = .Subsets
