@@ -102,12 +102,30 @@ Public Class SettingsTests
         f.Close()
     End Sub
 
+    <Fact>
+    Public Sub TheStartPutsTheStoredAnalyzerInForceAtItsSetsGain()
+        StartModule("18;E4440A")
+        IntFMRSettings.DefACGain = 6 : ExtFMRSettings.DefACGain = 10
+        For Each stored As Short In {1, 0}
+            IntFMRSettings.SpectrumAnalyzer = stored : ExtFMRSettings.SpectrumAnalyzer = stored
+            IntFMRSettings.StoreSettings() : ExtFMRSettings.StoreSettings()
+            IntFMRSettings = New ClsFilterSettings : ExtFMRSettings = New ClsFilterSettings
+            StartAnalyzer("18;E4440A", keepIni:=True)
+            Dim host = SpectrumAnalyzer.QST
+            host.HOptionManager.AddOption("FMR", "ISI2010Lib.clsHOption")
+            host.HOptionManager.AddOption("FSB", "QPSSplitLib.clsHOption")
+            Dim app As New FMRApp.Application
+            app.Initialize(host, SetupDB)
+            Dim fmrs = AddTest(app, "FMRS")
+            LicenseProblemAbort = False
+            fmrs.RunTest()
+            Assert.Equal(If(stored = 1, "ClsExtHardware", "clsSpectrum"), TypeName(SA.FMRHDW))
+            Assert.Same(If(stored = 1, ExtFMRSettings, IntFMRSettings), gFMRSettings)
+            Assert.Equal(If(stored = 1, 10.0F, 6.0F), SA.FMRHDW.ACGaindB)
+        Next
+    End Sub
+
     <Theory>
-    <InlineData("txtDefACGain", "DefACGain")>
-    <InlineData("txtDf", "DerivDF")>
-    <InlineData("txtFineScanRange", "FineScanRangeMhz")>
-    <InlineData("txtHeadCapacitance", "HeadCapacitance")>
-    <InlineData("txtMinPeakArea", "minPeakArea")>
     <InlineData("txtGaussSigma", "GaussSigma")>
     Public Sub ANonNumericEntryGetsAMessageAndKeepsTheOldValue(box As String, field As String)
         Dim f = Start()

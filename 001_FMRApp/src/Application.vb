@@ -31,6 +31,9 @@ Public Class Application
 
         SA = New clsSA2010
         SA.Initialize(qst.HOptionManager.GetPointerByFunction(InternalAnalyzerOption))
+        ' The analyzer that the stored settings name is put in force, at its set's default AC gain.
+        SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
+        If SA.Present Then SA.FMRHDW.ACGaindB = gFMRSettings.DefACGain
         SAPresent = SA.Present
         ExternalSpectrumCapable = qst.HOptionManager.GetPointerByFunction(ExternalAnalyzerOption) IsNot Nothing
         FldCntrl = New clsFieldControl

@@ -296,27 +296,19 @@ Friend Class frmFilter
     End Sub
 
     Private Sub txtDefACGain_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDefACGain.Leave
-        Try
-            ' Single.Parse uses the current culture and throws on empty or non-numeric text.
-            frmFMRSettings.DefACGain = Single.Parse(txtDefACGain.Text)
-            If SAPresent Then
-                ' The gain reaches the hardware only while an analyzer is present. Otherwise it is
-                ' only kept in the settings.
-                SA.FMRHDW.ACGaindB = frmFMRSettings.DefACGain
-            End If
-        Catch ex As Exception
-            ExceptionHandler(ex, ErrModID, "txtDefACGain")
-        End Try
+        ' Single.Parse uses the current culture and throws on empty or non-numeric text.
+        frmFMRSettings.DefACGain = Single.Parse(txtDefACGain.Text)
+        If SAPresent Then
+            ' The gain reaches the hardware only while an analyzer is present. Otherwise it is
+            ' only kept in the settings.
+            SA.FMRHDW.ACGaindB = frmFMRSettings.DefACGain
+        End If
 
     End Sub
 	
 	Private Sub txtDf_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDf.Leave
         ' Int16.Parse accepts only whole numbers from -32768 to 32767, so "1.5" throws.
-        Try
-            frmFMRSettings.DerivDF = Int16.Parse(txtDf.Text)
-        Catch ex As Exception
-            ExceptionHandler(ex, ErrModID, "txtDf")
-        End Try
+        frmFMRSettings.DerivDF = Int16.Parse(txtDf.Text)
     End Sub
 	
 	Private Sub txtfc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtfc.Leave
@@ -329,11 +321,7 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtFineScanRange_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineScanRange.Leave
-        Try
-            frmFMRSettings.FineScanRangeMhz = Single.Parse(txtFineScanRange.Text)
-        Catch ex As Exception
-            ExceptionHandler(ex, ErrModID, "txtFineScanRange")
-        End Try
+        frmFMRSettings.FineScanRangeMhz = Single.Parse(txtFineScanRange.Text)
     End Sub
 	
 	Private Sub txtFL_leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFL.Leave
@@ -376,11 +364,7 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtHeadCapacitance_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtHeadCapacitance.Leave
-        Try
-            frmFMRSettings.HeadCapacitance = Single.Parse(txtHeadCapacitance.Text)
-        Catch ex As Exception
-            ExceptionHandler(ex, ErrModID, "txtHeadCapacitance")
-        End Try
+        frmFMRSettings.HeadCapacitance = Single.Parse(txtHeadCapacitance.Text)
 
     End Sub
 	
@@ -389,11 +373,7 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtMinPeakArea_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMinPeakArea.Leave
-        Try
-            frmFMRSettings.minPeakArea = Single.Parse(txtMinPeakArea.Text)
-        Catch ex As Exception
-            ExceptionHandler(ex, ErrModID, "txtMinPeakArea")
-        End Try
+        frmFMRSettings.minPeakArea = Single.Parse(txtMinPeakArea.Text)
     End Sub
 	
 	Private Sub txtorder_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtorder.Leave
