@@ -110,4 +110,41 @@ Public Class SpectrumAnalyzerTests
         d.CmdSetResOffset.PerformClick()
         Assert.Contains("3", d.LblResOffset.Text)
     End Sub
+
+    ''' <summary>The diagnostics window swept 2-16 GHz at 701 points, in the data format given.</summary>
+    Private Function Spectrum(ByVal format As String) As Gigasoft.ProEssentials.PesgoData
+        opt.ShowDiagnostics()
+        Dim d = gFrmDiag
+        d.TxtStartFreq.Text = "2" : d.ChkStartFreq.Checked = True
+        d.TxtStopFreq.Text = "16" : d.ChkStopFreq.Checked = True
+        d.CmdSetValues.PerformClick()
+        d.TxtSweepPoints.Text = "701"
+        d.CmdSetSweepPoints.PerformClick()
+        d.CmbDataReturnFormat.Text = format
+        d.CmdDataFormat.PerformClick()
+        d.CmdGetSpectrum.PerformClick()
+        Return d.Pesgo1.PeData
+    End Function
+
+    <Fact>
+    Public Sub GetSpectrumPlotsEveryTracePoint()
+        opt = StartAnalyzer("18;E4440A")
+        Dim data = Spectrum("ASCii")
+        Assert.Equal(701, data.Points)
+        Assert.Equal(16000000000.0F, data.X(0, 700))
+    End Sub
+
+    <Fact>
+    Public Sub TheBinaryTraceFormatsGiveTheAsciiTrace()
+        opt = StartAnalyzer("18;E4440A")
+        Dim data = Spectrum("ASCii"), ascii = Enumerable.Range(0, data.Points).Select(Function(i) data.Y(0, i)).ToArray()
+        For Each dataFormat In {"INTeger,32", "REAL,32", "REAL,64"}
+            data = Spectrum(dataFormat)
+            Assert.Equal(ascii.Length, data.Points)
+            For i = 0 To ascii.Length - 1
+                Assert.Equal(CDbl(ascii(i)), CDbl(data.Y(0, i)), 0.001)
+            Next
+        Next
+        Assert.Empty(QST.Messages)
+    End Sub
 End Class

@@ -172,9 +172,9 @@ Module ModMain
             Const SUBSET1 = 0
             With gFrmDiag.Pesgo1
                 .PeData.Subsets = 1
-                .PeData.Points = Xdata.GetUpperBound(1) - 1
+                .PeData.Points = Xdata.GetUpperBound(1) + 1
 
-                For i = 0 To Xdata.GetUpperBound(1) - 1
+                For i = 0 To Xdata.GetUpperBound(1)
                     ' Row 1 of Xdata holds frequency (X) and row 0 holds amplitude (Y).
                     .PeData.X(SUBSET1, i) = Xdata(1, i)
                     .PeData.Y(SUBSET1, i) = Xdata(0, i)

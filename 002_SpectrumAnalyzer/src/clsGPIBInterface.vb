@@ -358,8 +358,16 @@ Public Class ClsGPIBInterface
 
                 byteCnt = Mid(rsltString, 3, CInt(strByteCnt))
                 valCount = byteCnt / (Val(rslStatusArr(1)) / 8)
+                ' The block's values, big-endian as ":FORM:BORD NORM" asks (INT,32 in thousandths
+                ' of the unit), become the comma list that the ASCii parsing below reads.
+                ReDim valArr(valCount - 1)
+                For ndx = 0 To valCount - 1
+                    Dim b() As Byte = rsltString.Substring(2 + CInt(strByteCnt) + ndx * byteCnt / valCount, byteCnt / valCount).Select(Function(c) CByte(AscW(c))).Reverse().ToArray()
+                    valArr(ndx) = If(rslStatusArr(0) = "INT", BitConverter.ToInt32(b, 0) / 1000, If(b.Length = 8, BitConverter.ToDouble(b, 0), BitConverter.ToSingle(b, 0)))
+                Next
+                rsltString = String.Join(",", valArr.Select(Function(v) v.ToString("R")))
             End If
-        Else
+        End If
 
             ' If the trimmed reply has exactly one line feed inside it, only the first line is
             ' used.
@@ -391,7 +399,6 @@ Public Class ClsGPIBInterface
                 rsltArr(0, ndx) = Trim(result(ndx))
                 rsltArr(1, ndx) = fStart + ndx * sngtInc
             Next ndx
-        End If
         IBWrt("INIT:CONT 1")
         IBWrt(":STAT:OPER:COND?")
         Status = Trim(IBRead())
