@@ -49,6 +49,18 @@ Public Class FMRAppRunTests
     End Sub
 
     <Fact>
+    Public Sub FmrsFineScanKeepsTheCoarseTraceToTheSweepsEnd()
+        Dim test As FMRSTest = Opened("FMRS", Nothing)
+        test.FreqTo = 18
+        gFMRSettings.FineScanPeak = True
+        test.RunTest()
+        gFMRSettings.FineScanPeak = False
+        Dim rows = test.colResults(0).Data.Rows
+        Assert.Equal(18.0, CDbl(rows(rows.Count - 1)(0)), 3)
+        Assert.InRange(CDbl(rows(rows.Count - 2)(0)), 17.9, 17.99)
+    End Sub
+
+    <Fact>
     Public Sub FmrsUserResultsComeFromEachCyclesCurve()
         Dim test As FMRSTest = Opened("FMRS", Nothing)
         test.Cycles = 3

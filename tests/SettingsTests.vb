@@ -95,10 +95,20 @@ Public Class SettingsTests
     End Sub
 
     <Fact>
-    Public Sub TheDefaultACGainReachesTheAnalyzer()
-        Dim f = Start()
+    Public Sub TheDefaultACGainReachesTheAnalyzerAndTheChosenOneTakesItsSetsGain()
+        Dim app = StartModule("18;E4440A")
+        LicenseProblemAbort = False
+        app.ShowSettings()
+        Dim f = gSettingsMenu
         Enter(f.txtDefACGain, "6")
         Assert.Equal(6.0F, SA.FMRHDW.ACGaindB)
+        f.CmbSpectrumSettingsToShow.SelectedIndex = 1
+        Enter(f.txtDefACGain, "10")
+        For Each chosen In {1, 0}
+            f.CmbSpectrumAnalyzerToUse.SelectedIndex = chosen
+            Assert.Equal(If(chosen = 1, "ClsExtHardware", "clsSpectrum"), TypeName(SA.FMRHDW))
+            Assert.Equal(If(chosen = 1, 10.0F, 6.0F), SA.FMRHDW.ACGaindB)
+        Next
         f.Close()
     End Sub
 

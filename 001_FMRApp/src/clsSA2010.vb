@@ -372,7 +372,7 @@ Public Class clsSA2010
                     If k > UBound(Freq3) Then Exit While
                 End While
 
-                While k < UBound(Freq3)
+                While k <= UBound(Freq3)
                     l = l + 1
                     FreqData(l) = Freq3(k) / 1000
                     AmpData(l) = Amp(0, k)

@@ -73,6 +73,7 @@ Friend Class frmFilter
             gFMRSettings = ExtFMRSettings
         End If
         SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
+        If SAPresent Then SA.FMRHDW.ACGaindB = gFMRSettings.DefACGain
     End Sub
 
 
