@@ -40,7 +40,7 @@ Public Class SweepTests
         Return Enumerable.Range(0, chart.PeData.Subsets).Where(Function(s) CStr(chart.PeString.SubsetLabels(s)).StartsWith("Peak")).ToList()
     End Function
 
-    ' One mark per spectrum of the newest run, each on a point of one of the curves drawn before the marks.
+    ' One mark per spectrum of the run, each on a point of one of the curves drawn before the marks.
     Private Shared Sub MarksOnDrawnCurves(chart As Pesgo, run As ResultNet)
         Dim d = chart.PeData, m = Marks(chart)
         Assert.Equal(run.Data.Columns.Count - 1, m.Count)
@@ -218,6 +218,13 @@ Public Class SweepTests
             test.RunTest()
         Next
         MarksOnDrawnCurves(Find(form, "grfResults"), test.colResults(0))
+        ' Selecting a run in the Info list draws its own curves under its marks.
+        Dim info As DataGridView = Find(form, "grdInfo")
+        For Each run In {1, 0}
+            info.ClearSelection()
+            info.Rows(run).Selected = True
+            MarksOnDrawnCurves(Find(form, "grfResults"), test.colResults(run))
+        Next
     End Sub
 
     <Fact>

@@ -138,12 +138,13 @@ Public Class ucGenericForm
     Protected Overrides Sub ShowSubsets(ByVal rslist() As Integer)
         MyBase.ShowSubsets(rslist)
         If OwnerSuiteTest Is Nothing OrElse rslist Is Nothing Then Return
-        Dim pts As New List(Of PointF), marks As New List(Of PointF)
+        Dim pts As New List(Of PointF), marks As New List(Of PointF), graphed As New List(Of Integer)
         Unmark()
         For Each r In rslist
             If r < 0 OrElse r >= OwnerSuiteTest.colResults.Count Then Continue For
             Dim rslt As Quasi97.ResultNet = OwnerSuiteTest.colResults(r)
             Dim first As Integer = SubsetRsltCrossRef2.IndexOf(rslt)
+            graphed.AddRange(Enumerable.Range(0, SubsetRsltCrossRef2.Count).Where(Function(s) SubsetRsltCrossRef2(s) Is rslt))
             For col As Integer = 1 To rslt.Data.Columns.Count - 1
                 Dim p As PointF() = LookupRawDataHighlight(rslt, col)
                 If p IsNot Nothing Then pts.AddRange(p)
@@ -152,14 +153,13 @@ Public Class ucGenericForm
             Next
         Next
         Quasi97.ColorTransform.AnnotatePeaks(grfdata, pts.ToArray)
-        If marks.Count = 0 Then Return
-        ' The marks are drawn after the newest result's subsets, which start the graph list and
-        ' close the list of results by subset.
+        ' The shown runs' own subsets are drawn, then the marks after them.
         UnmarkedSubsets = grfResults.PeData.Subsets
-        Dim listed As Integer = SubsetRsltCrossRef2.Count - SubsetRsltCrossRef2.IndexOf(SubsetRsltCrossRef2.Last())
-        Quasi97.ColorTransform.AnnotatePeaks(grfResults, marks.ToArray)
-        For s As Integer = UnmarkedSubsets To grfResults.PeData.Subsets - 1
-            grfResults.PeData.RandomSubsetsToGraph(listed + s - UnmarkedSubsets) = s
+        If marks.Count > 0 Then Quasi97.ColorTransform.AnnotatePeaks(grfResults, marks.ToArray)
+        graphed.AddRange(Enumerable.Range(UnmarkedSubsets, grfResults.PeData.Subsets - UnmarkedSubsets))
+        grfResults.PeData.RandomSubsetsToGraph(-1) = 0
+        For i As Integer = 0 To graphed.Count - 1
+            grfResults.PeData.RandomSubsetsToGraph(i) = graphed(i)
         Next
     End Sub
 
