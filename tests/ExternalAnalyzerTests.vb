@@ -52,6 +52,29 @@ Public Class ExternalAnalyzerTests
         Assert.Equal("16", Ask("AVER:COUN?"))
     End Sub
 
+    ' The host's own analyzer option has switched to the external analyzer while the FMR settings
+    ' name the internal one: the run takes its spectra on the internal one and switches back.
+    <Theory>
+    <InlineData("FMRS")>
+    <InlineData("FMRSweep")>
+    <InlineData("FMR Transfer")>
+    <InlineData("RPL Stability")>
+    Public Sub ARunUsesTheChosenAnalyzerAndPutsBackTheOneInUse(ByVal id As String)
+        Dim app = StartWithAnalyzer("18;E4440A")
+        Dim device = FMRApp.qst.HOptionManager.GetPointerByFunction("FMR").GetHandle().Hardware.Devices(1)
+        Dim test As Quasi97.clsQSTTestNET = AddTest(app, id)
+        CObj(test).FreqInc = 500.0F
+        device.SelectedAnalyzer = 1S
+        Dim used As New List(Of String)
+        AddHandler test.NewDataAvailable, Sub() used.Add(TypeName(SA.FMRHDW))
+        test.RunTest()
+        Assert.NotEmpty(used)
+        Assert.All(used, Sub(name) Assert.Equal("clsSpectrum", name))
+        Assert.Equal(1, device.SelectedAnalyzer)
+        Assert.Same(curHDW, SA.FMRHDW)
+        Assert.Empty(FMRApp.qst.Messages)
+    End Sub
+
     <Fact>
     Public Sub ChoosingTheInternalAnalyzerAgainRunsOnIt()
         Dim app = StartWithAnalyzer("18;E4440A")

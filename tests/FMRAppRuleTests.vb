@@ -62,4 +62,17 @@ Public Class FMRAppRuleTests
         Assert.NotEqual(-1, defs.AddNativeResult(r, "Kept", "4", 1))
         Assert.NotNull(r.Results.Rows.Find(""))
     End Sub
+
+    <Fact>
+    Public Sub RestoringASetupSwitchesOnTheNativeResultsItDoesNotSwitchOff()
+        Dim test As FMRSTest = AddTest(StartModule(), "FMRS")
+        Dim natives = test.ResultDefs.NativeResults
+        natives(2).Enable = False
+        test.ResultDefs.StoreParameters()
+        natives(1).Enable = False
+        test.RestoreParameters()
+        Assert.True(natives(1).Enable)
+        Assert.False(natives(2).Enable)
+        Assert.Contains(test.colResultNames, Function(n) n.ResultID = natives(1).Name)
+    End Sub
 End Class

@@ -201,4 +201,49 @@ Public Class FMRAppRunTests
         Assert.Contains("out of range", qst.LastMessage)
         Assert.Equal(18.0F, test.FreqTo)
     End Sub
+
+    <Fact>
+    Public Sub RunFilterReplacesOnlyItsOwnFilteredResult()
+        Dim test As FMRSTest = Opened("FMRS", Nothing)
+        test.RunTest()
+        test.RunTest()
+        Dim runs = test.colResults.ToList()
+        test.RunFilter()
+        Assert.Equal(runs, test.colResults.Skip(1))
+        test.RunFilter(False, -1)
+        Assert.Equal(runs, test.colResults.Skip(1))
+        Assert.Empty(qst.Messages)
+    End Sub
+
+    ' The external analyzer lets the stored range and step go past the internal analyzer's limits
+    ' (0.2 GHz, 1000 MHz), which every sweep keeps to; the dual-channel mode is put back after a
+    ' run, and a run without a head leaves it alone.
+    <Theory>
+    <InlineData("FMRS")>
+    <InlineData("CDM")>
+    <InlineData("FMRSweep")>
+    <InlineData("FMR Transfer")>
+    <InlineData("RPL Stability")>
+    <InlineData("RPLT")>
+    <InlineData("RPLT2")>
+    <InlineData("SFT")>
+    Public Sub ARunKeepsToTheAnalyzersLimitsAndPutsBackTheDualChannelMode(ByVal id As String)
+        ExternalSpectrumCapable = True
+        Dim test As Object = Opened(id, Nothing)
+        test.FreqFrom = 0.1F
+        test.FreqInc = 2000.0F
+        qst.Hardware.DualChanMode = True
+        qst.QuasiParameters.CurrentHead = -1
+        test.RunTest()
+        Assert.True(qst.Hardware.DualChanMode)
+        qst.QuasiParameters.CurrentHead = 0
+        test.RunTest()
+        Assert.True(qst.Hardware.DualChanMode)
+        Assert.Empty(qst.Messages)
+        Dim rows As DataRowCollection = test.colResults(0).Data.Rows
+        Assert.Equal(18, rows.Count)
+        Assert.Equal(0.2, CDbl(rows(0)(0)), 3)
+        Assert.Equal(1.0, CDbl(rows(1)(0)) - CDbl(rows(0)(0)), 3)
+        Assert.DoesNotContain(rows.Cast(Of DataRow), Function(r) r.ItemArray.Any(Function(v) IsDBNull(v)))
+    End Sub
 End Class

@@ -35,6 +35,15 @@ Public Class SettingsTests
     End Function
 
     <Fact>
+    Public Sub ASetWithoutADatabaseKeepsItsValuesOnRestore()
+        StartModule()
+        IntFMRSettings.GaussSigma = 12.5F
+        IntFMRSettings.SetDBase("")
+        IntFMRSettings.RestoreSettings()
+        Assert.Equal(12.5F, IntFMRSettings.GaussSigma)
+    End Sub
+
+    <Fact>
     Public Sub BothSetsAreSavedAndShownAgainAfterARestart()
         Dim f = Start()
         Enter(f.txtGaussSigma, "12.5") : Enter(f.txtMinPeakArea, "12.5") : Enter(f.txtDf, "300")

@@ -17,6 +17,8 @@ Public Class FMRSTest
     Private DBPtr As OleDbConnection
 
     Public PreConditioning As clsStress
+    ' The result set RunFilter put at the front last, which its next call replaces.
+    Private LastFiltered As ResultNet
 
     Public Shared SharedTestID As String = "FMRS"
 
@@ -124,16 +126,15 @@ Public Class FMRSTest
         Try
             swatch.Reset()
 
-            ' A negative index selects the last stored result. When AddnotSub is False, the index
-            ' is applied after index 0 has been removed.
-            If rsltNum < 0 Then rsltNum = colResults.Count - 1
-
-
             ' Replaces the previous filtered result at the front instead of stacking another one,
-            ' unless adding was requested or it is the only result.
-            If Not AddnotSub And colResults.Count > 1 Then
+            ' unless adding was requested or the front is a measurement.
+            If Not AddnotSub And colResults.Count > 1 AndAlso colResults(0) Is LastFiltered Then
                 colResults.RemoveAt(0)
             End If
+
+            ' A negative index selects the last stored result. The index is applied after the
+            ' previous filtered result has been removed.
+            If rsltNum < 0 Then rsltNum = colResults.Count - 1
             RsltSet = colResults(rsltNum)
             ' One filtered curve for each curve of the selected run, whatever Cycles is now.
             Dim curves As Integer = RsltSet.Data.Columns.Count - 1
@@ -157,6 +158,7 @@ Public Class FMRSTest
                 rtn2.Data.Rows.Add(fmrCalc.FreqData(i))
             Next
             colResults.Insert(0, rtn2)
+            LastFiltered = rtn2
 
 
 
@@ -284,6 +286,8 @@ nextITEM:
         Dim xmlSA As clsSA2010
 
         Try
+            'ID#5051
+            LoopRestoreGainChanges = CShort(qst.Hardware.DualChanMode)
             ' Exits before touching the analyzer, field or stresses.
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
 
@@ -302,8 +306,6 @@ nextITEM:
 
             If qst.OptionsParameters.AutoClearResults Then Me.ClearResults(False)
 
-            'ID#5051
-            LoopRestoreGainChanges = CShort(qst.Hardware.DualChanMode)
             qst.Hardware.DualChanMode = False
             qst.Normalization.InitTest(TestID, -1)
 
@@ -322,10 +324,9 @@ nextITEM:
             End If
 
             SA.CheckSetAnalyzer(firstHead)
-
+            SA_Setup = firstHead
             If firstHead <> gFMRSettings.SpectrumAnalyzer Then
-                SA.SetAnalyzer(firstHead)
-                SA_Setup = firstHead
+                SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
             End If
 
 
@@ -356,11 +357,7 @@ nextITEM:
 
             If mvarFreqInc < SA.MinFreqInc Then
                 reg_fI = SA.MinFreqInc
-            Else
-                reg_fI = mvarFreqInc
-            End If
-
-            If mvarFreqInc > SA.MaxFreqInc Then
+            ElseIf mvarFreqInc > SA.MaxFreqInc Then
                 reg_fI = SA.MaxFreqInc
             Else
                 reg_fI = mvarFreqInc
@@ -390,7 +387,7 @@ nextITEM:
 
             For cycle = 1 To CType(Cycles, Short)
                 'Measure the baseline noise of the head.
-                fmrCalc.RunFMRSTest(fromfreq, tofreq, Me.mvarFreqInc, Me.mvarAverages, Basvalt, xx)
+                fmrCalc.RunFMRSTest(fromfreq, tofreq, reg_fI, Me.mvarAverages, Basvalt, xx)
 
                 fmrCalc.CalcFMRSResults(rsltD)
                 ResultDefs.AddNativeResult(RsltSet, myNV.MaxPeakF, rsltD.MaxFreq.ToString("F4"), cycle)
@@ -446,7 +443,7 @@ nextITEM:
             End If
 
             SA.CheckSetAnalyzer(firstHead)
-            If firstHead <> SA_Setup Then SA.SetAnalyzer(firstHead)
+            If firstHead <> SA_Setup Then SA.SetAnalyzer(SA_Setup)
             gFMRSettings.SkipProcessing = fulldiag
 
             RsltSet.CalcStats("RESULT", 1)
@@ -468,8 +465,9 @@ nextITEM:
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RunTest")
         Finally
-            ' Runs even after an exception, so the field, angle and preconditioning stresses are
-            ' put back whether or not the sweep finished.
+            ' Runs even after an exception, so the dual-channel mode, field, angle and
+            ' preconditioning stresses are put back whether or not the sweep finished.
+            qst.Hardware.DualChanMode = CBool(LoopRestoreGainChanges)
             FldCntrl.RestoreFieldAngle(ModeSave)
             'Remove preconditioning stresses
             If wasPreconditioned Then

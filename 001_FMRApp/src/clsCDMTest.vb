@@ -140,7 +140,7 @@ Public Class clsCDMTest
 
             tmpMax = -FldCntrl.MaxField(PreTestFieldAngle, PreTestXZAngle)
 
-            tmpMin = FldCntrl.MaxField(mvarXYAngle, XZAngle)
+            tmpMin = FldCntrl.MaxField(PreTestFieldAngle, PreTestXZAngle)
 
 
             If ValidateItem(Value, tmpMax, tmpMin, "Pretest Field") Then
@@ -216,6 +216,7 @@ Public Class clsCDMTest
         tmr = New CStopWatchMM
 
         Try
+            restoreDualChan = qst.Hardware.DualChanMode
             ' With no head selected the test ends without a message.
             If qst.QuasiParameters.CurrentHead = -1 Then
                 Exit Sub
@@ -238,8 +239,8 @@ Public Class clsCDMTest
             End If
 
 
-            restoreDualChan = qst.Hardware.DualChanMode
-            ' This test reports DualChannelCapable = False, so the sweep runs on one channel.
+            ' This test reports DualChannelCapable = False, so the sweep runs on one channel; the
+            ' mode is put back in Finally.
             qst.Hardware.DualChanMode = False
 
             With qst.Normalization
@@ -267,10 +268,7 @@ Public Class clsCDMTest
 
             If mvarFreqInc < SA.MinFreqInc Then
                 FreqInc = SA.MinFreqInc
-            Else
-                FreqInc = mvarFreqInc
-            End If
-            If mvarFreqInc > SA.MaxFreqInc Then
+            ElseIf mvarFreqInc > SA.MaxFreqInc Then
                 FreqInc = SA.MaxFreqInc
             Else
                 FreqInc = mvarFreqInc
@@ -304,7 +302,7 @@ Public Class clsCDMTest
             ' sweep and reported as MR Resistance.
             avgfield = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
 
-            RunFMRSTest(StartB, StopB, mvarFreqInc, mvarAverages, avgfield, mrres)
+            RunFMRSTest(StartB, StopB, FreqInc, mvarAverages, avgfield, mrres)
 
             CalcFMRSResults(zRes)
 
@@ -393,7 +391,9 @@ Public Class clsCDMTest
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RunTest")
         Finally
-            ' This also runs when the sweep throws, so the field is put back even on failure.
+            ' This also runs when the sweep throws, so the dual-channel mode and the field are put
+            ' back even on failure.
+            qst.Hardware.DualChanMode = restoreDualChan
             If presetState.NotNull Then FldCntrl.RestoreFieldAngle(presetState)
         End Try
 

@@ -24,6 +24,8 @@ Public Class clsFMRSweep
     Private mvarFreqFrom As Single
     Private mvarFreqTo As Single
     Private mvarFreqInc As Single
+    ' The step of this run's scans, FreqInc clamped to the analyzer's limits by RunTest.
+    Private locFreqInc As Single
     Private mvarAverages As Short
     Public Sweep As New List(Of SweepFields)
     Private _PlotMode As Short
@@ -139,7 +141,7 @@ Public Class clsFMRSweep
                     locFreqTo = mvarFreqTo
                 End If
 
-                RunFMRSTest(locFreqFrom, locFreqTo, mvarFreqInc, mvarAverages, resist, tmpreturnV)
+                RunFMRSTest(locFreqFrom, locFreqTo, locFreqInc, mvarAverages, resist, tmpreturnV)
                 ' Baseline offsets are summed over all scans; RunTest turns the total into the
                 ' Baseline Noise result.
                 AvgBaseLineOffset += tmpreturnV
@@ -267,7 +269,7 @@ Public Class clsFMRSweep
                     Case ""
                         Exit For
                     Case Else
-                        If AbortTest Then Exit Sub
+                        If AbortTest Then Exit For
                         Select Case Sweep(SwpIdx).Parameter
                             Case SwpReadBias
                                 qst.Hardware.SetBias(qst.Hardware.MRChannel, Single.Parse(Sweep(SwpIdx).RunSequence.Item(idx).ToString))
@@ -380,6 +382,7 @@ Public Class clsFMRSweep
         Dim updateStatusMsgs As Boolean = True
 
         Try
+            SaveStatebasic = qst.Hardware.DualChanMode
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub       'not ready to test
 
             If Not (SAPresent And FSBPresent) Or LicenseProblemAbort Then
@@ -397,7 +400,6 @@ Public Class clsFMRSweep
             If qst.OptionsParameters.AutoClearResults Then ClearResults()
 
 
-            SaveStatebasic = qst.Hardware.DualChanMode
             qst.Hardware.DualChanMode = False
             qst.Normalization.InitTest(TestID, -1)
             qst.Normalization.GetAdaptParam(TestID, Me.Setup, "", 0)
@@ -415,9 +417,9 @@ Public Class clsFMRSweep
             End If
 
             SA.CheckSetAnalyzer(savedspectraStatus)
+            SavedSpectraAnalyzer = savedspectraStatus
             If savedspectraStatus <> gFMRSettings.SpectrumAnalyzer Then
-                SA.SetAnalyzer(savedspectraStatus)             'select analyzer
-                SavedSpectraAnalyzer = savedspectraStatus
+                SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)             'select analyzer
             End If
 
             ' The flag is saved before the analyzer's setting overwrites it, and it is put back
@@ -442,14 +444,9 @@ Public Class clsFMRSweep
             End If
 
 
-            Dim locFreqInc As Single
             If mvarFreqInc < SA.MinFreqInc Then
                 locFreqInc = SA.MinFreqInc
-            Else
-                locFreqInc = mvarFreqInc
-            End If
-
-            If mvarFreqInc > SA.MaxFreqInc Then
+            ElseIf mvarFreqInc > SA.MaxFreqInc Then
                 locFreqInc = SA.MaxFreqInc
             Else
                 locFreqInc = mvarFreqInc
@@ -492,7 +489,7 @@ Public Class clsFMRSweep
 
             SA.CheckSetAnalyzer(savedspectraStatus)
             If SavedSpectraAnalyzer <> savedspectraStatus Then   'if lost or not = saved val then set back
-                SA.SetAnalyzer(savedspectraStatus)            'select analyzer
+                SA.SetAnalyzer(SavedSpectraAnalyzer)            'select analyzer
             End If
 
             'set skip processing flag back to what it was
@@ -560,6 +557,7 @@ Public Class clsFMRSweep
             ExceptionHandler(ex, ErrModID, "RunTest")
 
         Finally
+            qst.Hardware.DualChanMode = SaveStatebasic
             If updateStatusMsgs Then
                 qst.QstStatus.Progress = 0
                 SetStatusMessage("")

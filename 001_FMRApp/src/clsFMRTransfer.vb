@@ -171,6 +171,7 @@ Public Class clsFMRTransfer
 
         Try
             stopwatchGUI.Reset()
+            PreConVari = qst.Hardware.DualChanMode
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
 
             If Not (SAPresent And FSBPresent) Or LicenseProblemAbort Then MyMesgBox("Can Not Run Test, because hardware is not present", , "FMRApp") : Exit Sub
@@ -198,20 +199,19 @@ Public Class clsFMRTransfer
             Dim ActiveSpectrumAnalyzer As Short
 
             SA.CheckSetAnalyzer(NewSpectrumAnalyzer)
+            ActiveSpectrumAnalyzer = NewSpectrumAnalyzer
             If NewSpectrumAnalyzer <> gFMRSettings.SpectrumAnalyzer Then
-                SA.SetAnalyzer(NewSpectrumAnalyzer)
-                ActiveSpectrumAnalyzer = NewSpectrumAnalyzer
+                SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
             End If
 
-            ' The current SkipProcessing and DualChanMode settings are saved here so they can be
-            ' put back after the sweeps. DualChanMode is forced off because this test reports
+            ' The current SkipProcessing setting is saved here so it can be put back after the
+            ' sweeps. DualChanMode, saved at the start, is forced off because this test reports
             ' DualChannelCapable False, and Finally restores it.
             Dim skipSaveProcessing As Boolean ' This variable controls whether the processing of every measurement cycle should be skipped or not.
             skipSaveProcessing = gFMRSettings.SkipProcessing
             Dim skipProc As Short
             SA.SkipProcessingCheck(skipProc)
             gFMRSettings.SkipProcessing = skipProc <> 0
-            PreConVari = qst.Hardware.DualChanMode
             qst.Hardware.DualChanMode = False
 
             qst.Normalization.InitTest(TestID, -1)
@@ -241,8 +241,8 @@ Public Class clsFMRTransfer
 
             rslt = New ResultNet
             ' Fto receives the start frequency, raised to SA.MinFrequency if needed, and freq
-            ' receives the stop frequency, lowered to SA.MaxFrequency if needed. The forward sweep
-            ' passes them in that order.
+            ' receives the stop frequency, lowered to SA.MaxFrequency if needed. Both sweeps pass
+            ' them in that order, with the step Finc kept within the analyzer's limits.
             If mvarFreqFrom < SA.MinFrequency Then
                 Fto = SA.MinFrequency
             Else
@@ -255,10 +255,7 @@ Public Class clsFMRTransfer
             End If
             If mvarFreqInc < SA.MinFreqInc Then
                 Finc = SA.MinFreqInc
-            Else
-                Finc = mvarFreqInc
-            End If
-            If mvarFreqInc > SA.MaxFreqInc Then
+            ElseIf mvarFreqInc > SA.MaxFreqInc Then
                 Finc = SA.MaxFreqInc
             Else
                 Finc = mvarFreqInc
@@ -308,7 +305,7 @@ Public Class clsFMRTransfer
                 TotalFields = j + 1
                 If AbortTest Then Exit For
                 FldCntrl.SetFieldAndAngle(TestID, runSeq(j), mvarXYAngle, 10 ^ 6)
-                RunFMRSTest(Fto, freq, mvarFreqInc, mvarAverages, baseFieldSetting, CycleNoise)
+                RunFMRSTest(Fto, freq, Finc, mvarAverages, baseFieldSetting, CycleNoise)
                 AveTime += CycleNoise
 
                 CalcFMRSResults(InitialResult)
@@ -356,7 +353,7 @@ Public Class clsFMRTransfer
                 If AbortTest Then Exit For
                 TotalFields = j + 1
                 FldCntrl.SetFieldAndAngle(TestID, runSeq(j), mvarXYAngle, 10 ^ 6)
-                RunFMRSTest(mvarFreqFrom, mvarFreqTo, mvarFreqInc, mvarAverages, baseFieldSetting, CycleNoise)
+                RunFMRSTest(Fto, freq, Finc, mvarAverages, baseFieldSetting, CycleNoise)
                 AveTime += CycleNoise
                 CalcFMRSResults(InitialResult)
                 'Add the data to the Rev Data Cycle
@@ -393,7 +390,7 @@ Public Class clsFMRTransfer
             'Set the Analyzer back, mark inactive
             SA.CheckSetAnalyzer(NewSpectrumAnalyzer)
             If NewSpectrumAnalyzer <> ActiveSpectrumAnalyzer Then
-                SA.SetAnalyzer(NewSpectrumAnalyzer)
+                SA.SetAnalyzer(ActiveSpectrumAnalyzer)
             End If
             'Set the state of the SA Processing back
             gFMRSettings.SkipProcessing = skipSaveProcessing

@@ -76,7 +76,7 @@ Public Class clsFieldControl
         SavedFieldSetting.NotNull = True
 
         If (FieldMagn = 1000000.0F) Then
-            FieldMagn = fscale * SavedFieldSetting.Magnitude
+            FieldMagn = SavedFieldSetting.Magnitude
         End If
         If (XYAngle = 1000000.0F) Then
             XYAngle = SavedFieldSetting.XYAngle

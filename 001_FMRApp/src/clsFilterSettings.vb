@@ -71,6 +71,7 @@ Public Class ClsFilterSettings
         Else
             ReadFMRSetting = defValue
         End If
+        dbSet.Close()
     End Function
 
 
@@ -98,7 +99,7 @@ Public Class ClsFilterSettings
 #Region "Public_Functions"
     ''' <summary>
     ''' The prefix is set even when the path is empty. An empty path clears the connection, after
-    ''' which StoreSettings saves nothing. The connection is only configured here, not opened.
+    ''' which StoreSettings saves nothing and RestoreSettings reads nothing. The connection is only configured here, not opened.
     ''' </summary>
     Public Sub SetDBase(ByVal NewDBase As String, Optional ByVal rsPrefix As String = "")
         Dim pStr As OleDbConnectionStringBuilder
@@ -126,6 +127,10 @@ Public Class ClsFilterSettings
     ''' are skipped: earlier fields keep the newly read values and later ones keep their old values.
     ''' </summary>
     Public Sub RestoreSettings()
+        If (dbPtr Is Nothing) Then
+            Exit Sub
+        End If
+
         Try
             dbPtr.Open()
             'filter settings

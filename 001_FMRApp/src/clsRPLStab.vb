@@ -164,6 +164,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
         Dim SA2010storeState As Short
         Try
             PlotWatch.Reset()
+            DualChanPreviousState = qst.Hardware.DualChanMode
 
             ' With no head selected (-1), the test returns before clearing the old results.
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
@@ -191,12 +192,12 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 Dim SA0 As Short
                 Dim Specresuestored As Boolean
 
-                ' SA2010storeState keeps the analyzer chosen here and stays 0 when no switch was
-                ' needed.
+                ' SA2010storeState keeps the analyzer in use before the test, which is put back
+                ' after the loop.
                 SA.CheckSetAnalyzer(SA0)
+                SA2010storeState = SA0
                 If SA0 <> gFMRSettings.SpectrumAnalyzer Then
-                    SA.SetAnalyzer(SA0)
-                    SA2010storeState = SA0
+                    SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
                 End If
 
                 ' The caller's SkipProcessing is saved here and put back after the loop.
@@ -207,7 +208,6 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
 
                 ' The test is single channel (DualChannelCapable is False), so dual mode is off
                 ' during the run.
-                DualChanPreviousState = qst.Hardware.DualChanMode
                 qst.Hardware.DualChanMode = False
 
                 qst.Normalization.InitTest(TestID, -1)
@@ -234,11 +234,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 Dim FreqStp As Single
                 If mvarFreqInc < SA.MinFreqInc Then
                     FreqStp = SA.MinFreqInc
-                Else
-                    FreqStp = mvarFreqInc
-                End If
-
-                If mvarFreqInc > SA.MaxFreqInc Then
+                ElseIf mvarFreqInc > SA.MaxFreqInc Then
                     FreqStp = SA.MaxFreqInc
                 Else
                     FreqStp = mvarFreqInc
@@ -279,7 +275,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                         FldCntrl.SetFieldAndAngle(TestID, mvarfield, mvarXYAngle, 1000000.0F)
                     End If
 
-                    RunFMRSTest(AdjFromFreq, AdjToFreq, mvarFreqInc, mvarAverages, Temp, fldAng)
+                    RunFMRSTest(AdjFromFreq, AdjToFreq, FreqStp, mvarAverages, Temp, fldAng)
                     ' SortAmp adds fldAng from the positive and negative sweeps, and Baseline
                     ' Noise reports their mean. For example, 0.4 and 0.6 report 0.5.
                     SortAmp = fldAng
@@ -312,7 +308,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                     Me.RaiseNewDataAvailable(colResults.Count, count, -1, count - CShort(1))
 
                     FldCntrl.SetFieldAndAngle(TestID, -mvarfield, mvarXYAngle, 1000000.0F)
-                    RunFMRSTest(mvarFreqFrom, mvarFreqTo, mvarFreqInc, mvarAverages, Temp, fldAng)
+                    RunFMRSTest(AdjFromFreq, AdjToFreq, FreqStp, mvarAverages, Temp, fldAng)
                     SortAmp += fldAng
                     CalcFMRSResults(UnSortedRes)
 
@@ -361,7 +357,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 End If
 
                 SA.CheckSetAnalyzer(SA0)
-                If SA0 <> SA2010storeState Then SA.SetAnalyzer(SA0)
+                If SA0 <> SA2010storeState Then SA.SetAnalyzer(SA2010storeState)
 
                 gFMRSettings.SkipProcessing = Specresuestored
                 FreqSwResults.CalcStats("RESULT", 1)

@@ -173,6 +173,7 @@ Public Class clsRPLT
         resK = New FMRBasicResult(Of Double)
 
         Try
+            dbExtSpectrumControl = qst.Hardware.DualChanMode
             ' With no head selected the test exits silently with no results.
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
             If Not (SAPresent And FSBPresent) Or LicenseProblemAbort Then
@@ -185,8 +186,8 @@ Public Class clsRPLT
             If SA.CheckCalibration(0) <> 0 Then Exit Sub
             'clear results if autocleraresults
             If qst.OptionsParameters.AutoClearResults Then ClearResults()
-            ' This test runs single-channel; the previous mode is kept in dbExtSpectrumControl.
-            dbExtSpectrumControl = qst.Hardware.DualChanMode
+            ' This test runs single-channel; the previous mode, kept in dbExtSpectrumControl, is
+            ' put back in Finally.
             qst.Hardware.DualChanMode = False
             qst.Normalization.InitTest(Me.TestID, -1)
             qst.Normalization.GetAdaptParam(TestID, Setup, "", 0)
@@ -217,10 +218,7 @@ Public Class clsRPLT
             End If
             If mvarFreqInc < SA.MinFreqInc Then
                 fflinc = SA.MinFreqInc
-            Else
-                fflinc = mvarFreqInc
-            End If
-            If mvarFreqInc > SA.MaxFreqInc Then
+            ElseIf mvarFreqInc > SA.MaxFreqInc Then
                 fflinc = SA.MaxFreqInc
             Else
                 fflinc = mvarFreqInc
@@ -238,7 +236,7 @@ Public Class clsRPLT
             ' since the return value of the negative-field call is not kept.
             fs = FldCntrl.SetFieldAndAngle(TestID, mvarfield, mvarXYAngle, 1000000.0F)
 
-            fmrCalc.RunFMRSTest(ff1l, ff2l, mvarFreqInc, mvarAverages, FJJ, dH)
+            fmrCalc.RunFMRSTest(ff1l, ff2l, fflinc, mvarAverages, FJJ, dH)
             dNoise = dH
             fmrCalc.CalcFMRSResults(resH)
             ResultDefs.AddNativeResult(res, myNV.Apos, resH.MaxPeakAmp.ToString("F4"), 1)
@@ -258,7 +256,7 @@ Public Class clsRPLT
             RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
 
             FldCntrl.SetFieldAndAngle(TestID, -mvarfield, mvarXYAngle, 1000000.0F)
-            fmrCalc.RunFMRSTest(mvarFreqFrom, mvarFreqTo, mvarFreqInc, mvarAverages, FJJ, dH)
+            fmrCalc.RunFMRSTest(ff1l, ff2l, fflinc, mvarAverages, FJJ, dH)
 
             ' Baseline noise is the mean of the two sweeps, e.g. 2.0 and 3.0 give 2.5.
             dNoise = (dNoise + dH) / 2
@@ -306,6 +304,7 @@ Public Class clsRPLT
             ExceptionHandler(myex, ErrModID, "RunTest")
         Finally
             ' Finally also runs on the early Exit Sub paths, where fs has not been assigned yet.
+            qst.Hardware.DualChanMode = dbExtSpectrumControl
             FldCntrl.RestoreFieldAngle(fs)
         End Try
     End Sub

@@ -60,17 +60,17 @@ Public Class clsRPLT2
 
             lParam = New clsTestParam("Averages", "Averages", Me, Averages.GetType)
             colParameters.Add(lParam)
-            lParam = New clsTestParam("Field From (Oe)", "FieldFrom", Me, Averages.GetType, False, True)
+            lParam = New clsTestParam("Field From (Oe)", "FieldFrom", Me, FieldFrom.GetType, False, True)
             colParameters.Add(lParam)
-            lParam = New clsTestParam("Field To (Oe)", "FieldTo", Me, Averages.GetType, False, True)
+            lParam = New clsTestParam("Field To (Oe)", "FieldTo", Me, FieldTo.GetType, False, True)
             colParameters.Add(lParam)
-            lParam = New clsTestParam("Field Inc (Oe)", "FieldInc", Me, Averages.GetType, False, True)
+            lParam = New clsTestParam("Field Inc (Oe)", "FieldInc", Me, FieldInc.GetType, False, True)
             colParameters.Add(lParam)
-            lParam = New clsTestParam("Frequency From (GHz)", "FreqFrom", Me, Averages.GetType, False, True)
+            lParam = New clsTestParam("Frequency From (GHz)", "FreqFrom", Me, FreqFrom.GetType, False, True)
             colParameters.Add(lParam)
-            lParam = New clsTestParam("Frequency To (GHz)", "FreqTo", Me, Averages.GetType, False, True)
+            lParam = New clsTestParam("Frequency To (GHz)", "FreqTo", Me, FreqTo.GetType, False, True)
             colParameters.Add(lParam)
-            lParam = New clsTestParam("Frequency Inc (MHz)", "FreqInc", Me, Averages.GetType, False, True)
+            lParam = New clsTestParam("Frequency Inc (MHz)", "FreqInc", Me, FreqInc.GetType, False, True)
             colParameters.Add(lParam)
 
 
@@ -249,7 +249,11 @@ Public Class clsRPLT2
         Dim BaseNoiseSum As Double
         Dim myResult As FMRBasicResult(Of Double) = New FMRBasicResult(Of Double)
         Dim fSetting As clsFieldControl.FieldSetting
+        Dim capacitanceStored As Boolean
         Try
+            ' The dual-channel mode is saved before the test forces single-channel operation, and
+            ' put back in Finally.
+            capacitanceStored = qst.Hardware.DualChanMode
             Dim freqIdx As Short
             Dim colIDX As Integer
             Dim MinFreq, MaxFreq, CurFreqInc As Single
@@ -261,7 +265,6 @@ Public Class clsRPLT2
             Dim idx As Short
             Dim FieldData As List(Of Single) = New List(Of Single)
             Dim swRuntest = New CStopWatchMM()
-            Dim capacitanceStored As Boolean
             Dim fsteps As Single
 
             ' With no head selected (-1), the test leaves without a message.
@@ -277,10 +280,6 @@ Public Class clsRPLT2
             If SA.CheckCalibration() <> 0 Then Exit Sub
 
             If qst.OptionsParameters.AutoClearResults Then ClearResults()
-
-            ' The dual-channel mode is saved before the test forces single-channel operation.
-            capacitanceStored = qst.Hardware.DualChanMode
-
 
             qst.Hardware.DualChanMode = False
 
@@ -301,11 +300,7 @@ Public Class clsRPLT2
             End If
             If mvarFreqInc < SA.MinFreqInc Then
                 CurFreqInc = SA.MinFreqInc
-            Else
-                CurFreqInc = mvarFreqInc
-            End If
-
-            If mvarFreqInc > SA.MaxFreqInc Then
+            ElseIf mvarFreqInc > SA.MaxFreqInc Then
                 CurFreqInc = SA.MaxFreqInc
             Else
                 CurFreqInc = mvarFreqInc
@@ -354,7 +349,7 @@ Public Class clsRPLT2
             For colIDX = 0 To FieldIdxMax
                 mvarfield = FieldData.Item(colIDX)
                 FldCntrl.SetFieldAndAngle(TestID, mvarfield, mvarXYAngle)
-                fmrCalc.RunFMRSTest(MinFreq, MaxFreq, mvarFreqInc, mvarAverages, MrRes, BaseNoise)
+                fmrCalc.RunFMRSTest(MinFreq, MaxFreq, CurFreqInc, mvarAverages, MrRes, BaseNoise)
                 BaseNoiseSum = BaseNoiseSum + BaseNoise
                 fmrCalc.CalcFMRSResults(myResult)
 
@@ -415,6 +410,7 @@ Public Class clsRPLT2
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RunTest")
         Finally
+            qst.Hardware.DualChanMode = capacitanceStored
             ' This runs after the restore in the normal path too, so a restore can happen twice on
             ' success.
             FldCntrl.RestoreFieldAngle(fSetting)

@@ -225,6 +225,10 @@ Public Class clsResultsDefinition
                            " ORDER BY SortIDX"
             rdr = cmd.ExecuteReader()
 
+            ' Only disabled native results have rows, so every one starts enabled.
+            For Each nri In Me.NativeResults
+                nri.Enable = True
+            Next
             While rdr.Read
                 Dim RslrtnM1 As String = CStr(rdr("ResultName"))
 

@@ -244,6 +244,7 @@ Public Class clsSFTTest
         Dim myPts() As PointF = Nothing
 
         Try
+            StartFieldAtZero = qst.Hardware.DualChanMode
             ' A CurrentHead of -1 ends the run without a message.
             If qst.QuasiParameters.CurrentHead = -1 Then
                 Exit Sub
@@ -266,8 +267,8 @@ Public Class clsSFTTest
 
 
 
-            StartFieldAtZero = qst.Hardware.DualChanMode
-            ' This test is single-channel only, since DualChannelCapable returns False.
+            ' This test is single-channel only, since DualChannelCapable returns False; the mode is
+            ' put back in Finally.
             qst.Hardware.DualChanMode = False
 
             qst.Normalization.InitTest(TestID, -1)
@@ -286,7 +287,7 @@ Public Class clsSFTTest
             If mvarFreqFrom < SA.MinFrequency Then StartFreq = SA.MinFrequency Else StartFreq = mvarFreqFrom
             If mvarFreqTo > SA.MaxFrequency Then EndFreq = SA.MaxFrequency Else EndFreq = mvarFreqTo
             If mvarFreqInc < SA.MinFreqInc Then StepFreq = SA.MinFreqInc Else StepFreq = mvarFreqInc
-            If mvarFreqInc > SA.MaxFreqInc Then StepFreq = SA.MaxFreqInc Else StepFreq = mvarFreqInc
+            If mvarFreqInc > SA.MaxFreqInc Then StepFreq = SA.MaxFreqInc
 
             ' set data collection parameters
             locresult.AddParameters(colParameters)
@@ -341,7 +342,7 @@ Public Class clsSFTTest
             For j = 0 To UBound(genfields)
                 noisect += 1
                 FldCntrl.SetFieldAndAngle(TestID, genfields(j), mvarXYAngle, 1000000.0F)
-                RunFMRSTest(StartFreq, EndFreq, mvarFreqInc, mvarAverages, mrres, mr)
+                RunFMRSTest(StartFreq, EndFreq, StepFreq, mvarAverages, mrres, mr)
                 baseline_noise += mr
                 CalcFMRSResults(maxfreq)
                 myPts(j).X() = genfields(j)
@@ -413,6 +414,7 @@ Public Class clsSFTTest
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RunTest")
         Finally
+            qst.Hardware.DualChanMode = StartFieldAtZero
             FldCntrl.RestoreFieldAngle(SavedFSet)
         End Try
 

@@ -222,7 +222,7 @@ Module fmrCalc
             Next
             For ii = UBound(filteredar) - halfLen + 1 To UBound(filteredar)
                 filteredar(ii) = 0
-                index = CShort(halfLen - (UBound(filteredar) - ii))
+                index = CShort(halfLen - (UBound(filteredar) - ii) + 1)
                 For kk = 0 To UBound(GCoeffs)
                     filteredar(ii) = filteredar(ii) + GCoeffs(kk) * a(index)
                     index += CShort(1)
@@ -675,7 +675,7 @@ Module fmrCalc
                                 Exit For
                             End If
                         Next
-                        If ttmp >= HalfMaxright Then MaxPeakAmp = FreqData(HalfMaxright)
+                        If ttmp >= HalfMaxright Then MaxPeakAmp = Fitteddata(HalfMaxright)
                     End If
                 End If
             Else
