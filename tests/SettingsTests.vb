@@ -145,6 +145,11 @@ Public Class SettingsTests
     End Sub
 
     <Theory>
+    <InlineData("txtDefACGain", "DefACGain")>
+    <InlineData("txtDf", "DerivDF")>
+    <InlineData("txtFineScanRange", "FineScanRangeMhz")>
+    <InlineData("txtHeadCapacitance", "HeadCapacitance")>
+    <InlineData("txtMinPeakArea", "minPeakArea")>
     <InlineData("txtGaussSigma", "GaussSigma")>
     Public Sub ANonNumericEntryGetsAMessageAndKeepsTheOldValue(box As String, field As String)
         Dim f = Start()

@@ -297,19 +297,29 @@ Friend Class frmFilter
     End Sub
 
     Private Sub txtDefACGain_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDefACGain.Leave
-        ' Single.Parse uses the current culture and throws on empty or non-numeric text.
-        frmFMRSettings.DefACGain = Single.Parse(txtDefACGain.Text)
-        If SAPresent Then
-            ' The gain reaches the hardware only while an analyzer is present. Otherwise it is
-            ' only kept in the settings.
-            SA.FMRHDW.ACGaindB = frmFMRSettings.DefACGain
-        End If
+        Try
+            ' Single.Parse uses the current culture and throws on empty or non-numeric text; the
+            ' Catch reports it and the old gain is kept.
+            frmFMRSettings.DefACGain = Single.Parse(txtDefACGain.Text)
+            If SAPresent Then
+                ' The gain reaches the hardware only while an analyzer is present. Otherwise it is
+                ' only kept in the settings.
+                SA.FMRHDW.ACGaindB = frmFMRSettings.DefACGain
+            End If
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtDefACGain")
+        End Try
 
     End Sub
 	
 	Private Sub txtDf_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtDf.Leave
-        ' Int16.Parse accepts only whole numbers from -32768 to 32767, so "1.5" throws.
-        frmFMRSettings.DerivDF = Int16.Parse(txtDf.Text)
+        ' Int16.Parse accepts only whole numbers from -32768 to 32767, so "1.5" throws; the Catch
+        ' reports it and the old step is kept.
+        Try
+            frmFMRSettings.DerivDF = Int16.Parse(txtDf.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtDf")
+        End Try
     End Sub
 	
 	Private Sub txtfc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtfc.Leave
@@ -322,7 +332,11 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtFineScanRange_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFineScanRange.Leave
-        frmFMRSettings.FineScanRangeMhz = Single.Parse(txtFineScanRange.Text)
+        Try
+            frmFMRSettings.FineScanRangeMhz = Single.Parse(txtFineScanRange.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFineScanRange")
+        End Try
     End Sub
 	
 	Private Sub txtFL_leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFL.Leave
@@ -365,7 +379,11 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtHeadCapacitance_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtHeadCapacitance.Leave
-        frmFMRSettings.HeadCapacitance = Single.Parse(txtHeadCapacitance.Text)
+        Try
+            frmFMRSettings.HeadCapacitance = Single.Parse(txtHeadCapacitance.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtHeadCapacitance")
+        End Try
 
     End Sub
 	
@@ -374,7 +392,11 @@ Friend Class frmFilter
     End Sub
 	
 	Private Sub txtMinPeakArea_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtMinPeakArea.Leave
-        frmFMRSettings.minPeakArea = Single.Parse(txtMinPeakArea.Text)
+        Try
+            frmFMRSettings.minPeakArea = Single.Parse(txtMinPeakArea.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtMinPeakArea")
+        End Try
     End Sub
 	
 	Private Sub txtorder_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtorder.Leave
