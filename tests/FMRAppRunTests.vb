@@ -161,6 +161,16 @@ Public Class FMRAppRunTests
         Assert.False(test.ResultDefs.NativeResults(1).Enable)
     End Sub
 
+    <Theory>
+    <InlineData("FMRS")>
+    <InlineData("CDM")>
+    <InlineData("RPLT")>
+    Public Sub BadEntriesKeepTheValuesAndTheSecondResultDefinitionClickRegisters(ByVal id As String)
+        Dim form As ucGenericTestForm = Nothing
+        Dim test = Opened(id, form)
+        SlipsOnTheForm(form, test)
+    End Sub
+
     <Fact>
     Public Sub PreconditioningIsSetOnTheHostAndRunAroundTheMeasurement()
         Dim form As ucGenericTestForm = Nothing

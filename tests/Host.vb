@@ -47,6 +47,43 @@ Module Host
         GetType(Control).GetMethod(how, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(box, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' A user's slips on a test form: every number box (one with a Leave handler) left empty and
+    ''' with text is reported and shows its kept value again; then the Result Definition button,
+    ''' clicked twice with a native result switched off between, closes the editor for good and
+    ''' registers the test's results without it.
+    ''' </summary>
+    Sub SlipsOnTheForm(ByVal form As Control, ByVal test As FMRApp.FMRSuiteTest)
+        Dim all As Func(Of Control, IEnumerable(Of Control)) = Function(c) c.Controls.Cast(Of Control).SelectMany(Function(k) all(k).Append(k))
+        Dim handled = Function(c As Control) c.Name <> "txtDiscrete" AndAlso form.GetType().GetMethod(c.Name & "_Leave", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.IgnoreCase) IsNot Nothing
+        Dim boxes = all(form).OfType(Of TextBox).Where(handled).ToList()
+        FMRApp.qst.Messages.Clear()
+        For Each box In boxes
+            Dim kept = box.Text
+            For Each slip In {"", "abc"}
+                box.Text = slip
+                LeaveBox(box, "OnLeave")
+                Assert.Equal(kept, box.Text)
+            Next
+        Next
+        Assert.Equal(2 * boxes.Count, FMRApp.qst.Messages.Count)
+        For Each plot In all(form).OfType(Of ComboBox).Where(handled)
+            plot.Text = "abc"
+            LeaveBox(plot, "OnLeave")
+        Next
+        Dim page = CType(form.Controls.Find("tbResults", True)(0), TabControl).TabPages(0)
+        Dim define = CType(form.Controls.Find("cmdDefineResults", True)(0), FMRApp.CheckedButton)
+        define.PerformClick()
+        Dim editor = page.Controls(0)
+        Dim native = test.ResultDefs.NativeResults(0)
+        native.Enable = False
+        define.PerformClick()
+        Assert.True(editor.IsDisposed)
+        Assert.Equal(1, page.Controls.Count)
+        Assert.True(define.Checked)
+        Assert.DoesNotContain(native.Name, test.colResultNames.Select(Function(n) n.ResultID))
+    End Sub
+
     Public ReadOnly SetupDB As String = IO.Path.Combine(IO.Path.GetTempPath(), "fmrapp-tests.db")
     Public ReadOnly Tables As New Dictionary(Of String, String) From {{"FMRS", "FMRS"}, {"CDM", "CDM"}, {"FMRSweep", "FMRAngleSweep"},
         {"FMR Transfer", "FMRTransfer"}, {"RPL Stability", "RPLTStab"}, {"RPLT", "RPLT"}, {"RPLT2", "RPLT2"}, {"SFT", "SFT"}}

@@ -172,6 +172,17 @@ Public Class SweepTests
     End Sub
 
     <Theory>
+    <InlineData("FMRSweep")>
+    <InlineData("FMR Transfer")>
+    <InlineData("RPL Stability")>
+    <InlineData("RPLT2")>
+    <InlineData("SFT")>
+    Sub BadEntriesKeepTheValuesAndTheSecondResultDefinitionClickRegisters(id As String)
+        Dim test = Opened(id)
+        SlipsOnTheForm(form, test)
+    End Sub
+
+    <Theory>
     <InlineData("FMRSweep", "txtField", "250")>
     <InlineData("FMR Transfer", "txtFieldInc", "250")>
     <InlineData("RPL Stability", "txtCycles", "2")>

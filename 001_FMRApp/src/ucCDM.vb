@@ -11,7 +11,7 @@ Friend Class ucCDM
 		Dim newResults As ucResultDefinition
         With Me.tbResults.TabPages(0).Controls
             ' The tab page starts with one control, so a count of 1 means the result editor is not
-            ' shown yet. Any other count removes the control at index 0.
+            ' shown yet. Any other count disposes the control at index 0.
             If .Count = 1 Then
                 newResults = New ucResultDefinition
                 newResults.ownerObj = Me.OwnerTest.ResultDefs
@@ -19,13 +19,13 @@ Friend Class ucCDM
                 ' Index 1 is the editor just added, because the page held exactly one control
                 ' before the Add.
                 .Item(1).Dock = DockStyle.Fill
-                ' BringToFront moves the editor to index 0, which is the control RemoveAt(0) takes
-                ' off on the next toggle.
+                ' BringToFront moves the editor to index 0, which is the control the next toggle
+                ' disposes.
                 .Item(1).BringToFront()
                 Me._CustomResultsShown = True
                 AddHandler newResults.Disposed, AddressOf CustResultsUpdated
             Else
-                .RemoveAt(0)
+                .Item(0).Dispose()
             End If
         End With
 	End Sub
@@ -87,59 +87,103 @@ Friend Class ucCDM
 	End Sub
 	
 	Private Sub txtAverages_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAverages.Leave
-		' Text goes through Int16.Parse, so a fraction or a value over 32767 throws. Writing the
-		' property back shows the value the test kept.
-		OwnerTest.Averages = System.Int16.Parse(txtAverages.Text)
+		' Text goes through Int16.Parse, so a fraction or a value over 32767 throws and is reported.
+		' Writing the property back shows the value the test kept.
+		Try
+			OwnerTest.Averages = System.Int16.Parse(txtAverages.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtAverages")
+		End Try
 		txtAverages.Text = OwnerTest.Averages
 	End Sub
 	
 	Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
-		OwnerTest.Field = System.Single.Parse(txtField.Text)
+		Try
+			OwnerTest.Field = System.Single.Parse(txtField.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtField")
+		End Try
 		txtField.Text = OwnerTest.Field
 	End Sub
 	
 	Private Sub txtFrequencyFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyFrom.Leave
-		OwnerTest.FreqFrom = System.Single.Parse(txtFrequencyFrom.Text)
+		Try
+			OwnerTest.FreqFrom = System.Single.Parse(txtFrequencyFrom.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+		End Try
 		txtFrequencyFrom.Text = OwnerTest.FreqFrom
 	End Sub
 	
 	Private Sub txtFrequencyTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyTo.Leave
-		OwnerTest.FreqTo = System.Single.Parse(txtFrequencyTo.Text)
+		Try
+			OwnerTest.FreqTo = System.Single.Parse(txtFrequencyTo.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+		End Try
 		txtFrequencyTo.Text = OwnerTest.FreqTo
 	End Sub
 	
 	Private Sub txtPreTestField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPreTestField.Leave
-		OwnerTest.PreTestField = System.Single.Parse(txtPreTestField.Text)
+		Try
+			OwnerTest.PreTestField = System.Single.Parse(txtPreTestField.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtPreTestField")
+		End Try
 		txtPreTestField.Text = OwnerTest.PreTestField
 	End Sub
 	
 	Private Sub txtPreTestXYAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPreTestXYAngle.Leave
-		OwnerTest.PreTestFieldAngle = System.Single.Parse(txtPreTestXYAngle.Text)
+		Try
+			OwnerTest.PreTestFieldAngle = System.Single.Parse(txtPreTestXYAngle.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtPreTestXYAngle")
+		End Try
 		txtPreTestXYAngle.Text = OwnerTest.PreTestFieldAngle
 	End Sub
 	
 	Private Sub txtPreTestXZAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtPreTestXZAngle.Leave
-		OwnerTest.PreTestXZAngle = System.Single.Parse(txtPreTestXZAngle.Text)
+		Try
+			OwnerTest.PreTestXZAngle = System.Single.Parse(txtPreTestXZAngle.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtPreTestXZAngle")
+		End Try
 		txtPreTestXZAngle.Text = OwnerTest.PreTestXZAngle
 	End Sub
 	
 	Private Sub txtFreqInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFreqInc.Leave
-		OwnerTest.FreqInc = System.Single.Parse(txtFreqInc.Text)
+		Try
+			OwnerTest.FreqInc = System.Single.Parse(txtFreqInc.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtFreqInc")
+		End Try
 		txtFreqInc.Text = OwnerTest.FreqInc
 	End Sub
 	
 	Private Sub txtWaveVelocity_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtWaveVelocity.Leave
-		OwnerTest.WaveVelocity = System.Single.Parse(txtWaveVelocity.Text)
+		Try
+			OwnerTest.WaveVelocity = System.Single.Parse(txtWaveVelocity.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtWaveVelocity")
+		End Try
 		txtWaveVelocity.Text = OwnerTest.WaveVelocity
 	End Sub
 	
 	Private Sub txtXYAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtXYAngle.Leave
-		OwnerTest.FieldAngle = System.Single.Parse(txtXYAngle.Text)
+		Try
+			OwnerTest.FieldAngle = System.Single.Parse(txtXYAngle.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtXYAngle")
+		End Try
 		txtXYAngle.Text = OwnerTest.FieldAngle
 	End Sub
 	
 	Private Sub txtXZAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtXZAngle.Leave
-		OwnerTest.XZAngle = System.Single.Parse(txtXZAngle.Text)
+		Try
+			OwnerTest.XZAngle = System.Single.Parse(txtXZAngle.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtXZAngle")
+		End Try
 		txtXZAngle.Text = OwnerTest.XZAngle
 	End Sub
 

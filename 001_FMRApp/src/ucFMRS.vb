@@ -16,7 +16,7 @@ Friend Class ucFMRS
         'add a control for specifying detail
         Dim tabpages = Me.tbResults.TabPages.Item(0).Controls
         ' When the first tab holds only one control, a result definition editor is added over it.
-        ' With any other count, the control at index 0 is removed instead.
+        ' With any other count, the control at index 0 (the editor) is disposed instead.
         If tabpages.Count = 1 Then
             Dim resultDef As New ucResultDefinition()
             resultDef.ownerObj = OwnerTest.ResultDefs
@@ -30,7 +30,7 @@ Friend Class ucFMRS
             ' and re-register the result names.
             AddHandler resultDef.Disposed, AddressOf CustResultsUpdated
         Else
-            tabpages.RemoveAt(0)
+            tabpages.Item(0).Dispose()
         End If
         tabpages = Nothing
     End Sub
@@ -117,31 +117,59 @@ Friend Class ucFMRS
     Private Sub txtAverages_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAverages.Leave
         ' Short.Parse throws on empty or non-numeric text and on values outside -32768..32767. The
         ' text is then rewritten from the property, so it shows the value that was kept.
-        OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        Try
+            OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtAverages")
+        End Try
         txtAverages.Text = CStr(OwnerTest.Averages)
     End Sub
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
-        OwnerTest.Field = Single.Parse(txtField.Text)
+        Try
+            OwnerTest.Field = Single.Parse(txtField.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtField")
+        End Try
         txtField.Text = CStr(OwnerTest.Field)
     End Sub
     Private Sub txtFrequencyFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyFrom.Leave
-        OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Try
+            OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+        End Try
         txtFrequencyFrom.Text = CStr(OwnerTest.FreqFrom)
     End Sub
     Private Sub txtFrequencyTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyTo.Leave
-        OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Try
+            OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+        End Try
         txtFrequencyTo.Text = CStr(OwnerTest.FreqTo)
     End Sub
     Private Sub txtFreqInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFreqInc.Leave
-        OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Try
+            OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFreqInc")
+        End Try
         txtFreqInc.Text = CStr(OwnerTest.FreqInc)
     End Sub
     Private Sub txtXYAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtXYAngle.Leave
-        OwnerTest.FieldAngle = Single.Parse(txtXYAngle.Text)
+        Try
+            OwnerTest.FieldAngle = Single.Parse(txtXYAngle.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtXYAngle")
+        End Try
         txtXYAngle.Text = OwnerTest.FieldAngle.ToString
     End Sub
     Private Sub txtXZAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtXZAngle.Leave
-        OwnerTest.XZAngle = Single.Parse(txtXZAngle.Text)
+        Try
+            OwnerTest.XZAngle = Single.Parse(txtXZAngle.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtXZAngle")
+        End Try
         txtXZAngle.Text = CStr(OwnerTest.XZAngle)
     End Sub
 #End Region

@@ -36,15 +36,15 @@ Friend Class ucFMRSweep
             resultsfrm.ownerObj = OwnerTest.ResultDefs
             ctls.Add(resultsfrm)
             ctls(1).Dock = DockStyle.Fill
-            ' BringToFront moves the definition panel to index 0. That is why the RemoveAt(0)
-            ' below removes this panel on the next toggle, not the tab's own content.
+            ' BringToFront moves the definition panel to index 0. That is why the Dispose below
+            ' takes this panel off on the next toggle, not the tab's own content.
             ctls(1).BringToFront()
             _customresultsshown = True
             ' When the panel is disposed, the button state, the registered results and the plot
             ' rows are refreshed.
             AddHandler resultsfrm.Disposed, AddressOf CustResultsUpdated
         Else
-            ctls.RemoveAt(0)
+            ctls.Item(0).Dispose()
         End If
         ctls = Nothing
     End Sub
@@ -66,8 +66,12 @@ Friend Class ucFMRSweep
 
     Private Sub cmbPlotOpt_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbPlotOpt.Leave
         ' The entry must begin with a number, which is a 1-based row. Text after the first space
-        ' is ignored, so "3 xyz" gives PlotMode 2.
-        OwnerTest.PlotMode = Short.Parse(ParseNext((cmbPlotOpt.Text), " ")) - 1
+        ' is ignored, so "3 xyz" gives PlotMode 2. Other text is reported and PlotMode kept.
+        Try
+            OwnerTest.PlotMode = Short.Parse(ParseNext((cmbPlotOpt.Text), " ")) - 1
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "cmbPlotOpt")
+        End Try
         showrowhint(OwnerTest.PlotMode)
     End Sub
 
@@ -126,28 +130,48 @@ Friend Class ucFMRSweep
 
     Private Sub txtAverages_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAverages.Leave
         ' The value is written back from the test, so the box shows what was stored. Text that
-        ' cannot be parsed throws here.
-        OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        ' cannot be parsed is reported and the stored value kept.
+        Try
+            OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtAverages")
+        End Try
         txtAverages.Text = OwnerTest.Averages
     End Sub
 
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
-        OwnerTest.Field = Single.Parse(txtField.Text)
+        Try
+            OwnerTest.Field = Single.Parse(txtField.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtField")
+        End Try
         txtField.Text = OwnerTest.Field
     End Sub
 
     Private Sub txtFrequencyFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyFrom.Leave
-        OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Try
+            OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+        End Try
         txtFrequencyFrom.Text = OwnerTest.FreqFrom
     End Sub
 
     Private Sub txtFrequencyTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyTo.Leave
-        OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Try
+            OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+        End Try
         txtFrequencyTo.Text = OwnerTest.FreqTo
     End Sub
 
     Private Sub txtFreqInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFreqInc.Leave
-        OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Try
+            OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFreqInc")
+        End Try
         txtFreqInc.Text = OwnerTest.FreqInc
     End Sub
 

@@ -25,7 +25,7 @@ Friend Class ucFMRTC
         Dim Ctls As Control.ControlCollection
         Ctls = tbResults.TabPages(0).Controls
         ' The tab page normally holds one control. A second one means the editor is open, and
-        ' since BringToFront moved it to index 0, RemoveAt(0) takes the editor away.
+        ' since BringToFront moved it to index 0, disposing index 0 takes the editor away.
         If Ctls.Count = 1 Then
             OptionsForm = New ucResultDefinition
             OptionsForm.ownerObj = OwnerTest.ResultDefs
@@ -37,7 +37,7 @@ Friend Class ucFMRTC
             _customresultsshown = True
             AddHandler OptionsForm.Disposed, AddressOf CustResultsUpdated
         Else
-            Ctls.RemoveAt(0)
+            Ctls.Item(0).Dispose()
         End If
         Ctls = Nothing
     End Sub
@@ -139,46 +139,77 @@ Friend Class ucFMRTC
     End Sub
 
     Private Sub txtAverages_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAverages.Leave
-        ' Short.Parse throws on empty or non-numeric text and on values beyond 32767, and nothing
-        ' here catches it. The box is then refilled from the owner so it shows the value actually
-        ' held.
-        OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        ' Short.Parse throws on empty or non-numeric text and on values beyond 32767; the Catch
+        ' reports it. The box is then refilled from the owner so it shows the value actually held.
+        Try
+            OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtAverages")
+        End Try
         Me.txtAverages.Text = CStr(OwnerTest.Averages)
     End Sub
 
     Private Sub txtFieldAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldAngle.Leave
         ' Single.Parse throws on empty or non-numeric text, here and in the Leave handlers below.
-        OwnerTest.FieldAngle = Single.Parse(txtFieldAngle.Text)
+        Try
+            OwnerTest.FieldAngle = Single.Parse(txtFieldAngle.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldAngle")
+        End Try
         Me.txtFieldAngle.Text = CStr(OwnerTest.FieldAngle)
     End Sub
 
     Private Sub txtFieldFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldFrom.Leave
-        OwnerTest.FieldFrom = Single.Parse(txtFieldFrom.Text)
+        Try
+            OwnerTest.FieldFrom = Single.Parse(txtFieldFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldFrom")
+        End Try
         Me.txtFieldFrom.Text = CStr(OwnerTest.FieldFrom)
     End Sub
 
     Private Sub txtFieldInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldInc.Leave
-        OwnerTest.FieldInc = Single.Parse(txtFieldInc.Text)
+        Try
+            OwnerTest.FieldInc = Single.Parse(txtFieldInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldInc")
+        End Try
         Me.txtFieldInc.Text = CStr(OwnerTest.FieldInc)
     End Sub
 
     Private Sub txtFieldTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldTo.Leave
-        OwnerTest.FieldTo = Single.Parse(txtFieldTo.Text)
+        Try
+            OwnerTest.FieldTo = Single.Parse(txtFieldTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldTo")
+        End Try
         Me.txtFieldTo.Text = CStr(OwnerTest.FieldTo)
     End Sub
 
     Private Sub txtFrequencyFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyFrom.Leave
-        OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Try
+            OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+        End Try
         Me.txtFrequencyFrom.Text = CStr(OwnerTest.FreqFrom)
     End Sub
 
     Private Sub txtFrequencyTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyTo.Leave
-        OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Try
+            OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+        End Try
         Me.txtFrequencyTo.Text = CStr(OwnerTest.FreqTo)
     End Sub
 
     Private Sub txtFreqInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFreqInc.Leave
-        OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Try
+            OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFreqInc")
+        End Try
         Me.txtFreqInc.Text = CStr(OwnerTest.FreqInc)
     End Sub
 

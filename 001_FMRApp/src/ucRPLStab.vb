@@ -25,8 +25,8 @@ Friend Class ucRPLStab
 
         rslttab = tbResults.TabPages.Item(0)
         ' When the tab holds only its original control, the definition editor is added; otherwise
-        ' the control at index 0 is removed. BringToFront moved the editor to index 0, so that is
-        ' the one removed.
+        ' the control at index 0 is disposed. BringToFront moved the editor to index 0, so that is
+        ' the one disposed.
         If rslttab.Controls.Count = 1 Then
             Dim cont As New ucResultDefinition
             cont.ownerObj = Me.OwnerTest.ResultDefs
@@ -40,7 +40,7 @@ Friend Class ucRPLStab
             AddHandler cont.Disposed, AddressOf CustResultsUpdated
 
         Else
-            rslttab.Controls.RemoveAt(0)
+            rslttab.Controls.Item(0).Dispose()
         End If
 
     End Sub
@@ -208,47 +208,75 @@ Friend Class ucRPLStab
     '-----event handlers for the parameters installed within the ui-----
 
     Private Sub txtAverages_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtAverages.Leave
-        ' Short.Parse throws on empty text, non-numeric text, or values outside -32768..32767, and
-        ' nothing here catches it. Writing the property back shows the value the test object kept.
-        OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        ' Short.Parse throws on empty text, non-numeric text, or values outside -32768..32767; the
+        ' Catch reports it. Writing the property back shows the value the test object kept.
+        Try
+            OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtAverages")
+        End Try
         txtAverages.Text = CStr(OwnerTest.Averages)
 
     End Sub
 
     Private Sub txtCycles_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtCycles.Leave
-        OwnerTest.Cycles = Short.Parse(txtCycles.Text)
+        Try
+            OwnerTest.Cycles = Short.Parse(txtCycles.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtCycles")
+        End Try
         txtCycles.Text = CStr(OwnerTest.Cycles)
 
     End Sub
 
     Private Sub txtField_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtField.Leave
         ' Single.Parse follows the current culture's decimal separator.
-        OwnerTest.Field = Single.Parse(txtField.Text)
+        Try
+            OwnerTest.Field = Single.Parse(txtField.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtField")
+        End Try
         txtField.Text = CStr(OwnerTest.Field)
 
     End Sub
 
     Private Sub txtFrequencyFrom_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtFrequencyFrom.Leave
-        OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Try
+            OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+        End Try
 
         txtFrequencyFrom.Text = CStr(OwnerTest.FreqFrom)
 
     End Sub
 
     Private Sub txtFrequencyTo_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtFrequencyTo.Leave
-        OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Try
+            OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+        End Try
         txtFrequencyTo.Text = CStr(OwnerTest.FreqTo)
 
     End Sub
 
     Private Sub txtFreqInc_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtFreqInc.Leave
-        OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Try
+            OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFreqInc")
+        End Try
         txtFreqInc.Text = CStr(OwnerTest.FreqInc)
 
     End Sub
 
     Private Sub txtXYAngle_Leave(eventSender As System.Object, eventArgs As System.EventArgs) Handles txtXYAngle.Leave
-        OwnerTest.FieldAngle = Single.Parse(txtXYAngle.Text)
+        Try
+            OwnerTest.FieldAngle = Single.Parse(txtXYAngle.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtXYAngle")
+        End Try
         txtXYAngle.Text = CStr(OwnerTest.FieldAngle)
 
     End Sub

@@ -12,8 +12,8 @@ Friend Class ucRPLT
 
 	Private Sub CustomizeResults(ByVal sender As Object, ByVal e As System.EventArgs)
 		Dim uc As ucResultDefinition
-		' After BringToFront the definition control sits at index 0, so RemoveAt(0) takes it off
-		' again and the tab toggles between its original content and the editor.
+		' After BringToFront the definition control sits at index 0, so disposing index 0 takes it
+		' off again and the tab toggles between its original content and the editor.
 		With tbResults.TabPages(0).Controls
 			If .Count = 1 Then
 				uc = New ucResultDefinition
@@ -25,7 +25,7 @@ Friend Class ucRPLT
 				_customresultsshown = True
 				AddHandler uc.Disposed, AddressOf CustResultsUpdated
 			Else
-				.RemoveAt(0)
+				.Item(0).Dispose()
 			End If
 		End With
 	End Sub
@@ -121,34 +121,58 @@ Friend Class ucRPLT
 	End Sub
 	
 	Private Sub txtAverages_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAverages.Leave
-		' Int16.Parse throws on empty text, non-integers or values outside -32768 to 32767;
-		' nothing here catches it.
-		OwnerTest.Averages = System.Int16.Parse(txtAverages.Text)
+		' Int16.Parse throws on empty text, non-integers or values outside -32768 to 32767; the
+		' Catch reports it and the box shows the value kept.
+		Try
+			OwnerTest.Averages = System.Int16.Parse(txtAverages.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtAverages")
+		End Try
 		txtAverages.Text = CStr(OwnerTest.Averages)
 	End Sub
 
     Private Sub txtField_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtField.Leave
-        OwnerTest.Field = System.Single.Parse(txtField.Text)
+        Try
+            OwnerTest.Field = System.Single.Parse(txtField.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtField")
+        End Try
         txtField.Text = CStr(OwnerTest.Field)
     End Sub
 	
 	Private Sub txtFrequencyFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyFrom.Leave
-		OwnerTest.FreqFrom = System.Single.Parse(txtFrequencyFrom.Text)
+		Try
+			OwnerTest.FreqFrom = System.Single.Parse(txtFrequencyFrom.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+		End Try
 		txtFrequencyFrom.Text = CStr(OwnerTest.FreqFrom)
 	End Sub
 	
 	Private Sub txtFrequencyTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyTo.Leave
-		OwnerTest.FreqTo = System.Single.Parse(txtFrequencyTo.Text)
+		Try
+			OwnerTest.FreqTo = System.Single.Parse(txtFrequencyTo.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+		End Try
 		txtFrequencyTo.Text = CStr(OwnerTest.FreqTo)
 	End Sub
 	
 	Private Sub txtFreqInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFreqInc.Leave
-		OwnerTest.FreqInc = System.Single.Parse(txtFreqInc.Text)
+		Try
+			OwnerTest.FreqInc = System.Single.Parse(txtFreqInc.Text)
+		Catch ex As Exception
+			ExceptionHandler(ex, ErrModID, "txtFreqInc")
+		End Try
 		txtFreqInc.Text = CStr(OwnerTest.FreqInc)
 	End Sub
 	
     Private Sub txtXYAngle_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtXYAngle.Leave
-        OwnerTest.FieldAngle = System.Single.Parse(txtXYAngle.Text)
+        Try
+            OwnerTest.FieldAngle = System.Single.Parse(txtXYAngle.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtXYAngle")
+        End Try
 		txtXYAngle.Text = CStr(OwnerTest.FieldAngle)
     End Sub
 	

@@ -27,15 +27,15 @@ Friend Class ucRPLT2
             c.Add(rd)
             ' Add appends, so index 1 is the new panel while the count was 1 before adding.
             c.Item(1).Dock = DockStyle.Fill
-            ' BringToFront moves the panel to index 0, which is what RemoveAt(0) relies on to
-            ' close it.
+            ' BringToFront moves the panel to index 0, which is what the Dispose below relies on
+            ' to close it.
             c.Item(1).BringToFront()
             _customresultsshown = True
             ' Results are re-registered only when the panel is disposed, not when it is just
             ' removed from the collection.
             AddHandler rd.Disposed, AddressOf CustResultsUpdated
         Else
-            c.RemoveAt(0)
+            c.Item(0).Dispose()
         End If
         c = Nothing 'to conserve memory
     End Sub
@@ -129,40 +129,67 @@ Friend Class ucRPLT2
 #Region " Control Event Handlers (control's class name and '_' and event name) "
 
     Private Sub txtAverages_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtAverages.Leave
-        ' Short.Parse throws on empty, non-numeric or out-of-range text, and this handler has no
-        ' Try.
-        OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        ' Short.Parse throws on empty, non-numeric or out-of-range text; the Catch reports it.
+        Try
+            OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtAverages")
+        End Try
         ' Writing the value back shows the user what the test actually holds.
         txtAverages.Text = CStr(OwnerTest.Averages)
     End Sub
 
     Private Sub txtFieldFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldFrom.Leave
-        OwnerTest.FieldFrom = Single.Parse(txtFieldFrom.Text)
+        Try
+            OwnerTest.FieldFrom = Single.Parse(txtFieldFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldFrom")
+        End Try
         txtFieldFrom.Text = CStr(OwnerTest.FieldFrom)
     End Sub
 
     Private Sub txtFieldInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldInc.Leave
-        OwnerTest.FieldInc = Single.Parse(txtFieldInc.Text)
+        Try
+            OwnerTest.FieldInc = Single.Parse(txtFieldInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldInc")
+        End Try
         txtFieldInc.Text = CStr(OwnerTest.FieldInc)
     End Sub
 
     Private Sub txtFreqInc_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFreqInc.Leave
-        OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Try
+            OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFreqInc")
+        End Try
         txtFreqInc.Text = CStr(OwnerTest.FreqInc)
     End Sub
 
     Private Sub txtFieldTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFieldTo.Leave
-        OwnerTest.FieldTo = Single.Parse(txtFieldTo.Text)
+        Try
+            OwnerTest.FieldTo = Single.Parse(txtFieldTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldTo")
+        End Try
         txtFieldTo.Text = CStr(OwnerTest.FieldTo)
     End Sub
 
     Private Sub txtFrequencyFrom_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyFrom.Leave
-        OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Try
+            OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+        End Try
         txtFrequencyFrom.Text = CStr(OwnerTest.FreqFrom)
     End Sub
 
     Private Sub txtFrequencyTo_Leave(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles txtFrequencyTo.Leave
-        OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Try
+            OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+        End Try
         txtFrequencyTo.Text = CStr(OwnerTest.FreqTo)
     End Sub
 

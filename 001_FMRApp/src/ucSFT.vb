@@ -23,13 +23,13 @@ Friend Class ucSFT
                 newpg.ownerObj = OwnerTest.ResultDefs
                 .Add(newpg)
                 ' Item(1) is the new page only until BringToFront moves it to index 0. The Else
-                ' branch depends on that, so RemoveAt(0) takes the definition page off again.
+                ' branch depends on that, so disposing index 0 takes the definition page off again.
                 .Item(1).Dock = DockStyle.Fill
                 .Item(1).BringToFront()
                 _customresultsshown = True
                 AddHandler newpg.Disposed, AddressOf CustResultsUpdated
             Else
-                .RemoveAt(0)
+                .Item(0).Dispose()
             End If
         End With
     End Sub
@@ -168,9 +168,13 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtAverages.Leave
 
-        ' Short.Parse throws on empty, non-numeric or out-of-range text (outside -32768 to 32767),
-        ' and nothing here catches it. The box is then refilled from the stored property.
-        OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        ' Short.Parse throws on empty, non-numeric or out-of-range text (outside -32768 to 32767);
+        ' the Catch reports it. The box is then refilled from the stored property.
+        Try
+            OwnerTest.Averages = Short.Parse(txtAverages.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtAverages")
+        End Try
         txtAverages.Text = CStr(OwnerTest.Averages)
     End Sub
     Private Sub txtDiscrete_Leave( _
@@ -188,7 +192,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtFieldFrom.Leave
 
-        OwnerTest.FieldFrom = Single.Parse(txtFieldFrom.Text)
+        Try
+            OwnerTest.FieldFrom = Single.Parse(txtFieldFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldFrom")
+        End Try
         txtFieldFrom.Text = CStr(OwnerTest.FieldFrom)
     End Sub
 
@@ -198,7 +206,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtFieldInc.Leave
 
-        OwnerTest.FieldInc = Single.Parse(txtFieldInc.Text)
+        Try
+            OwnerTest.FieldInc = Single.Parse(txtFieldInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldInc")
+        End Try
         txtFieldInc.Text = CStr(OwnerTest.FieldInc)
     End Sub
 
@@ -208,7 +220,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtFieldTo.Leave
 
-        OwnerTest.FieldTo = Single.Parse(txtFieldTo.Text)
+        Try
+            OwnerTest.FieldTo = Single.Parse(txtFieldTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFieldTo")
+        End Try
         txtFieldTo.Text = CStr(OwnerTest.FieldTo)
     End Sub
 
@@ -218,7 +234,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtFrequencyFrom.Leave
 
-        OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Try
+            OwnerTest.FreqFrom = Single.Parse(txtFrequencyFrom.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyFrom")
+        End Try
         txtFrequencyFrom.Text = CStr(OwnerTest.FreqFrom)
     End Sub
 
@@ -228,7 +248,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtFrequencyTo.Leave
 
-        OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Try
+            OwnerTest.FreqTo = Single.Parse(txtFrequencyTo.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFrequencyTo")
+        End Try
         txtFrequencyTo.Text = CStr(OwnerTest.FreqTo)
     End Sub
 
@@ -238,7 +262,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtFreqInc.Leave
 
-        OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Try
+            OwnerTest.FreqInc = Single.Parse(txtFreqInc.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtFreqInc")
+        End Try
         txtFreqInc.Text = CStr(OwnerTest.FreqInc)
     End Sub
 
@@ -249,7 +277,11 @@ Friend Class ucSFT
             Handles txtSaturationField.Leave
 
         ' CSng throws InvalidCastException on non-numeric text.
-        OwnerTest.SaturationField = CSng(txtSaturationField.Text)
+        Try
+            OwnerTest.SaturationField = CSng(txtSaturationField.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtSaturationField")
+        End Try
         txtSaturationField.Text = CStr(OwnerTest.SaturationField)
     End Sub
 
@@ -259,7 +291,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtSFTThreshold.Leave
 
-        OwnerTest.DetectThreshold = Single.Parse(txtSFTThreshold.Text)
+        Try
+            OwnerTest.DetectThreshold = Single.Parse(txtSFTThreshold.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtSFTThreshold")
+        End Try
         txtSFTThreshold.Text = CStr(OwnerTest.DetectThreshold)
     End Sub
 
@@ -269,7 +305,11 @@ Friend Class ucSFT
             ByVal eventArgs As System.EventArgs) _
             Handles txtXYAngle.Leave
 
-        OwnerTest.FieldAngle = Single.Parse(txtXYAngle.Text)
+        Try
+            OwnerTest.FieldAngle = Single.Parse(txtXYAngle.Text)
+        Catch ex As Exception
+            ExceptionHandler(ex, ErrModID, "txtXYAngle")
+        End Try
         txtXYAngle.Text = CStr(OwnerTest.FieldAngle)
     End Sub
 
