@@ -412,8 +412,8 @@ Friend Class ucFMRTC
                 colnm = CStr(CurCol)
                 values = colnm.Split(New [Char]() {" "c})
                 AxisText = values(0)
-                xValues.Add(Single.Parse(AxisText))
                 If IsDBNull(.Rows(rowIDX)(p)) Then Exit For
+                xValues.Add(Single.Parse(AxisText))
                 yValues.Add(CType(.Rows(rowIDX)(p), Single))
             Next
             xVals = xValues.ToArray

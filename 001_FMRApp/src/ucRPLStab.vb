@@ -447,12 +447,11 @@ Friend Class ucRPLStab
             colname = rsltTbl.Columns.Item(dataColIdx).ColumnName
             strs = colname.Split(CChar(" "))
             fieldPart = strs(0)
-            ' X is added before the null check, so when a DBNull ends the loop, xVals holds one
-            ' more entry than YVals.
-            vals.Add(Single.Parse(fieldPart))
+            ' A DBNull ends the loop before its X is added, so xVals and YVals stay the same length.
             If IsDBNull(rsltTbl.Rows(rowIDX).Item(dataColIdx)) Then
                 Exit For
             Else
+                vals.Add(Single.Parse(fieldPart))
                 YVals1.Add(CSng(rsltTbl.Rows(rowIDX).Item(dataColIdx)))
             End If
         Next

@@ -95,6 +95,7 @@ Public Class ucResultDefinition
     Private Sub grdNativeResults_SelectionChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdNativeResults.SelectionChanged
 
         Try
+            If grdNativeResults.CurrentRow Is Nothing Then Exit Sub
             Dim row As clsResultsDefinition.NatResultItem = grdNativeResults.CurrentRow.DataBoundItem
             lblResultDescription.Text = row.Descr
         Catch ex As Exception
@@ -161,6 +162,8 @@ Public Class ucResultDefinition
             Dim row As clsResultsDefinition.UsrResultItem = grdUserResults.CurrentRow.DataBoundItem
             Dim typeValue As String
             Dim paramValue As String
+            ' The new-row placeholder has no item yet, so there is nothing to validate.
+            If row Is Nothing Then Exit Sub
 
             ' An empty prefix cancels validation, which keeps focus in the grid until a prefix is
             ' entered.
