@@ -127,6 +127,25 @@ Public Class ExternalAnalyzerTests
         Next
     End Sub
 
+    <Fact>
+    Public Sub GetTraceUnderACommaDecimalCultureSendsAndReadsDecimalPoints()
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+        Try
+            StartAnalyzer("18;E4440A")
+            objDevice.SetVideoBW(0.1F)
+            Assert.Equal("BAND:VID 0.1 MHZ", LastWriteCommand2)
+            Dim f() As Double = Nothing, a(,) As Double = Nothing
+            curHDW.SkipBiasOffSubtract = True : curHDW.ReturnDataUnprocessed = True
+            curHDW.GetTrace(3000, 5000, 20, 4, f, a, 0)
+            For i = 0 To 100
+                Assert.InRange(a(0, i) / Bench.Amplitude(f(i) / 1000), 0.99, 1.01)
+            Next
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+    End Sub
+
     <Theory>
     <InlineData(500, 18000, 50, 351, 351)>
     <InlineData(500, 1020, 100, 6, 101)>

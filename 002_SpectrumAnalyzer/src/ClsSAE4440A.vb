@@ -46,7 +46,7 @@ Class ClsSAE4440A
     'Set to default frequency values
     Public Sub SetCenterFrequency(ByRef CenterFreq As Single) Implements iSpectAnalyzer.SetCenterFrequency
         'Set the specified spectrum analyzer's frequency
-        IBWrt("FREQ:CENT " & CenterFreq)
+        IBWrt("FREQ:CENT " & CenterFreq.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     ''' <summary>
@@ -54,17 +54,17 @@ Class ClsSAE4440A
     ''' </summary>
     Public Sub SetFrequencySpan(ByRef FreqSpan As Single) Implements iSpectAnalyzer.SetFrequencySpan
         'Set the specified spectrum analyzer's frequency
-        IBWrt("FREQ:SPAN " & FreqSpan)
+        IBWrt("FREQ:SPAN " & FreqSpan.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     Public Sub SetStartFrequency(ByRef StartFreq As Single) Implements iSpectAnalyzer.SetStartFrequency
         'Set the specified spectrum analyzer's frequency
-        IBWrt("FREQ:STAR " & StartFreq)
+        IBWrt("FREQ:STAR " & StartFreq.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     Public Sub SetStopFrequency(ByRef StopFreq As Single) Implements iSpectAnalyzer.SetStopFrequency
         'Set the specified spectrum analyzer's frequency
-        IBWrt("FREQ:STOP " & StopFreq)
+        IBWrt("FREQ:STOP " & StopFreq.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     ''' <summary>
@@ -72,14 +72,14 @@ Class ClsSAE4440A
     ''' </summary>
     Public Sub SetVideoBW(ByRef BandWith As Single) Implements iSpectAnalyzer.SetVideoBW
         'Set the specified spectrum analyzer's video bandwidth
-        IBWrt("BAND:VID " & BandWith & " MHZ")
+        IBWrt("BAND:VID " & BandWith.ToString(Globalization.CultureInfo.InvariantCulture) & " MHZ")
     End Sub
     ''' <summary>
     ''' The value is sent in MHz, so 0.1 sets 100 kHz.
     ''' </summary>
     Public Sub SetResolutionBW(ByRef BandWith As Single) Implements iSpectAnalyzer.SetResolutionBW
         'Set the specified spectrum analyzer's resolution bandwidth
-        IBWrt("BAND " & BandWith & " MHZ")
+        IBWrt("BAND " & BandWith.ToString(Globalization.CultureInfo.InvariantCulture) & " MHZ")
     End Sub
 
     Public Sub GetSpectrumModes(ByRef ModeAvailable As String) Implements iSpectAnalyzer.GetSpectrumModes
@@ -179,7 +179,7 @@ Class ClsSAE4440A
     End Sub
 
     Public Sub SetAttenuationLevel(ByRef AttenLvl As Single) Implements iSpectAnalyzer.SetAttenuationLevel
-        IBWrt("POW:ATT " + CStr(AttenLvl))
+        IBWrt("POW:ATT " + AttenLvl.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
 #End Region

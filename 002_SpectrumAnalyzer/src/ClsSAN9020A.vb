@@ -31,27 +31,27 @@ Friend Class ClsSAN9020A
     End Sub
 
     Public Sub SetCenterFrequency(ByRef CenterFreq As Single) Implements iSpectAnalyzer.SetCenterFrequency
-        ' No unit suffix is added here, and the number is turned into text using the current
-        ' culture.
-        Call IBWrt("FREQ:CENT " & CenterFreq)
+        ' No unit suffix is added here, and the number is written with a decimal point whatever
+        ' the current culture.
+        Call IBWrt("FREQ:CENT " & CenterFreq.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
     Public Sub SetFrequencySpan(ByRef FreqSpan As Single) Implements iSpectAnalyzer.SetFrequencySpan
-        Call IBWrt("FREQ:SPAN " & FreqSpan)
+        Call IBWrt("FREQ:SPAN " & FreqSpan.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
     Public Sub SetStartFrequency(ByRef StartFreq As Single) Implements iSpectAnalyzer.SetStartFrequency
-        Call IBWrt("FREQ:STAR " & StartFreq)
+        Call IBWrt("FREQ:STAR " & StartFreq.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
     Public Sub SetStopFrequency(ByRef StopFreq As Single) Implements iSpectAnalyzer.SetStopFrequency
-        Call IBWrt("FREQ:STOP " & StopFreq)
+        Call IBWrt("FREQ:STOP " & StopFreq.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     Public Sub SetVideoBW(ByRef BandWith As Single) Implements iSpectAnalyzer.SetVideoBW
         ' The value is always sent in MHz, so 3 becomes "BAND:VID 3 MHZ".
-        Call IBWrt("BAND:VID " & BandWith & " MHZ")
+        Call IBWrt("BAND:VID " & BandWith.ToString(Globalization.CultureInfo.InvariantCulture) & " MHZ")
     End Sub
 
     Public Sub SetResolutionBW(ByRef BandWith As Single) Implements iSpectAnalyzer.SetResolutionBW
-        Call IBWrt("BAND " & BandWith & " MHZ")
+        Call IBWrt("BAND " & BandWith.ToString(Globalization.CultureInfo.InvariantCulture) & " MHZ")
     End Sub
     Public Sub GetSpectrumModes(ByRef ModeAvailable As String) Implements iSpectAnalyzer.GetSpectrumModes
         Try
@@ -128,7 +128,7 @@ Friend Class ClsSAN9020A
     End Sub
 
     Public Sub SetAttenuationLevel(ByRef AttenLvl As Single) Implements iSpectAnalyzer.SetAttenuationLevel
-        Call IBWrt("POW:ATT " & AttenLvl)
+        Call IBWrt("POW:ATT " & AttenLvl.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
 End Class

@@ -283,16 +283,16 @@ Public Class ClsGPIBInterface
 
         IBWrt("FREQ:CENT?")
 
-        Dim fCenter As Single = CSng(Trim(IBRead()))
+        Dim fCenter As Single = Single.Parse(Trim(IBRead()), Globalization.CultureInfo.InvariantCulture)
         IBWrt("FREQ:SPAN?")
 
-        Dim fSpan As Single = CSng(Trim(IBRead()))
+        Dim fSpan As Single = Single.Parse(Trim(IBRead()), Globalization.CultureInfo.InvariantCulture)
         IBWrt("FREQ:STAR?")
 
-        Dim fStart As Single = CSng(Trim(IBRead()))
+        Dim fStart As Single = Single.Parse(Trim(IBRead()), Globalization.CultureInfo.InvariantCulture)
         IBWrt("FREQ:STOP?")
 
-        Dim fStop As Single = CSng(Trim(IBRead()))
+        Dim fStop As Single = Single.Parse(Trim(IBRead()), Globalization.CultureInfo.InvariantCulture)
 
         IBWrt("SWE:POIN?" & EOStr)
         NumOfPoints = CInt(Trim(IBRead()))
@@ -365,7 +365,7 @@ Public Class ClsGPIBInterface
                     Dim b() As Byte = rsltString.Substring(2 + CInt(strByteCnt) + ndx * byteCnt / valCount, byteCnt / valCount).Select(Function(c) CByte(AscW(c))).Reverse().ToArray()
                     valArr(ndx) = If(rslStatusArr(0) = "INT", BitConverter.ToInt32(b, 0) / 1000, If(b.Length = 8, BitConverter.ToDouble(b, 0), BitConverter.ToSingle(b, 0)))
                 Next
-                rsltString = String.Join(",", valArr.Select(Function(v) v.ToString("R")))
+                rsltString = String.Join(",", valArr.Select(Function(v) v.ToString("R", Globalization.CultureInfo.InvariantCulture)))
             End If
         End If
 
@@ -396,7 +396,7 @@ Public Class ClsGPIBInterface
 
             For ndx = 0 To Status12
 
-                rsltArr(0, ndx) = Trim(result(ndx))
+                rsltArr(0, ndx) = Double.Parse(Trim(result(ndx)), Globalization.CultureInfo.InvariantCulture)
                 rsltArr(1, ndx) = fStart + ndx * sngtInc
             Next ndx
         IBWrt("INIT:CONT 1")
