@@ -66,6 +66,20 @@ Public Class SpectrumAnalyzerTests
     End Sub
 
     <Fact>
+    Public Sub UserMenuOptionsAreStoredWhenNoIniExistsYet()
+        opt = StartAnalyzer("18;E4440A")
+        IO.File.Delete(IniPath)
+        IO.File.Delete(IO.Path.Combine(My.Application.Info.DirectoryPath, "ExtSpectrumSetup.ini"))
+        opt.ShowUserMenu()
+        System.Windows.Forms.Application.DoEvents()
+        gfrmUSer.TxtVideoBW.Text = "2.5"
+        gfrmUSer.Close()
+        Assert.Empty(QST.Messages)
+        Assert.Equal("2.5", GetDataFromIniFile(IniPath, "Options", "VideoBandwith"))
+        Assert.Equal("18", GetDataFromIniFile(IniPath, "Options", "GPIBAddress"))
+    End Sub
+
+    <Fact>
     Public Sub AMissingIniWarnsAndKeepsTheDefaults()
         opt = StartAnalyzer("18;E4440A")
         IO.File.Delete(IniPath)
@@ -111,6 +125,16 @@ Public Class SpectrumAnalyzerTests
         Assert.Contains("3", d.LblResOffset.Text)
     End Sub
 
+    <Fact>
+    Public Sub GoLocalBeforeAnyDeviceIsOpenReportsTheError()
+        GpibDevice = Nothing
+        opt = StartAnalyzer("", "25:34401A")
+        opt.ShowDiagnostics()
+        System.Windows.Forms.Application.DoEvents()
+        gFrmDiag.CmdGoLocal.PerformClick()
+        Assert.StartsWith("[CmdGoLocal_Click]", QST.LastMessage)
+    End Sub
+
     ''' <summary>The diagnostics window swept 2-16 GHz at 701 points, in the data format given.</summary>
     Private Function Spectrum(ByVal format As String) As Gigasoft.ProEssentials.PesgoData
         opt.ShowDiagnostics()
@@ -132,6 +156,22 @@ Public Class SpectrumAnalyzerTests
         Dim data = Spectrum("ASCii")
         Assert.Equal(701, data.Points)
         Assert.Equal(16000000000.0F, data.X(0, 700))
+    End Sub
+
+    <Theory>
+    <InlineData(1)>
+    <InlineData(350)>
+    Public Sub AShortenedTraceKeepsTheSweepFrequencies(ByVal n As Integer)
+        opt = StartAnalyzer("18;E4440A")
+        objDevice.SetStartFrequency(2000000000.0F)
+        objDevice.SetStopFrequency(16000000000.0F)
+        objDevice.SetNumberOfSweepPoints(701)
+        Dim trace(,) As Double = Nothing
+        objDevice.GetSingleSpectrumTrace(trace, n)
+        Assert.Equal(n - 1, trace.GetUpperBound(1))
+        For k = 0 To n - 1
+            Assert.InRange(trace(1, k) - (2000000000.0 + k * 20000000.0), -10000.0, 10000.0)
+        Next
     End Sub
 
     <Fact>

@@ -119,7 +119,7 @@ Friend Class ClsSAN9020A
         If TurnOn Then
             ' Gain is switched on before its band is set.
             Call IBWrt("POW:GAIN ON")
-            If Not IsNothing(PreAmpRange) Then
+            If PreAmpRange <> "" Then
                 Call IBWrt("POW:GAIN:BAND " & PreAmpRange)
             End If
         Else

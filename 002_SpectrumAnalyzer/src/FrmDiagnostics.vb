@@ -150,7 +150,15 @@ Partial Public Class FrmDiagnostics
 
     Private Sub CmdGoLocal_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdGoLocal.Click
 
-        GpibDevice.GoToLocal()
+        Try
+
+            GpibDevice.GoToLocal()
+
+        Catch ex As Exception
+
+            ExceptionHandler("CmdGoLocal_Click", ex, ErrModId)
+
+        End Try
 
     End Sub
 
@@ -182,9 +190,8 @@ Partial Public Class FrmDiagnostics
 
         Try
 
-            ' Val returns a number for any text, so this test always passes. Text with no leading
-            ' digits is passed on as address 0.
-            If IsNumeric(Val(TxtGPIBAddress.Text)) Then
+            ' Text that is not a number is rejected, and no device is initialized.
+            If IsNumeric(TxtGPIBAddress.Text) Then
                 objDevice.InitDevice(Val(TxtGPIBAddress.Text))
             End If
 
@@ -286,7 +293,7 @@ Partial Public Class FrmDiagnostics
     End Sub
 
     Private Sub cmdSRQ_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdSRQ.Click
-        Dim lSRQ As Short
+        Dim lSRQ As Integer
         Try
 
             ' The poll goes to PrimaryAddress, not the address in the text box. GPIBIF exists only

@@ -84,9 +84,8 @@ Module ModMain
             Dim strDBpath As String
 
             strDBpath = AppDataPath & MyDBFileN
-            ' GetAttributes throws when the file does not exist, so the handler reports it and no
-            ' key is written.
-            Dim attr As FileAttributes = File.GetAttributes(strDBpath)
+            ' A file that does not exist yet is created by the first write below.
+            Dim attr As FileAttributes = If(File.Exists(strDBpath), File.GetAttributes(strDBpath), FileAttributes.Normal)
 
             If (attr And FileAttributes.ReadOnly) = FileAttributes.ReadOnly Then
                 ' This only warns; the writes below still run.
@@ -315,7 +314,7 @@ Module ModMain
 
             FileOpen(fileNum, filepath, OpenMode.Append)
 
-            If LogMultiLines.Equals(VariantType.Empty) Then
+            If Not LogMultiLines Then
                 Print(fileNum, logstr)
             ElseIf EndLineText.Equals(VariantType.Empty) Or EndLineText = "" Then
                 Print(fileNum, logstr)

@@ -390,9 +390,10 @@ Public Class ClsGPIBInterface
             End If
 
             ReDim rsltArr(1, (Status12))
-            ' The step spreads start to stop over Status12 intervals. For example, start 1 MHz,
-            ' stop 2 MHz and 1001 points give Status12 = 1000 and a 1000 Hz step.
-            sngtInc = (fStop - fStart) / (Status12 + 1 - 1)
+            ' The step spreads start to stop over the whole trace's UBound(result) intervals, also
+            ' when fewer points are returned. For example, start 1 MHz, stop 2 MHz and 1001 points
+            ' give a 1000 Hz step.
+            sngtInc = (fStop - fStart) / UBound(result)
 
             For ndx = 0 To Status12
 
