@@ -328,7 +328,7 @@ Partial Public Class FrmDiagnostics
     End Sub
 
     Private Sub FrmDiagnostics_Load(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles MyBase.Load
-        Dim sResponse As String = ""
+        Dim strModel As String = ""
         ' These arrays must be filled before anything sets a radio button's Checked property.
         ' OptAnalToUse_CheckedChanged looks up the sender with Array.IndexOf, which fails on an
         ' unfilled array. The label indexes here are the ones UpdateStatusBits relies on.
@@ -392,12 +392,12 @@ Partial Public Class FrmDiagnostics
 
         ' With no SpectrumID, no analyzer option is checked and AType is left as it was.
         If objDevice.SpectrumID <> "" Then
-            sResponse = objDevice.DetermineSAType(objDevice.SpectrumID)
+            strModel = objDevice.DetermineSAType(objDevice.SpectrumID)
         End If
 
-        If sResponse = "SAE4440A" Then
+        If strModel = "SAE4440A" Then
             OptAnalToUse(0).Checked = True
-        ElseIf sResponse = "SAN9020A" Then
+        ElseIf strModel = "SAN9020A" Then
             OptAnalToUse(1).Checked = True
         End If
         ' Without QST, the offset label and bias delay box keep their designer defaults of 0.

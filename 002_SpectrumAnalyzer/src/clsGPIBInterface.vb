@@ -57,7 +57,7 @@ Public Class ClsGPIBInterface
     ''' </summary>
     Public Sub InitDevice(ByRef strPrimaryAddress As String)
 
-        Dim intSAISet As Short
+        Dim intAddrIndex As Short
         Dim strLine As String = ""
         Dim intIDs() As Short = New Short(32) {}
         Dim intFound As Short
@@ -79,15 +79,15 @@ Public Class ClsGPIBInterface
             If (strPrimaryAddress = "") Or strPrimaryAddress = "Main" Then
                 Dim addr() As Byte
                 addr = FindAllDevices()
-                intSAISet = 0
+                intAddrIndex = 0
                 ' With no listeners, or no supported model, strPrimaryAddress stays non-numeric,
                 ' so the block below opens no device and SAType is left as it was.
                 While 1
-                    If intSAISet > UBound(addr) OrElse addr(intSAISet) = -1 Then
+                    If intAddrIndex > UBound(addr) OrElse addr(intAddrIndex) = -1 Then
 
                         Exit While
                     Else
-                        Dim scanDevice As New Device(0, addr(intSAISet), CType(0, Byte))
+                        Dim scanDevice As New Device(0, addr(intAddrIndex), CType(0, Byte))
 
                         scanDevice.Clear()
 
@@ -98,11 +98,11 @@ Public Class ClsGPIBInterface
                         ' addresses are not queried.
                         If strModel = "SAE4440A" Or strModel = "SAN9020A" Then
                             SpectrumID = strModel
-                            strPrimaryAddress = addr(intSAISet)
+                            strPrimaryAddress = addr(intAddrIndex)
                             Exit While
                         End If
 
-                        intSAISet += 1
+                        intAddrIndex += 1
                     End If
 
                 End While
@@ -265,16 +265,16 @@ Public Class ClsGPIBInterface
         'Get one trace from spectrum analyzer
 
         Dim rsltString As String
-        Dim ByPassPostProcessing As Boolean
+        Dim ShortenResult As Boolean
         Dim ndx As Integer
         Dim valueArrBond As Double
         Dim sngtInc As Single
         Dim NumOfPoints As Integer
         Dim processResults As Boolean
-        Dim rslStatus As String
-        Dim Status9 As Integer
+        Dim TraceFormat As String
+        Dim OperCondition As Integer
         Dim Status As String
-        Dim Status12 As Integer
+        Dim LastIndex As Integer
         Dim CurrentSweepStartTime As DateTime
         Dim SweepDone As Boolean
         Dim StopWatch As New Quasi97.CStopWatchMM
@@ -300,7 +300,7 @@ Public Class ClsGPIBInterface
             ' Only a count from 1 up to one less than the sweep points shortens the result. 0 or
             ' anything larger returns every point.
             If NumOfPointsToReturn < NumOfPoints And NumOfPointsToReturn >= 1 Then
-                ByPassPostProcessing = True
+                ShortenResult = True
             End If
         End If
 
@@ -321,8 +321,8 @@ Public Class ClsGPIBInterface
             Thread.Sleep(20)
             IBWrt(":STAT:OPER:COND?")
             Status = Trim(IBRead())
-            Status9 = CInt(Status)
-            IsSweepPending = (Status9 And 1)
+            OperCondition = CInt(Status)
+            IsSweepPending = (OperCondition And 1)
             If IsSweepPending Then isSANWaiting = True
             LogData(("loopStatus: = " + Status + "---Time:= " + CStr(StopWatch.ElapsedTimems())), False, "")
         Loop While StopWatch.ElapsedTimems() < 100000 And IsSweepPending
@@ -341,10 +341,10 @@ Public Class ClsGPIBInterface
         rsltString = IBRead()
 
         IBWrt("FORM:TRAC:DATA?")
-        rslStatus = IBRead()
-        Dim rslStatusArr() As String = Trim(rslStatus).Split(",")
+        TraceFormat = IBRead()
+        Dim TraceFormatParts() As String = Trim(TraceFormat).Split(",")
 
-        If rslStatusArr(0) = "INT" Or rslStatusArr(0) = "REAL" Then
+        If TraceFormatParts(0) = "INT" Or TraceFormatParts(0) = "REAL" Then
             Dim byteCnt As Int32
             Dim strByteCnt As String
             Dim valCount As Integer
@@ -357,13 +357,13 @@ Public Class ClsGPIBInterface
                 strByteCnt = Mid(rsltString, 2, 1)
 
                 byteCnt = Mid(rsltString, 3, CInt(strByteCnt))
-                valCount = byteCnt / (Val(rslStatusArr(1)) / 8)
+                valCount = byteCnt / (Val(TraceFormatParts(1)) / 8)
                 ' The block's values, big-endian as ":FORM:BORD NORM" asks (INT,32 in thousandths
                 ' of the unit), become the comma list that the ASCii parsing below reads.
                 ReDim valArr(valCount - 1)
                 For ndx = 0 To valCount - 1
                     Dim b() As Byte = rsltString.Substring(2 + CInt(strByteCnt) + ndx * byteCnt / valCount, byteCnt / valCount).Select(Function(c) CByte(AscW(c))).Reverse().ToArray()
-                    valArr(ndx) = If(rslStatusArr(0) = "INT", BitConverter.ToInt32(b, 0) / 1000, If(b.Length = 8, BitConverter.ToDouble(b, 0), BitConverter.ToSingle(b, 0)))
+                    valArr(ndx) = If(TraceFormatParts(0) = "INT", BitConverter.ToInt32(b, 0) / 1000, If(b.Length = 8, BitConverter.ToDouble(b, 0), BitConverter.ToSingle(b, 0)))
                 Next
                 rsltString = String.Join(",", valArr.Select(Function(v) v.ToString("R", Globalization.CultureInfo.InvariantCulture)))
             End If
@@ -371,31 +371,31 @@ Public Class ClsGPIBInterface
 
             ' If the trimmed reply has exactly one line feed inside it, only the first line is
             ' used.
-            Dim test() As String = Trim(rsltString).Split(Chr(10))
+            Dim ReplyLines() As String = Trim(rsltString).Split(Chr(10))
             Dim result() As String
             Dim yzArr() As String
 
-            If UBound(test) = 1 Then
+            If UBound(ReplyLines) = 1 Then
 
-                result = Split(test(0), ",")
+                result = Split(ReplyLines(0), ",")
             Else
                 result = Split(Trim(rsltString), ",")
 
             End If
 
-            If ByPassPostProcessing Then
-                Status12 = NumOfPointsToReturn - 1
+            If ShortenResult Then
+                LastIndex = NumOfPointsToReturn - 1
             Else
-                Status12 = UBound(result)
+                LastIndex = UBound(result)
             End If
 
-            ReDim rsltArr(1, (Status12))
+            ReDim rsltArr(1, (LastIndex))
             ' The step spreads start to stop over the whole trace's UBound(result) intervals, also
             ' when fewer points are returned. For example, start 1 MHz, stop 2 MHz and 1001 points
             ' give a 1000 Hz step.
             sngtInc = (fStop - fStart) / UBound(result)
 
-            For ndx = 0 To Status12
+            For ndx = 0 To LastIndex
 
                 rsltArr(0, ndx) = Double.Parse(Trim(result(ndx)), Globalization.CultureInfo.InvariantCulture)
                 rsltArr(1, ndx) = fStart + ndx * sngtInc
