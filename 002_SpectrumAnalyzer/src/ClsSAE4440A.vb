@@ -118,14 +118,11 @@ Class ClsSAE4440A
     ''' request.
     ''' </summary>
     Public Function SetNumberOfSweepPoints(ByRef NumofPoints As Integer) As Integer Implements iSpectAnalyzer.SetNumberOfSweepPoints
-        Dim zz1 As Integer
-
         IBWrt("SWE:POIN " & NumofPoints)
 
         IBWrt("SWE:POIN?")
 
-        zz1 = CInt(Trim(IBRead()))
-        Return zz1
+        Return CInt(Trim(IBRead()))
 
     End Function
 

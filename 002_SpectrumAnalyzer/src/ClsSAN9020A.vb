@@ -67,7 +67,7 @@ Friend Class ClsSAN9020A
     Public Sub SetSpectrumMode(ByRef ModeString As String) Implements iSpectAnalyzer.SetSpectrumMode
         Dim ModeSplit() As String
         Try
-            ModeSplit = ModeString.Split(CType(" ", Char))
+            ModeSplit = ModeString.Split(" "c)
             ' Only the first space-separated word is sent as the mode name, so "SA Spectrum
             ' Analyzer" sends "INST:SEL SA". A string with no space, including an empty one, is
             ' sent whole.

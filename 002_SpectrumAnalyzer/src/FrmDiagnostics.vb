@@ -206,11 +206,8 @@ Partial Public Class FrmDiagnostics
 
     Private Sub CmdRead_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles CmdRead.Click
         Try
-            Dim sResponse As String
-
-            sResponse = IBRead()
             ' New entries go to the top, so the list reads newest first.
-            ListResponse.Items.Insert(0, Trim(sResponse))
+            ListResponse.Items.Insert(0, Trim(IBRead()))
             UpdateStatusBits()
 
         Catch ex As Exception

@@ -240,14 +240,12 @@ Module ModMain
     End Sub
 
     Public Function IBRead() As String
-        Dim result As String
         ' An empty string means either no device is open or the read failed, so callers cannot
         ' tell these apart from an empty reply.
         If GpibDevice Is Nothing = True Then Return ""
         Try
 
-            result = GpibDevice.ReadString()
-            Return result
+            Return GpibDevice.ReadString()
         Catch ex As NationalInstruments.NI4882.GpibException
             ' On error code 6, the last written command is sent again and the read is retried
             ' once. Any other GPIB error returns an empty string without a message.
@@ -255,8 +253,7 @@ Module ModMain
                 Try
 
                     IBWrt(LastWriteCommand2)
-                    result = GpibDevice.ReadString()
-                    Return result
+                    Return GpibDevice.ReadString()
                 Catch ex2 As Exception
                     ExceptionHandler("ibread2", ex2, ErrModId)
                     Return ""
@@ -308,7 +305,6 @@ Module ModMain
             Dim fileNum As Integer
             Dim filepath As String
 
-            fileNum = FreeFile()
             filepath = AppDataPath & "/" & "ErrorLog.txt"
             fileNum = FreeFile()
 

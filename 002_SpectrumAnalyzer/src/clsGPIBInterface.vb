@@ -59,12 +59,6 @@ Public Class ClsGPIBInterface
 
         Dim intAddrIndex As Short
         Dim strLine As String = ""
-        Dim intIDs() As Short = New Short(32) {}
-        Dim intFound As Short
-        Dim ic As Short
-        Dim intCount As Short
-        Dim intNumBrds As Short
-        Dim z As Single
         Dim strModel As String
 
         Try
@@ -87,7 +81,7 @@ Public Class ClsGPIBInterface
 
                         Exit While
                     Else
-                        Dim scanDevice As New Device(0, addr(intAddrIndex), CType(0, Byte))
+                        Dim scanDevice As New Device(0, addr(intAddrIndex), 0)
 
                         scanDevice.Clear()
 
@@ -267,19 +261,13 @@ Public Class ClsGPIBInterface
         Dim rsltString As String
         Dim ShortenResult As Boolean
         Dim ndx As Integer
-        Dim valueArrBond As Double
         Dim sngtInc As Single
         Dim NumOfPoints As Integer
-        Dim processResults As Boolean
         Dim TraceFormat As String
         Dim OperCondition As Integer
         Dim Status As String
         Dim LastIndex As Integer
-        Dim CurrentSweepStartTime As DateTime
-        Dim SweepDone As Boolean
         Dim StopWatch As New Quasi97.CStopWatchMM
-        Dim isSANWaiting As Boolean
-        Dim strStatus As String
 
         IBWrt("FREQ:CENT?")
 
@@ -312,7 +300,6 @@ Public Class ClsGPIBInterface
         IBWrt("INIT:CONT 0")
         IBWrt("INIT:IMM")
 
-        isSANWaiting = False
         StopWatch.Reset()
         ' Polls every 20 ms while bit 0 of the operation condition register is set. It stops once
         ' ElapsedTimems reaches 100000, even if the bit never clears.
@@ -323,7 +310,6 @@ Public Class ClsGPIBInterface
             Status = Trim(IBRead())
             OperCondition = CInt(Status)
             IsSweepPending = (OperCondition And 1)
-            If IsSweepPending Then isSANWaiting = True
             LogData(("loopStatus: = " + Status + "---Time:= " + CStr(StopWatch.ElapsedTimems())), False, "")
         Loop While StopWatch.ElapsedTimems() < 100000 And IsSweepPending
 
@@ -373,7 +359,6 @@ Public Class ClsGPIBInterface
             ' used.
             Dim ReplyLines() As String = Trim(rsltString).Split(Chr(10))
             Dim result() As String
-            Dim yzArr() As String
 
             If UBound(ReplyLines) = 1 Then
 
@@ -460,7 +445,6 @@ Public Class ClsGPIBInterface
     Public Shared Function FindAllDevices() As Byte()
         Dim ans As New List(Of Byte)
         Try
-            Dim iplAddrs As New AddressCollection()
             Dim iBoard As New Board(0)
             iBoard.SendInterfaceClear()
 
@@ -479,8 +463,7 @@ Public Class ClsGPIBInterface
     End Function
 
     Public Sub TestRoutines()
-        Dim addr() As Byte
-        addr = FindAllDevices()
+        FindAllDevices()
     End Sub
 
     Public Sub New()

@@ -19,8 +19,7 @@ Public Class clsHOption
 
     Public ReadOnly Property EventInterests() As Integer
         Get
-            Dim ei As Integer = 0
-            Return ei
+            Return 0
         End Get
     End Property
 
@@ -144,10 +143,8 @@ Public Class clsHOption
     ''' </summary>
     Public Sub DetectAllNew(ByRef DevAr() As String)
 
-        Dim al As New ArrayList
-
         Try
-            Dim iaddr(), y As Integer
+            Dim y As Integer
             Dim addr() As Byte = Nothing
 
             addr = ClsGPIBInterface.FindAllDevices()
