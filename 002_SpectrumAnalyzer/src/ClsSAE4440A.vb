@@ -14,7 +14,7 @@ Class ClsSAE4440A
     Private mvarFrequencyTo As Single
     Private mvarFrequencyInc As Single
     Private mvarMaxAverages As Integer
-    Const mvarYUnitTyes As String = "DBM|DBMV|DBMA|V|W|A|DBUV|DBUA|DBUVM|DBUAM|DBPT|DBG"
+    Const mvarYUnitTyes As String = SpectrumYUnits
 
 #End Region
 

@@ -6,7 +6,7 @@ Friend Class ClsSAN9020A
     Dim mvarFrequencyTo As Single
     Dim mvarFrequencyInc As Single
     Dim mvarMaxAverages As Integer
-    Const mvarYUnitTyes As String = "DBM|DBMV|DBMA|V|W|A|DBUV|DBUA|DBUVM|DBUAM|DBPT|DBG"
+    Const mvarYUnitTyes As String = SpectrumYUnits
     Dim EOStr As String
     Dim _FrequencyCenter As Single
     ''' <summary>

@@ -13,8 +13,8 @@ Partial Public Class FrmDiagnostics
     Private Sub ChkReturnAllData_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkReturnAllData.CheckStateChanged
 
 
-        ' Only Checked (1) enables the option. Indeterminate counts as off.
-        If ChkReturnAllData.CheckState = 1 Then
+        ' Only Checked enables the option. Indeterminate counts as off.
+        If ChkReturnAllData.CheckState = CheckState.Checked Then
             curHDW.ReturnAllDataPoints = True
         Else
             curHDW.ReturnAllDataPoints = False
@@ -24,7 +24,7 @@ Partial Public Class FrmDiagnostics
 
     Private Sub ChkReturnDataUnprocessed_CheckStateChanged(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles ChkReturnDataUnprocessed.CheckStateChanged
 
-        If ChkReturnDataUnprocessed.CheckState = 1 Then
+        If ChkReturnDataUnprocessed.CheckState = CheckState.Checked Then
             curHDW.ReturnDataUnprocessed = True
         Else
             curHDW.ReturnDataUnprocessed = False
@@ -40,9 +40,9 @@ Partial Public Class FrmDiagnostics
                 ' Board 0 is the interface used. IsNumeric accepts text such as "3.5" or "300",
                 ' which Byte.Parse rejects. That failure goes to ExceptionHandler before
                 ' ConnectSRQHandler runs.
-                GPIBIF = New NationalInstruments.NI4882.Board(0)
+                GPIBIF = New NationalInstruments.NI4882.Board(BoardIndex)
 
-                GpibDevice = New NationalInstruments.NI4882.Device(0, Byte.Parse(TxtGPIBAddress.Text))
+                GpibDevice = New NationalInstruments.NI4882.Device(BoardIndex, Byte.Parse(TxtGPIBAddress.Text))
 
                 ConnectSRQHandler()
             End If
@@ -250,21 +250,21 @@ Partial Public Class FrmDiagnostics
 
             ' Checked values are sent in the order start, stop, center, span. If one box does not
             ' convert, the values before it have already been sent.
-            If ChkStartFreq.CheckState = 1 Then
+            If ChkStartFreq.CheckState = CheckState.Checked Then
                 ' The boxes are in GHz and are sent in Hz, so ".2" becomes 200,000,000. The
                 ' product is a Single, so only about seven significant digits are kept.
                 objDevice.SetStartFrequency(CSng(TxtStartFreq.Text) * 1000000000)
             End If
 
-            If ChkStopFreq.CheckState = 1 Then
+            If ChkStopFreq.CheckState = CheckState.Checked Then
                 objDevice.SetStopFrequency(CSng(TxtStopFreq.Text) * 1000000000)
             End If
 
-            If ChkCenterFreq.CheckState = 1 Then
+            If ChkCenterFreq.CheckState = CheckState.Checked Then
                 objDevice.SetCenterFrequency(CSng(TxtCenterFreq.Text) * 1000000000)
             End If
 
-            If ChkFreqSpan.CheckState = 1 Then
+            If ChkFreqSpan.CheckState = CheckState.Checked Then
                 objDevice.SetFrequencySpan(CSng(TxtFreqSpan.Text) * 1000000000)
             End If
 
@@ -359,15 +359,10 @@ Partial Public Class FrmDiagnostics
 
         TxtGPIBAddress.Text = PrimaryAddress
         TxtCommand.Text = "*IDN?"
-        ' "|" separates the entries because some formats, such as "INTeger,32", contain commas.
-        ' Entries are passed unchanged to the device, in SCPI long-form spelling.
-        Dim AllModes As String = "DBM|DBMV|DBMA|V|W|A|DBUV|DBUA|DBUVM|DBUAM|DBPT|DBG"
-        Dim AllOutputFormats As String = "ASCii|INTeger,32|REAL,32|REAL,64"
-
         Dim sResp2() As String
         Dim i As Integer
 
-        sResp2 = AllModes.Split("|")
+        sResp2 = SpectrumYUnits.Split("|")
 
         CmbYUnitTypes.Items.Clear()
         For i = 0 To UBound(sResp2)
@@ -377,7 +372,7 @@ Partial Public Class FrmDiagnostics
         Next
         CmbYUnitTypes.Text = CStr(CmbYUnitTypes.Items(0))
 
-        sResp2 = AllOutputFormats.Split("|")
+        sResp2 = SpectrumDataFormats.Split("|")
 
         CmbDataReturnFormat.Items.Clear()
         For i = 0 To UBound(sResp2)

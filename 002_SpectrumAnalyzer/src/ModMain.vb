@@ -44,6 +44,8 @@ Module ModMain
     Public Const BoardIndex = 0
     ''' <summary>
     ''' Pipe-separated lists of accepted values.
+    ''' "|" separates the entries because some formats, such as "INTeger,32", contain commas.
+    ''' Entries are passed unchanged to the device, in SCPI long-form spelling.
     ''' </summary>
     Public Const SpectrumYUnits As String = "DBM|DBMV|DBMA|V|W|A|DBUV|DBUA|DBUVM|DBUAM|DBPT|DBG"
     Public Const SpectrumDataFormats As String = "ASCii|INTeger,32|REAL,32|REAL,64"
@@ -184,8 +186,8 @@ Module ModMain
                 .PeString.SubTitle = ""
                 .PeString.YAxisLabel = "Y-UNIT"
                 .PeString.XAxisLabel = "Frequency(GHz)"
-                .PeUserInterface.Allow.Zooming = CType(3, Gigasoft.ProEssentials.Enums.AllowZooming)
-                .PePlot.Method = CType(0, Gigasoft.ProEssentials.Enums.SGraphPlottingMethod)
+                .PeUserInterface.Allow.Zooming = Gigasoft.ProEssentials.Enums.AllowZooming.HorzAndVert
+                .PePlot.Method = Gigasoft.ProEssentials.Enums.SGraphPlottingMethod.Line
                 ' Rebuilds the chart image from the new data and settings before Invalidate
                 ' repaints it.
                 .PeFunction.ReinitializeResetImage()
@@ -249,7 +251,7 @@ Module ModMain
         Catch ex As NationalInstruments.NI4882.GpibException
             ' On error code 6, the last written command is sent again and the read is retried
             ' once. Any other GPIB error returns an empty string without a message.
-            If ex.ErrorCode = CType(6, NationalInstruments.NI4882.GpibError) Then
+            If ex.ErrorCode = NationalInstruments.NI4882.GpibError.Eabo Then
                 Try
 
                     IBWrt(LastWriteCommand2)

@@ -29,7 +29,7 @@ Public Class ClsGPIBInterface
     Private mvarMaxAverages As Integer
     Public SAType As iSpectAnalyzer
     Public SpectrumID As String
-    Const mvarYUnitTyes As String = "DBM|DBMV|DBMA|V|W|A|DBUV|DBUA|DBUVM|DBUAM|DBPT|DBG"
+    Const mvarYUnitTyes As String = SpectrumYUnits
     Public EOStr As String = vbCrLf
     Private Const mvarWaitForSelfCalibrationDelay As Single = 100
 
@@ -64,7 +64,7 @@ Public Class ClsGPIBInterface
         Try
             'create the GPIBInterface
 
-            GPIBIF = New NationalInstruments.NI4882.Board(0)
+            GPIBIF = New NationalInstruments.NI4882.Board(BoardIndex)
 
             ' Interface clear makes board 0 the controller and unaddresses every device before any
             ' transfer.
@@ -81,7 +81,7 @@ Public Class ClsGPIBInterface
 
                         Exit While
                     Else
-                        Dim scanDevice As New Device(0, addr(intAddrIndex), 0)
+                        Dim scanDevice As New Device(BoardIndex, addr(intAddrIndex), 0)
 
                         scanDevice.Clear()
 
@@ -105,7 +105,7 @@ Public Class ClsGPIBInterface
             If IsNumeric(strPrimaryAddress) Then
                 ' Values outside 0 to 255 throw here and end in the Catch.
                 PrimaryAddress = CType(strPrimaryAddress, Byte)
-                GpibDevice = New Device(0, PrimaryAddress, SecondaryAddress, TimeoutValue.T30s)
+                GpibDevice = New Device(BoardIndex, PrimaryAddress, SecondaryAddress, TimeoutValue.T30s)
 
                 If GpibDevice.LastStatus And &H8000 Then
                 End If
@@ -445,7 +445,7 @@ Public Class ClsGPIBInterface
     Public Shared Function FindAllDevices() As Byte()
         Dim ans As New List(Of Byte)
         Try
-            Dim iBoard As New Board(0)
+            Dim iBoard As New Board(BoardIndex)
             iBoard.SendInterfaceClear()
 
             Dim allListeners As AddressCollection = iBoard.FindListeners()
