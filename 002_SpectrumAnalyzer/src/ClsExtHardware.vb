@@ -57,7 +57,7 @@ Public Class ClsExtHardware
     End Function
 
     ''' <summary>
-    ''' Keeps the internal analyzer's response for ApplyFrequencyResponse. OPEN (its layout is ISI2010Lib's):
+    ''' Keeps the internal analyzer's response for ApplyFrequencyResponse. Its layout is ISI2010Lib's,
     ''' taken as row 0 frequency in MHz (ascending), row 1 the linear gain; two columns are read as two
     ''' rows; fewer than two points mean none.
     ''' </summary>
@@ -118,7 +118,7 @@ Public Class ClsExtHardware
         End If
         For k = 0 To m - 1
             v(k) = Volts(raw, k, unit)
-            ' OPEN: the baseline goes back in power, as the bias-off trace comes out.
+            ' The baseline goes back in power, as the bias-off trace comes out.
             If off IsNot Nothing Then v(k) = Math.Sqrt(Math.Max(v(k) ^ 2 - Volts(off, k, unit) ^ 2, 0) + If(SkipAddBaseLine, 0, base * base))
         Next
         If Not ReturnDataUnprocessed Then
@@ -165,7 +165,7 @@ Public Class ClsExtHardware
         Return v
     End Function
 
-    ''' <summary>OPEN: the "per equivalent noise bandwidth" units are taken as the reading itself, as on the internal analyzer.</summary>
+    ''' <summary>The "per equivalent noise bandwidth" units are taken as the reading itself, as on the internal analyzer.</summary>
     Private Function ToUnits(ByVal v As Double) As Double
         Select Case AmpUnits
             Case 0 : Return v
