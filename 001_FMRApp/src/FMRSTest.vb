@@ -267,12 +267,12 @@ nextITEM:
 
     Public Overrides Sub RunTest()
         Dim ErrorStr As String
-        Dim SA_Setup As Short
+        Dim savedAnalyzer As Short
         Dim wasPreconditioned As Boolean
-        Dim fulldiag As Boolean
-        Dim y, firstHead As Short
+        Dim savedSkipProcessing As Boolean
+        Dim y, curAnalyzer As Short
 
-        Dim xx As Double
+        Dim baselineNoise As Double
         Dim rsltD As New FMRBasicResult(Of Double)
 
         Dim cycle As Short
@@ -281,13 +281,13 @@ nextITEM:
         Dim reg_fI As Single
         Dim RsltSet As Quasi97.ResultNet
         Dim ModeSave As clsFieldControl.FieldSetting
-        Dim LoopRestoreGainChanges As Short
+        Dim savedDualChanMode As Short
         Dim swatch As New CStopWatchMM
         Dim xmlSA As clsSA2010
 
         Try
             'ID#5051
-            LoopRestoreGainChanges = CShort(qst.Hardware.DualChanMode)
+            savedDualChanMode = CShort(qst.Hardware.DualChanMode)
             ' Exits before touching the analyzer, field or stresses.
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
 
@@ -323,9 +323,9 @@ nextITEM:
                 wasPreconditioned = True
             End If
 
-            SA.CheckSetAnalyzer(firstHead)
-            SA_Setup = firstHead
-            If firstHead <> gFMRSettings.SpectrumAnalyzer Then
+            SA.CheckSetAnalyzer(curAnalyzer)
+            savedAnalyzer = curAnalyzer
+            If curAnalyzer <> gFMRSettings.SpectrumAnalyzer Then
                 SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
             End If
 
@@ -333,7 +333,7 @@ nextITEM:
             ' Saved here and written back after the sweep, because SkipProcessingCheck below
             ' overwrites the global setting. y is only an output at this point and is reused later
             ' as a row index.
-            fulldiag = gFMRSettings.SkipProcessing
+            savedSkipProcessing = gFMRSettings.SkipProcessing
 
             'ID#4972
             SA.SkipProcessingCheck(y)
@@ -379,7 +379,7 @@ nextITEM:
 
             ' Read once before the field is applied; the same value is passed to every sweep and
             ' reported for every cycle.
-            Dim Basvalt = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
+            Dim mrRes = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
 
 
             'Goto Field and angle
@@ -387,7 +387,7 @@ nextITEM:
 
             For cycle = 1 To CType(Cycles, Short)
                 'Measure the baseline noise of the head.
-                fmrCalc.RunFMRSTest(fromfreq, tofreq, reg_fI, Me.mvarAverages, Basvalt, xx)
+                fmrCalc.RunFMRSTest(fromfreq, tofreq, reg_fI, Me.mvarAverages, mrRes, baselineNoise)
 
                 fmrCalc.CalcFMRSResults(rsltD)
                 ResultDefs.AddNativeResult(RsltSet, myNV.MaxPeakF, rsltD.MaxFreq.ToString("F4"), cycle)
@@ -419,7 +419,7 @@ nextITEM:
                     RsltSet.Data.Rows(y).Item(cycle) = fmrCalc.AmpData(y)
                 Next
 
-                ResultDefs.AddNativeResult(RsltSet, myNV.MrRes, Basvalt.ToString("F2"), cycle)
+                ResultDefs.AddNativeResult(RsltSet, myNV.MrRes, mrRes.ToString("F2"), cycle)
                 If gFMRSettings.ScaleResults Then
                     ResultDefs.AddNativeResult(RsltSet, myNV.Capacitance, CStr(gFMRSettings.HeadCapacitance), cycle)
                 End If
@@ -427,7 +427,7 @@ nextITEM:
                 'Calculate any user defined results
                 CalculateUserResults(RsltSet, cycle)
 
-                ResultDefs.AddNativeResult(RsltSet, myNV.BaselineNoise, xx.ToString("F4"), cycle)
+                ResultDefs.AddNativeResult(RsltSet, myNV.BaselineNoise, baselineNoise.ToString("F4"), cycle)
 
                 RaiseNewDataAvailable(colResults.Count, cycle, -1, cycle - 1)
             Next
@@ -442,9 +442,9 @@ nextITEM:
                 wasPreconditioned = False
             End If
 
-            SA.CheckSetAnalyzer(firstHead)
-            If firstHead <> SA_Setup Then SA.SetAnalyzer(SA_Setup)
-            gFMRSettings.SkipProcessing = fulldiag
+            SA.CheckSetAnalyzer(curAnalyzer)
+            If curAnalyzer <> savedAnalyzer Then SA.SetAnalyzer(savedAnalyzer)
+            gFMRSettings.SkipProcessing = savedSkipProcessing
 
             RsltSet.CalcStats("RESULT", 1)
             qst.GradingParameters.GradeTestNet(Me, 0)
@@ -467,7 +467,7 @@ nextITEM:
         Finally
             ' Runs even after an exception, so the dual-channel mode, field, angle and
             ' preconditioning stresses are put back whether or not the sweep finished.
-            qst.Hardware.DualChanMode = CBool(LoopRestoreGainChanges)
+            qst.Hardware.DualChanMode = CBool(savedDualChanMode)
             FldCntrl.RestoreFieldAngle(ModeSave)
             'Remove preconditioning stresses
             If wasPreconditioned Then

@@ -114,17 +114,17 @@ Public Class clsCDMTest
             Field = mvarfield
         End Get
         Set(ByVal Value As Single)
-            Dim tmpMax As Single
-            Dim tmpMin As Single
+            Dim lowLimit As Single
+            Dim highLimit As Single
 
-            tmpMax = -FldCntrl.MaxField(mvarXYAngle, XZAngle)
-            tmpMin = FldCntrl.MaxField(mvarXYAngle, XZAngle)
+            lowLimit = -FldCntrl.MaxField(mvarXYAngle, XZAngle)
+            highLimit = FldCntrl.MaxField(mvarXYAngle, XZAngle)
 
 
             ' The allowed range is symmetric around zero at the current field angles. If MaxField
             ' returns 500, values from -500 to 500 are accepted. Rejected values leave the old
             ' field unchanged.
-            If ValidateItem(Value, tmpMax, tmpMin, "Field") Then
+            If ValidateItem(Value, lowLimit, highLimit, "Field") Then
                 mvarfield = Value
             End If
         End Set
@@ -135,15 +135,15 @@ Public Class clsCDMTest
             PreTestField = mvarPreTestField
         End Get
         Set(ByVal Value As Single)
-            Dim tmpMax As Single
-            Dim tmpMin As Single
+            Dim lowLimit As Single
+            Dim highLimit As Single
 
-            tmpMax = -FldCntrl.MaxField(PreTestFieldAngle, PreTestXZAngle)
+            lowLimit = -FldCntrl.MaxField(PreTestFieldAngle, PreTestXZAngle)
 
-            tmpMin = FldCntrl.MaxField(PreTestFieldAngle, PreTestXZAngle)
+            highLimit = FldCntrl.MaxField(PreTestFieldAngle, PreTestXZAngle)
 
 
-            If ValidateItem(Value, tmpMax, tmpMin, "Pretest Field") Then
+            If ValidateItem(Value, lowLimit, highLimit, "Pretest Field") Then
                 mvarPreTestField = Value
             End If
         End Set
@@ -188,19 +188,19 @@ Public Class clsCDMTest
     Private _PreTestFieldAngle As Single
 
     Public Overrides Sub RunTest()
-        Dim mrres As Double
+        Dim baselineNoise As Double
         Dim i As Int16
 
         Dim zRes As New FMRBasicResult(Of Double)
-        Dim avgfield As Single
+        Dim mrRes As Single
 
         Dim Max2Freq As Double
         Dim Max2Amp As Double
         Dim Max3Freq As Double
         Dim Max3Amp As Double
 
-        Dim maxfld As Double
-        Dim maxres As Double
+        Dim maxFreq As Double
+        Dim maxAmp As Double
         Dim mxpw50 As Double
         Dim crtlngth As Single
 
@@ -290,7 +290,7 @@ Public Class clsCDMTest
 
 
 
-            avgfield = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
+            mrRes = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
 
 
             ' The state returned by the first call is what gets restored afterwards. The
@@ -300,9 +300,9 @@ Public Class clsCDMTest
 
             ' The resistance is read with the test field applied. This value is both passed to the
             ' sweep and reported as MR Resistance.
-            avgfield = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
+            mrRes = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
 
-            RunFMRSTest(StartB, StopB, FreqInc, mvarAverages, avgfield, mrres)
+            RunFMRSTest(StartB, StopB, FreqInc, mvarAverages, mrRes, baselineNoise)
 
             CalcFMRSResults(zRes)
 
@@ -317,8 +317,8 @@ Public Class clsCDMTest
             mxpw50 = zRes.maxpw50
 
 
-            maxfld = zRes.MaxFreq
-            maxres = zRes.MaxPeakAmp
+            maxFreq = zRes.MaxFreq
+            maxAmp = zRes.MaxPeakAmp
 
             Max2Freq = zRes.Max2Freq
             Max2Amp = zRes.Max2Amp
@@ -326,19 +326,19 @@ Public Class clsCDMTest
             Max3Amp = zRes.Max3Amp
 
             If Max2Freq <> 0 Then
-                If 4 * (Max2Freq ^ 2 - maxfld ^ 2) > 0 Then
+                If 4 * (Max2Freq ^ 2 - maxFreq ^ 2) > 0 Then
                     ' The critical dimension comes from the main peak and a higher peak:
                     ' WaveVelocity / sqrt(4*(f2^2 - f1^2)). With f1 = 1, f2 = 2 and WaveVelocity =
                     ' 1000, that is 1000 / sqrt(12), about 288.7. The guards leave it at 0 when
                     ' there is no second peak or when the second peak is not above the main one,
                     ' so the square root is never taken of zero or a negative number.
-                    crtlngth = WaveVelocity / Math.Sqrt(4 * (Max2Freq ^ 2 - maxfld ^ 2))
+                    crtlngth = WaveVelocity / Math.Sqrt(4 * (Max2Freq ^ 2 - maxFreq ^ 2))
                 End If
             End If
 
-            ResultDefs.AddNativeResult(NewRes, myNV.MrRes, avgfield, 1)
-            ResultDefs.AddNativeResult(NewRes, myNV.MaxPeakF, maxfld.ToString("F4"), 1)
-            ResultDefs.AddNativeResult(NewRes, myNV.MaxPeakA, maxres.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(NewRes, myNV.MrRes, mrRes, 1)
+            ResultDefs.AddNativeResult(NewRes, myNV.MaxPeakF, maxFreq.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(NewRes, myNV.MaxPeakA, maxAmp.ToString("F4"), 1)
             ResultDefs.AddNativeResult(NewRes, myNV.MaxPeakW, mxpw50.ToString("F4"), 1)
             ResultDefs.AddNativeResult(NewRes, myNV.Peak2F, Max2Freq.ToString("F4"), 1)
             ResultDefs.AddNativeResult(NewRes, myNV.Peak2A, Max2Amp.ToString("F4"), 1)
@@ -349,8 +349,8 @@ Public Class clsCDMTest
             ' reusing the CritDim2 value.
             crtlngth = 0
             If Max3Freq <> 0 Then
-                If 4 * (Max3Freq ^ 2 - maxfld ^ 2) > 0 Then
-                    crtlngth = WaveVelocity / Math.Sqrt(4 * (Max3Freq ^ 2 - maxfld ^ 2))
+                If 4 * (Max3Freq ^ 2 - maxFreq ^ 2) > 0 Then
+                    crtlngth = WaveVelocity / Math.Sqrt(4 * (Max3Freq ^ 2 - maxFreq ^ 2))
                 End If
             End If
             ResultDefs.AddNativeResult(NewRes, myNV.CritDim3, crtlngth, 1)
@@ -359,7 +359,7 @@ Public Class clsCDMTest
                 ResultDefs.AddNativeResult(NewRes, myNV.Capacitance, gFMRSettings.HeadCapacitance, 1)
             End If
 
-            ResultDefs.AddNativeResult(NewRes, myNV.BaselineNoise, mrres.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(NewRes, myNV.BaselineNoise, baselineNoise.ToString("F4"), 1)
 
             ' Amplitudes must be in the table before CalculateUserResults, because marker and
             ' noise results read them from rslt.Data.

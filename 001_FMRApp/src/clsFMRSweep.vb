@@ -112,7 +112,7 @@ Public Class clsFMRSweep
     End Property
 
     Private Sub AddSingleFMRScan(ByVal rslt As ResultNet, ByRef AvgBaseLineOffset As Double, ByVal resultTags As List(Of String))
-        Dim tmpreturnV As Double
+        Dim scanNoise As Double
         Dim TotalFlds As Short
         Try
             With qst.Hardware
@@ -141,10 +141,10 @@ Public Class clsFMRSweep
                     locFreqTo = mvarFreqTo
                 End If
 
-                RunFMRSTest(locFreqFrom, locFreqTo, locFreqInc, mvarAverages, resist, tmpreturnV)
+                RunFMRSTest(locFreqFrom, locFreqTo, locFreqInc, mvarAverages, resist, scanNoise)
                 ' Baseline offsets are summed over all scans; RunTest turns the total into the
                 ' Baseline Noise result.
-                AvgBaseLineOffset += tmpreturnV
+                AvgBaseLineOffset += scanNoise
 
                 Dim FMRPts As New FMRBasicResult(Of Double)
                 CalcFMRSResults(FMRPts)
@@ -371,10 +371,10 @@ Public Class clsFMRSweep
         Dim i As Short
         Dim SingleRslt As ResultNet
         Dim FldSettings As clsFieldControl.FieldSetting
-        Dim SaveStatebasic As Boolean
+        Dim savedDualChanMode As Boolean
         Dim stress_present As Boolean
-        Dim savedspectraStatus As Short
-        Dim SavedSpectraAnalyzer As Short
+        Dim curAnalyzer As Short
+        Dim savedAnalyzer As Short
         Dim stpw As New CStopWatchMM
         Dim SavedSkipProcessing As Short
         Dim SavedSkipProcessingFlag As Boolean
@@ -382,7 +382,7 @@ Public Class clsFMRSweep
         Dim updateStatusMsgs As Boolean = True
 
         Try
-            SaveStatebasic = qst.Hardware.DualChanMode
+            savedDualChanMode = qst.Hardware.DualChanMode
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub       'not ready to test
 
             If Not (SAPresent And FSBPresent) Or LicenseProblemAbort Then
@@ -416,9 +416,9 @@ Public Class clsFMRSweep
                 PreConditioning.RunStress(3)
             End If
 
-            SA.CheckSetAnalyzer(savedspectraStatus)
-            SavedSpectraAnalyzer = savedspectraStatus
-            If savedspectraStatus <> gFMRSettings.SpectrumAnalyzer Then
+            SA.CheckSetAnalyzer(curAnalyzer)
+            savedAnalyzer = curAnalyzer
+            If curAnalyzer <> gFMRSettings.SpectrumAnalyzer Then
                 SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)             'select analyzer
             End If
 
@@ -487,9 +487,9 @@ Public Class clsFMRSweep
             End If
 
 
-            SA.CheckSetAnalyzer(savedspectraStatus)
-            If SavedSpectraAnalyzer <> savedspectraStatus Then   'if lost or not = saved val then set back
-                SA.SetAnalyzer(SavedSpectraAnalyzer)            'select analyzer
+            SA.CheckSetAnalyzer(curAnalyzer)
+            If savedAnalyzer <> curAnalyzer Then   'if lost or not = saved val then set back
+                SA.SetAnalyzer(savedAnalyzer)            'select analyzer
             End If
 
             'set skip processing flag back to what it was
@@ -557,7 +557,7 @@ Public Class clsFMRSweep
             ExceptionHandler(ex, ErrModID, "RunTest")
 
         Finally
-            qst.Hardware.DualChanMode = SaveStatebasic
+            qst.Hardware.DualChanMode = savedDualChanMode
             If updateStatusMsgs Then
                 qst.QstStatus.Progress = 0
                 SetStatusMessage("")
@@ -771,7 +771,7 @@ Public Class clsFMRSweep
             Dim inm() As String
             Dim prmVal() As String
             Dim i As Integer
-            Dim tmpidx As String
+            Dim ownerName As String
 
             Try
                 DBPtr.Open()
@@ -832,10 +832,10 @@ Public Class clsFMRSweep
                                 inm(i) = Mid(inm(i), 2, Len(inm(i)) - 2)
                             End If
 
-                            tmpidx = ParseNext(inm(i), ".")
+                            ownerName = ParseNext(inm(i), ".")
 
                             qst.CustomStressParameters.RegisterStressParameter(
-                                tmpidx,
+                                ownerName,
                                 inm(i),
                                 New String() {""}, False, False)
                         End If

@@ -162,16 +162,16 @@ Public Class clsFMRTransfer
         Dim InitialResult As New FMRBasicResult(Of Double)
         Dim i As Short, TotalFields As Short, j As Short, ReadingNumber As Short
         Dim stopwatchGUI As New CStopWatchMM
-        Dim freq As Single, Fto As Single, Finc As Single
+        Dim StopFreq As Single, StartFreq As Single, Finc As Single
         Dim rslt As ResultNet
-        Dim AveTime As Double, CycleNoise As Double
+        Dim AvgBaseLineOffset As Double, CycleNoise As Double
         Dim runSeq As New List(Of Single)
         Dim OldField As clsFieldControl.FieldSetting
-        Dim PreConVari, UseStressFlag As Boolean
+        Dim savedDualChanMode, UseStressFlag As Boolean
 
         Try
             stopwatchGUI.Reset()
-            PreConVari = qst.Hardware.DualChanMode
+            savedDualChanMode = qst.Hardware.DualChanMode
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
 
             If Not (SAPresent And FSBPresent) Or LicenseProblemAbort Then MyMesgBox("Can Not Run Test, because hardware is not present", , "FMRApp") : Exit Sub
@@ -195,12 +195,12 @@ Public Class clsFMRTransfer
                 Call PreConditioning.RunStress(3)
             End If
 
-            Dim NewSpectrumAnalyzer As Short
-            Dim ActiveSpectrumAnalyzer As Short
+            Dim curAnalyzer As Short
+            Dim savedAnalyzer As Short
 
-            SA.CheckSetAnalyzer(NewSpectrumAnalyzer)
-            ActiveSpectrumAnalyzer = NewSpectrumAnalyzer
-            If NewSpectrumAnalyzer <> gFMRSettings.SpectrumAnalyzer Then
+            SA.CheckSetAnalyzer(curAnalyzer)
+            savedAnalyzer = curAnalyzer
+            If curAnalyzer <> gFMRSettings.SpectrumAnalyzer Then
                 SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
             End If
 
@@ -240,18 +240,18 @@ Public Class clsFMRTransfer
             Dim stp As Single = If(mvarFieldTo >= mvarFieldFrom, 1, -1) * Math.Abs(mvarFieldInc)
 
             rslt = New ResultNet
-            ' Fto receives the start frequency, raised to SA.MinFrequency if needed, and freq
-            ' receives the stop frequency, lowered to SA.MaxFrequency if needed. Both sweeps pass
-            ' them in that order, with the step Finc kept within the analyzer's limits.
+            ' StartFreq is raised to SA.MinFrequency if needed, and StopFreq lowered to
+            ' SA.MaxFrequency if needed. Both sweeps pass them in that order, with the step Finc
+            ' kept within the analyzer's limits.
             If mvarFreqFrom < SA.MinFrequency Then
-                Fto = SA.MinFrequency
+                StartFreq = SA.MinFrequency
             Else
-                Fto = mvarFreqFrom
+                StartFreq = mvarFreqFrom
             End If
             If mvarFreqTo > SA.MaxFrequency Then
-                freq = SA.MaxFrequency
+                StopFreq = SA.MaxFrequency
             Else
-                freq = mvarFreqTo
+                StopFreq = mvarFreqTo
             End If
             If mvarFreqInc < SA.MinFreqInc Then
                 Finc = SA.MinFreqInc
@@ -263,13 +263,13 @@ Public Class clsFMRTransfer
             rslt.AddParameters(colParameters)
             colResults.Insert(0, rslt)
 
-            AveTime = 0
+            AvgBaseLineOffset = 0
 
             rslt.AddInfo(Me, CSng(SpectrumTimer.ElapsedTimems / 1000), qst.QuasiParameters.CurInfo)
 
-            Dim baseFieldSetting As Single
+            Dim mrRes As Single
 
-            baseFieldSetting = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
+            mrRes = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
             ' The setting returned by this first move is kept in OldField and restored after the
             ' sweeps and again in Finally.
             OldField = FldCntrl.SetFieldAndAngle(TestID, runSeq(runSeq.Count - 1), mvarXYAngle, 10 ^ 6)
@@ -305,8 +305,8 @@ Public Class clsFMRTransfer
                 TotalFields = j + 1
                 If AbortTest Then Exit For
                 FldCntrl.SetFieldAndAngle(TestID, runSeq(j), mvarXYAngle, 10 ^ 6)
-                RunFMRSTest(Fto, freq, Finc, mvarAverages, baseFieldSetting, CycleNoise)
-                AveTime += CycleNoise
+                RunFMRSTest(StartFreq, StopFreq, Finc, mvarAverages, mrRes, CycleNoise)
+                AvgBaseLineOffset += CycleNoise
 
                 CalcFMRSResults(InitialResult)
                 'Add the results here
@@ -348,13 +348,13 @@ Public Class clsFMRTransfer
             ' single step, now in the reverse direction. For example, with runSeq -100, -50, 0 the
             ' field goes to 50 before 0 is measured.
             FldCntrl.Field = runSeq(runSeq.Count - 1) + stp
-            AveTime /= runSeq.Count
+            AvgBaseLineOffset /= runSeq.Count
             For j = runSeq.Count - 1 To 0 Step -1
                 If AbortTest Then Exit For
                 TotalFields = j + 1
                 FldCntrl.SetFieldAndAngle(TestID, runSeq(j), mvarXYAngle, 10 ^ 6)
-                RunFMRSTest(Fto, freq, Finc, mvarAverages, baseFieldSetting, CycleNoise)
-                AveTime += CycleNoise
+                RunFMRSTest(StartFreq, StopFreq, Finc, mvarAverages, mrRes, CycleNoise)
+                AvgBaseLineOffset += CycleNoise
                 CalcFMRSResults(InitialResult)
                 'Add the data to the Rev Data Cycle
                 For i = 0 To UBound(ampdata, 1) Step 1
@@ -388,9 +388,9 @@ Public Class clsFMRTransfer
             If UseStressFlag Then PreConditioning.RunStress(2) : UseStressFlag = False
 
             'Set the Analyzer back, mark inactive
-            SA.CheckSetAnalyzer(NewSpectrumAnalyzer)
-            If NewSpectrumAnalyzer <> ActiveSpectrumAnalyzer Then
-                SA.SetAnalyzer(ActiveSpectrumAnalyzer)
+            SA.CheckSetAnalyzer(curAnalyzer)
+            If curAnalyzer <> savedAnalyzer Then
+                SA.SetAnalyzer(savedAnalyzer)
             End If
             'Set the state of the SA Processing back
             gFMRSettings.SkipProcessing = skipSaveProcessing
@@ -404,9 +404,9 @@ Public Class clsFMRTransfer
                 ResultDefs.AddNativeResult(rslt, myNV.Capacitance, CStr(gFMRSettings.HeadCapacitance), 1)
             End If
 
-            AveTime /= runSeq.Count + 1
+            AvgBaseLineOffset /= runSeq.Count + 1
 
-            ResultDefs.AddNativeResult(rslt, myNV.BaselineNoise, AveTime.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(rslt, myNV.BaselineNoise, AvgBaseLineOffset.ToString("F4"), 1)
             qst.GradingParameters.GradeTestNet(Me, 0)
             Call qst.Normalization.AddResultforRecordNET(TestID, Setup, "", rslt)
             rslt.AddInfo(Me, CSng(SpectrumTimer.ElapsedTimems / 1000), qst.QuasiParameters.CurInfo)
@@ -419,7 +419,7 @@ Public Class clsFMRTransfer
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RunTest")
         Finally
-            qst.Hardware.DualChanMode = PreConVari
+            qst.Hardware.DualChanMode = savedDualChanMode
             FldCntrl.RestoreFieldAngle(OldField)
             If UseStressFlag Then PreConditioning.RunStress(2)
         End Try

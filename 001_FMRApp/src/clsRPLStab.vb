@@ -149,19 +149,19 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
 
 
     Public Overrides Sub RunTest()
-        Dim fldAng As Double
+        Dim sweepNoise As Double
         Dim Info As New CStopWatchMM
-        Dim SortedRes As New FMRBasicResult(Of Double)
-        Dim UnSortedRes As New FMRBasicResult(Of Double)
+        Dim posResult As New FMRBasicResult(Of Double)
+        Dim negResult As New FMRBasicResult(Of Double)
         Dim PlotWatch As New CStopWatchMM
 
         Dim i As Short
         Dim cyc As Short
-        Dim SortAmp As Double
+        Dim noiseSum As Double
         Dim FSett As clsFieldControl.FieldSetting
         Dim StressOn As Boolean
         Dim DualChanPreviousState As Boolean
-        Dim SA2010storeState As Short
+        Dim savedAnalyzer As Short
         Try
             PlotWatch.Reset()
             DualChanPreviousState = qst.Hardware.DualChanMode
@@ -189,19 +189,19 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                     PreConditioning.RunStress(3)
                 End If
 
-                Dim SA0 As Short
-                Dim Specresuestored As Boolean
+                Dim curAnalyzer As Short
+                Dim savedSkipProcessing As Boolean
 
-                ' SA2010storeState keeps the analyzer in use before the test, which is put back
+                ' savedAnalyzer keeps the analyzer in use before the test, which is put back
                 ' after the loop.
-                SA.CheckSetAnalyzer(SA0)
-                SA2010storeState = SA0
-                If SA0 <> gFMRSettings.SpectrumAnalyzer Then
+                SA.CheckSetAnalyzer(curAnalyzer)
+                savedAnalyzer = curAnalyzer
+                If curAnalyzer <> gFMRSettings.SpectrumAnalyzer Then
                     SA.SetAnalyzer(gFMRSettings.SpectrumAnalyzer)
                 End If
 
                 ' The caller's SkipProcessing is saved here and put back after the loop.
-                Specresuestored = gFMRSettings.SkipProcessing
+                savedSkipProcessing = gFMRSettings.SkipProcessing
                 Dim SkipPr As Short
                 SA.SkipProcessingCheck(SkipPr)
                 gFMRSettings.SkipProcessing = (SkipPr <> 0)
@@ -257,10 +257,10 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 colResults.Insert(0, FreqSwResults)
 
                 FreqSwResults.AddInfo(Me, Info.ElapsedTimems / 1000.0F, qst.QuasiParameters.CurInfo)
-                Dim Temp As Single
+                Dim mrRes As Single
                 ' Resistance is read once, before any sweep, and the same value is reported for
                 ' every cycle.
-                Temp = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10)
+                mrRes = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10)
 
                 ' FSett keeps what the first field setting returned, and it is used to restore the
                 ' field after the loop and in Finally.
@@ -275,15 +275,15 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                         FldCntrl.SetFieldAndAngle(TestID, mvarfield, mvarXYAngle, 1000000.0F)
                     End If
 
-                    RunFMRSTest(AdjFromFreq, AdjToFreq, FreqStp, mvarAverages, Temp, fldAng)
-                    ' SortAmp adds fldAng from the positive and negative sweeps, and Baseline
+                    RunFMRSTest(AdjFromFreq, AdjToFreq, FreqStp, mvarAverages, mrRes, sweepNoise)
+                    ' noiseSum adds sweepNoise from the positive and negative sweeps, and Baseline
                     ' Noise reports their mean. For example, 0.4 and 0.6 report 0.5.
-                    SortAmp = fldAng
-                    CalcFMRSResults(SortedRes)
+                    noiseSum = sweepNoise
+                    CalcFMRSResults(posResult)
 
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Apos, SortedRes.MaxPeakAmp.ToString("F4"), cyc)
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Fpos, SortedRes.MaxFreq.ToString("F4"), cyc)
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Wpos, SortedRes.maxpw50.ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Apos, posResult.MaxPeakAmp.ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Fpos, posResult.MaxFreq.ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Wpos, posResult.maxpw50.ToString("F4"), cyc)
 
                     ' Frequency rows are added only on the first cycle. Later cycles write into
                     ' those rows by index, so each sweep's AmpData must not be longer than the
@@ -300,21 +300,21 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                         FreqSwResults.Data.Rows(i)(count) = AmpData(i)
                     Next i
 
-                    Dim UnsortAmp() As Double
-                    UnsortAmp = Nothing
-                    ' UnsortAmp keeps the positive-sweep amplitudes for the user results, because
+                    Dim posAmpData() As Double
+                    posAmpData = Nothing
+                    ' posAmpData keeps the positive-sweep amplitudes for the user results, because
                     ' the negative sweep below refills AmpData.
-                    ArrayCopy(AmpData, UnsortAmp)
+                    ArrayCopy(AmpData, posAmpData)
                     Me.RaiseNewDataAvailable(colResults.Count, count, -1, count - CShort(1))
 
                     FldCntrl.SetFieldAndAngle(TestID, -mvarfield, mvarXYAngle, 1000000.0F)
-                    RunFMRSTest(AdjFromFreq, AdjToFreq, FreqStp, mvarAverages, Temp, fldAng)
-                    SortAmp += fldAng
-                    CalcFMRSResults(UnSortedRes)
+                    RunFMRSTest(AdjFromFreq, AdjToFreq, FreqStp, mvarAverages, mrRes, sweepNoise)
+                    noiseSum += sweepNoise
+                    CalcFMRSResults(negResult)
 
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Aneg, UnSortedRes.MaxPeakAmp.ToString("F4"), cyc)
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Fneg, UnSortedRes.MaxFreq.ToString("F4"), cyc)
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Wneg, UnSortedRes.maxpw50.ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Aneg, negResult.MaxPeakAmp.ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Fneg, negResult.MaxFreq.ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Wneg, negResult.maxpw50.ToString("F4"), cyc)
 
                     count += CShort(1)
                     For i = 0 To CShort(UBound(AmpData))
@@ -325,16 +325,16 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
 
                     ' Deltas are always positive minus negative. For example, amplitudes of 1.2
                     ' and 1.0 give 0.2.
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Adelta, (SortedRes.MaxPeakAmp - UnSortedRes.MaxPeakAmp).ToString("F4"), cyc)
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Fdelta, (SortedRes.MaxFreq - UnSortedRes.MaxFreq).ToString("F4"), cyc)
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Wdelta, (SortedRes.maxpw50 - UnSortedRes.maxpw50).ToString("F4"), cyc)
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.MrRes, CStr(Temp), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Adelta, (posResult.MaxPeakAmp - negResult.MaxPeakAmp).ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Fdelta, (posResult.MaxFreq - negResult.MaxFreq).ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.Wdelta, (posResult.maxpw50 - negResult.maxpw50).ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.MrRes, CStr(mrRes), cyc)
                     If gFMRSettings.ScaleResults Then
                         ResultDefs.AddNativeResult(FreqSwResults, myNV.Capacitance, CStr(gFMRSettings.HeadCapacitance), cyc)
                     End If
-                    ResultDefs.AddNativeResult(FreqSwResults, myNV.BaselineNoise, (SortAmp / 2.0).ToString("F4"), cyc)
+                    ResultDefs.AddNativeResult(FreqSwResults, myNV.BaselineNoise, (noiseSum / 2.0).ToString("F4"), cyc)
 
-                    CalculateUserResults(FreqSwResults, cyc, FreqData, UnsortAmp, AmpData)
+                    CalculateUserResults(FreqSwResults, cyc, FreqData, posAmpData, AmpData)
 
                     ' Progress and DoEvents run at most once every 500 ms. The progress value is
                     ' the fraction of cycles done, so 3 of 10 gives 0.3.
@@ -356,10 +356,10 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                     StressOn = False
                 End If
 
-                SA.CheckSetAnalyzer(SA0)
-                If SA0 <> SA2010storeState Then SA.SetAnalyzer(SA2010storeState)
+                SA.CheckSetAnalyzer(curAnalyzer)
+                If curAnalyzer <> savedAnalyzer Then SA.SetAnalyzer(savedAnalyzer)
 
-                gFMRSettings.SkipProcessing = Specresuestored
+                gFMRSettings.SkipProcessing = savedSkipProcessing
                 FreqSwResults.CalcStats("RESULT", 1)
                 qst.GradingParameters.GradeTestNet(Me, 0)
                 qst.Normalization.AddResultforRecordNET(TestID, Setup, "", FreqSwResults)

@@ -157,23 +157,23 @@ Public Class clsRPLT
         Dim k As Short
         Dim fstr As String
         Dim explan As String
-        Dim dH As Double
+        Dim sweepNoise As Double
         Dim dNoise As Double
-        Dim resH As FMRBasicResult(Of Double)
-        Dim resK As FMRBasicResult(Of Double)
-        Dim ff1l As Single
-        Dim fflinc As Single
-        Dim ff2l As Single
-        Dim FJJ As Single
+        Dim posResult As FMRBasicResult(Of Double)
+        Dim negResult As FMRBasicResult(Of Double)
+        Dim AdjFromFreq As Single
+        Dim AdjFreqInc As Single
+        Dim AdjToFreq As Single
+        Dim mrRes As Single
         Dim res As ResultNet
         Dim fs As clsFieldControl.FieldSetting
-        Dim dbExtSpectrumControl As Boolean
+        Dim savedDualChanMode As Boolean
         Dim myStopper As New CStopWatchMM
-        resH = New FMRBasicResult(Of Double)
-        resK = New FMRBasicResult(Of Double)
+        posResult = New FMRBasicResult(Of Double)
+        negResult = New FMRBasicResult(Of Double)
 
         Try
-            dbExtSpectrumControl = qst.Hardware.DualChanMode
+            savedDualChanMode = qst.Hardware.DualChanMode
             ' With no head selected the test exits silently with no results.
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
             If Not (SAPresent And FSBPresent) Or LicenseProblemAbort Then
@@ -186,7 +186,7 @@ Public Class clsRPLT
             If SA.CheckCalibration(0) <> 0 Then Exit Sub
             'clear results if autocleraresults
             If qst.OptionsParameters.AutoClearResults Then ClearResults()
-            ' This test runs single-channel; the previous mode, kept in dbExtSpectrumControl, is
+            ' This test runs single-channel; the previous mode, kept in savedDualChanMode, is
             ' put back in Finally.
             qst.Hardware.DualChanMode = False
             qst.Normalization.InitTest(Me.TestID, -1)
@@ -207,21 +207,21 @@ Public Class clsRPLT
             colres.Add("Amp-NEG" & Unit, GetType(Single))
             colres = Nothing
             If mvarFreqFrom < SA.MinFrequency Then
-                ff1l = SA.MinFrequency
+                AdjFromFreq = SA.MinFrequency
             Else
-                ff1l = mvarFreqFrom
+                AdjFromFreq = mvarFreqFrom
             End If
             If mvarFreqTo > SA.MaxFrequency Then
-                ff2l = SA.MaxFrequency
+                AdjToFreq = SA.MaxFrequency
             Else
-                ff2l = mvarFreqTo
+                AdjToFreq = mvarFreqTo
             End If
             If mvarFreqInc < SA.MinFreqInc Then
-                fflinc = SA.MinFreqInc
+                AdjFreqInc = SA.MinFreqInc
             ElseIf mvarFreqInc > SA.MaxFreqInc Then
-                fflinc = SA.MaxFreqInc
+                AdjFreqInc = SA.MaxFreqInc
             Else
-                fflinc = mvarFreqInc
+                AdjFreqInc = mvarFreqInc
             End If
 
             res.AddParameters(colParameters)
@@ -231,17 +231,17 @@ Public Class clsRPLT
 
             ' Resistance is read before any field is applied. It is passed to both sweeps and
             ' reported as MR Resistance.
-            FJJ = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
+            mrRes = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
             ' fs holds the setting from before this test. It is what gets restored at the end,
             ' since the return value of the negative-field call is not kept.
             fs = FldCntrl.SetFieldAndAngle(TestID, mvarfield, mvarXYAngle, 1000000.0F)
 
-            fmrCalc.RunFMRSTest(ff1l, ff2l, fflinc, mvarAverages, FJJ, dH)
-            dNoise = dH
-            fmrCalc.CalcFMRSResults(resH)
-            ResultDefs.AddNativeResult(res, myNV.Apos, resH.MaxPeakAmp.ToString("F4"), 1)
-            ResultDefs.AddNativeResult(res, myNV.Fpos, resH.MaxFreq.ToString("F4"), 1)
-            ResultDefs.AddNativeResult(res, myNV.Wpos, resH.maxpw50.ToString("F4"), 1)
+            fmrCalc.RunFMRSTest(AdjFromFreq, AdjToFreq, AdjFreqInc, mvarAverages, mrRes, sweepNoise)
+            dNoise = sweepNoise
+            fmrCalc.CalcFMRSResults(posResult)
+            ResultDefs.AddNativeResult(res, myNV.Apos, posResult.MaxPeakAmp.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(res, myNV.Fpos, posResult.MaxFreq.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(res, myNV.Wpos, posResult.maxpw50.ToString("F4"), 1)
             ' The first sweep creates one row per frequency point. The negative sweep then fills
             ' column 2 by row index, so it relies on having no more points than these rows.
             For k = 0 To UBound(fmrCalc.FreqData)
@@ -256,29 +256,29 @@ Public Class clsRPLT
             RaiseNewDataAvailable(colResults.Count, 1, -1, 0)
 
             FldCntrl.SetFieldAndAngle(TestID, -mvarfield, mvarXYAngle, 1000000.0F)
-            fmrCalc.RunFMRSTest(ff1l, ff2l, fflinc, mvarAverages, FJJ, dH)
+            fmrCalc.RunFMRSTest(AdjFromFreq, AdjToFreq, AdjFreqInc, mvarAverages, mrRes, sweepNoise)
 
             ' Baseline noise is the mean of the two sweeps, e.g. 2.0 and 3.0 give 2.5.
-            dNoise = (dNoise + dH) / 2
+            dNoise = (dNoise + sweepNoise) / 2
 
-            fmrCalc.CalcFMRSResults(resK)
-            ResultDefs.AddNativeResult(res, myNV.Aneg, resK.MaxPeakAmp.ToString("F4"), 1)
-            ResultDefs.AddNativeResult(res, myNV.Fneg, resK.MaxFreq.ToString("F4"), 1)
-            ResultDefs.AddNativeResult(res, myNV.Wneg, resK.maxpw50.ToString("F4"), 1)
+            fmrCalc.CalcFMRSResults(negResult)
+            ResultDefs.AddNativeResult(res, myNV.Aneg, negResult.MaxPeakAmp.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(res, myNV.Fneg, negResult.MaxFreq.ToString("F4"), 1)
+            ResultDefs.AddNativeResult(res, myNV.Wneg, negResult.maxpw50.ToString("F4"), 1)
             For k = 0 To UBound(fmrCalc.AmpData)
                 res.Data.Rows(k).Item(2) = fmrCalc.AmpData(k)
             Next
             ' Deltas are positive minus negative, e.g. 1.2 - 1.0 = 0.2.
-            ResultDefs.AddNativeResult(res, myNV.Adelta, (resH.MaxPeakAmp - resK.MaxPeakAmp).ToString("F4"), 1)
-            ResultDefs.AddNativeResult(res, myNV.Fdelta, (resH.MaxFreq - resK.MaxFreq).ToString("F4"), 1)
-            ResultDefs.AddNativeResult(res, myNV.Wdelta, (resH.maxpw50 - resK.maxpw50).ToString("F4"), 1)
+            ResultDefs.AddNativeResult(res, myNV.Adelta, (posResult.MaxPeakAmp - negResult.MaxPeakAmp).ToString("F4"), 1)
+            ResultDefs.AddNativeResult(res, myNV.Fdelta, (posResult.MaxFreq - negResult.MaxFreq).ToString("F4"), 1)
+            ResultDefs.AddNativeResult(res, myNV.Wdelta, (posResult.maxpw50 - negResult.maxpw50).ToString("F4"), 1)
 
             RaiseNewDataAvailable(colResults.Count, 2, -1, 1)
 
             ' User results read the table built above, so they must come after both sweeps have
             ' filled columns 1 and 2.
             CalculateUserResults(res, 1)
-            ResultDefs.AddNativeResult(res, myNV.MrRes, CStr(FJJ), 1)
+            ResultDefs.AddNativeResult(res, myNV.MrRes, CStr(mrRes), 1)
 
             ' Capacitance is only reported when result scaling is on.
             If gFMRSettings.ScaleResults Then ResultDefs.AddNativeResult(res, myNV.Capacitance, CStr(gFMRSettings.HeadCapacitance), 1)
@@ -304,7 +304,7 @@ Public Class clsRPLT
             ExceptionHandler(myex, ErrModID, "RunTest")
         Finally
             ' Finally also runs on the early Exit Sub paths, where fs has not been assigned yet.
-            qst.Hardware.DualChanMode = dbExtSpectrumControl
+            qst.Hardware.DualChanMode = savedDualChanMode
             FldCntrl.RestoreFieldAngle(fs)
         End Try
     End Sub
@@ -316,8 +316,8 @@ Public Class clsRPLT
     Private Sub CalculateUserResults(ByRef rslt As ResultNet, ByRef cyclenum As Short)
         Dim qx As Short
         Dim qy As Short
-        Dim udf0(,) As Double = Nothing
-        Dim udf1(,) As Double = Nothing
+        Dim negTable(,) As Double = Nothing
+        Dim posTable(,) As Double = Nothing
         Dim dVals As Double(,) = Nothing
         Dim rsltValue As Double
         Dim WrkLst As List(Of clsResultsDefinition.UsrResultItem)
@@ -326,18 +326,18 @@ Public Class clsRPLT
             WrkLst = ResultDefs.UserResults
             For qx = 0 To WrkLst.Count - 1
                 If WrkLst(qx).Enable Then
-                    ' The table is copied only once, on the first enabled item. udf1 pairs
-                    ' frequency with the positive amplitude, udf0 pairs it with the negative
+                    ' The table is copied only once, on the first enabled item. posTable pairs
+                    ' frequency with the positive amplitude, negTable pairs it with the negative
                     ' amplitude.
                     If dVals Is Nothing Then
                         dVals = GetVariantArray(rslt.Data)
-                        ReDim udf1(UBound(dVals), 1)
-                        ReDim udf0(UBound(dVals), 1)
+                        ReDim posTable(UBound(dVals), 1)
+                        ReDim negTable(UBound(dVals), 1)
                         For qy = 0 To UBound(dVals)
-                            udf1(qy, 0) = dVals(qy, 0)
-                            udf0(qy, 0) = dVals(qy, 0)
-                            udf1(qy, 1) = dVals(qy, 1)
-                            udf0(qy, 1) = dVals(qy, 2)
+                            posTable(qy, 0) = dVals(qy, 0)
+                            negTable(qy, 0) = dVals(qy, 0)
+                            posTable(qy, 1) = dVals(qy, 1)
+                            negTable(qy, 1) = dVals(qy, 2)
                         Next
                     End If
 
@@ -345,13 +345,13 @@ Public Class clsRPLT
                     ' for the first.
                     Select Case WrkLst(qx).ResultType
                         Case myRsType.MarkerP
-                            rsltValue = fmrCalc.CalcMarker(udf1, WrkLst(qx).ResultParameters)
+                            rsltValue = fmrCalc.CalcMarker(posTable, WrkLst(qx).ResultParameters)
                         Case myRsType.Markern
-                            rsltValue = fmrCalc.CalcMarker(udf0, WrkLst(qx).ResultParameters)
+                            rsltValue = fmrCalc.CalcMarker(negTable, WrkLst(qx).ResultParameters)
                         Case myRsType.IntNoiseP
-                            rsltValue = fmrCalc.CalcIntegralNoise(udf1, WrkLst(qx).ResultParameters)
+                            rsltValue = fmrCalc.CalcIntegralNoise(posTable, WrkLst(qx).ResultParameters)
                         Case myRsType.IntNoiseN
-                            rsltValue = fmrCalc.CalcIntegralNoise(udf0, WrkLst(qx).ResultParameters)
+                            rsltValue = fmrCalc.CalcIntegralNoise(negTable, WrkLst(qx).ResultParameters)
                     End Select
                     rslt.AddResult(WrkLst(qx).Prefix, rsltValue, cyclenum, False)
                 End If

@@ -249,11 +249,11 @@ Public Class clsRPLT2
         Dim BaseNoiseSum As Double
         Dim myResult As FMRBasicResult(Of Double) = New FMRBasicResult(Of Double)
         Dim fSetting As clsFieldControl.FieldSetting
-        Dim capacitanceStored As Boolean
+        Dim savedDualChanMode As Boolean
         Try
             ' The dual-channel mode is saved before the test forces single-channel operation, and
             ' put back in Finally.
-            capacitanceStored = qst.Hardware.DualChanMode
+            savedDualChanMode = qst.Hardware.DualChanMode
             Dim freqIdx As Short
             Dim colIDX As Integer
             Dim MinFreq, MaxFreq, CurFreqInc As Single
@@ -410,7 +410,7 @@ Public Class clsRPLT2
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RunTest")
         Finally
-            qst.Hardware.DualChanMode = capacitanceStored
+            qst.Hardware.DualChanMode = savedDualChanMode
             ' This runs after the restore in the normal path too, so a restore can happen twice on
             ' success.
             FldCntrl.RestoreFieldAngle(fSetting)

@@ -232,7 +232,7 @@ Public Class clsSFTTest
 
     Public Overrides Sub RunTest()
         Dim myStpWtch As New Quasi97.CStopWatchMM
-        Dim mr As Double
+        Dim sweepNoise As Double
         Dim ErrorCode As Short
         Dim mrres As Single
         Dim StartFreq, EndFreq, StepFreq As Single
@@ -240,11 +240,11 @@ Public Class clsSFTTest
         Dim k As Short
         Dim locresult As Quasi97.ResultNet
         Dim SavedFSet As clsFieldControl.FieldSetting
-        Dim StartFieldAtZero As Boolean
+        Dim savedDualChanMode As Boolean
         Dim myPts() As PointF = Nothing
 
         Try
-            StartFieldAtZero = qst.Hardware.DualChanMode
+            savedDualChanMode = qst.Hardware.DualChanMode
             ' A CurrentHead of -1 ends the run without a message.
             If qst.QuasiParameters.CurrentHead = -1 Then
                 Exit Sub
@@ -318,10 +318,10 @@ Public Class clsSFTTest
 
             mrres = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
 
-            Dim maxfreq As FMRBasicResult(Of Double)
+            Dim peakResult As FMRBasicResult(Of Double)
             Dim maxfreqid As FMRBasicResult(Of Integer)
 
-            maxfreq = New FMRBasicResult(Of Double)
+            peakResult = New FMRBasicResult(Of Double)
 
             maxfreqid = New FMRBasicResult(Of Integer)
 
@@ -342,13 +342,13 @@ Public Class clsSFTTest
             For j = 0 To UBound(genfields)
                 noisect += 1
                 FldCntrl.SetFieldAndAngle(TestID, genfields(j), mvarXYAngle, 1000000.0F)
-                RunFMRSTest(StartFreq, EndFreq, StepFreq, mvarAverages, mrres, mr)
-                baseline_noise += mr
-                CalcFMRSResults(maxfreq)
+                RunFMRSTest(StartFreq, EndFreq, StepFreq, mvarAverages, mrres, sweepNoise)
+                baseline_noise += sweepNoise
+                CalcFMRSResults(peakResult)
                 myPts(j).X() = genfields(j)
                 ' The square of the peak frequency is stored so that CalcSFT can fit f² linearly
                 ' against field.
-                myPts(j).Y() = maxfreq.MaxFreq ^ 2
+                myPts(j).Y() = peakResult.MaxFreq ^ 2
                 ' The frequency column is filled from the first step only. Later steps write
                 ' amplitudes into those same rows by index, so no later spectrum may be longer
                 ' than the first.
@@ -366,9 +366,9 @@ Public Class clsSFTTest
                     locresult.Data.Rows(k).Item(jj) = AmpData(k)
                 Next k
 
-                ResultDefs.AddNativeResult(locresult, myNV.MaxPeakF, maxfreq.MaxFreq.ToString("F4"), jj)
-                ResultDefs.AddNativeResult(locresult, myNV.MaxPeakA, maxfreq.MaxPeakAmp.ToString("F4"), jj)
-                ResultDefs.AddNativeResult(locresult, myNV.MaxPeakW, maxfreq.maxpw50.ToString("F4"), jj)
+                ResultDefs.AddNativeResult(locresult, myNV.MaxPeakF, peakResult.MaxFreq.ToString("F4"), jj)
+                ResultDefs.AddNativeResult(locresult, myNV.MaxPeakA, peakResult.MaxPeakAmp.ToString("F4"), jj)
+                ResultDefs.AddNativeResult(locresult, myNV.MaxPeakW, peakResult.maxpw50.ToString("F4"), jj)
 
                 CalculateUserResults(locresult, FreqData, AmpData, j)
 
@@ -414,7 +414,7 @@ Public Class clsSFTTest
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "RunTest")
         Finally
-            qst.Hardware.DualChanMode = StartFieldAtZero
+            qst.Hardware.DualChanMode = savedDualChanMode
             FldCntrl.RestoreFieldAngle(SavedFSet)
         End Try
 
