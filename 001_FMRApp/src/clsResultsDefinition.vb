@@ -230,12 +230,12 @@ Public Class clsResultsDefinition
                 nri.Enable = True
             Next
             While rdr.Read
-                Dim RslrtnM1 As String = CStr(rdr("ResultName"))
+                Dim StoredName As String = CStr(rdr("ResultName"))
 
                 ' Stored rows only switch the flag on native results that are already registered.
                 ' Names that are not registered are ignored, so native results must be registered
                 ' before restoring.
-                nri = Me.NativeResults.Find(Function(o As NatResultItem) o.Name = RslrtnM1)
+                nri = Me.NativeResults.Find(Function(o As NatResultItem) o.Name = StoredName)
                 If nri IsNot Nothing Then
                     nri.Enable = CBool(rdr("Enable"))
                 End If
@@ -331,7 +331,7 @@ Public Class clsResultsDefinition
     End Function
 
     Public Function ValidateAllResultParameters() As Boolean
-        Dim tmp As Boolean = True
+        Dim allValid As Boolean = True
         Dim UsrRes As UsrResultItem
         Dim ParamValue As String
 
@@ -339,11 +339,11 @@ Public Class clsResultsDefinition
             ParamValue = UsrRes.ResultParameters
             ' And is used rather than AndAlso, so every parameter is still validated and written
             ' back after an earlier one fails.
-            tmp = tmp And ValidateResultParameter(UsrRes.ResultType, ParamValue)
+            allValid = allValid And ValidateResultParameter(UsrRes.ResultType, ParamValue)
             UsrRes.ResultParameters = ParamValue
         Next
 
-        Return tmp
+        Return allValid
     End Function
 
     Public Sub SetDBase(ByVal NewDBase As String)

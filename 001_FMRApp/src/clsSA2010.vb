@@ -16,7 +16,7 @@ Public Class clsSA2010
     Private mvarStartFreq As Single
     Private mvarStopFreq As Single
     Private mvarFreqIncrement As Single
-    Private mvarCycles As Short
+    Private mvarAverages As Short
     Private mvarSweepTime As Single
 
     Public FMRHDW As Object
@@ -144,12 +144,12 @@ Public Class clsSA2010
 
     Public Property Averages() As Short
         Get
-            Averages = mvarCycles
+            Averages = mvarAverages
         End Get
         Set(ByVal Value As Short)
             'extract highest averaging value
             Dim i As Short
-            Dim avgstr As Short
+            Dim avgPow2 As Short
 
             If (Value >= MinAverages And Value <= MaxAverages) Then
                 For i = 0 To 7
@@ -158,10 +158,10 @@ Public Class clsSA2010
                     ' and 255 becomes 128. A value with none of those eight bits set stores 0,
                     ' and an out-of-range value leaves the count unchanged.
                     If (((1 << i) And (Value)) <> 0) Then
-                        avgstr = (1 << (i And &HF))
+                        avgPow2 = (1 << (i And &HF))
                     End If
                 Next i
-                mvarCycles = avgstr
+                mvarAverages = avgPow2
             End If
         End Set
     End Property
@@ -269,14 +269,14 @@ Public Class clsSA2010
 
         Dim k, l As Integer
 
-        Dim FB() As Double
-        Dim FC(,) As Double
+        Dim FineFreq() As Double
+        Dim FineAmp(,) As Double
 
         Dim Amp(,) As Double
-        Dim Freq3() As Double
+        Dim CoarseFreq() As Double
 
         Dim SkipAddBaseLine, SkipBiasOffSubtract, ReturnDataUnprocessed As Boolean
-        Dim px1 As Short
+        Dim AmpUnitsCode As Short
         Dim OrigAmpUnits As Short
 
 
@@ -287,7 +287,7 @@ Public Class clsSA2010
 
         FreqData(1) = 1
 
-        ReDim Amp(0, 0), FB(0), FC(0, 0), Freq3(0)
+        ReDim Amp(0, 0), FineFreq(0), FineAmp(0, 0), CoarseFreq(0)
 
         If (FMRHDW Is Nothing) Then Exit Sub
 
@@ -301,9 +301,9 @@ Public Class clsSA2010
             ReturnDataUnprocessed = FMRHDW.ReturnDataUnprocessed
 
 
-            px1 = GetValidAmpUnits(gFMRSettings.AmpUnit)
-            If (px1 <> -1) Then
-                FMRHDW.AmpUnits = CType(px1, ISI2010Lib.clsSpectrum.ScaleUnits)
+            AmpUnitsCode = GetValidAmpUnits(gFMRSettings.AmpUnit)
+            If (AmpUnitsCode <> -1) Then
+                FMRHDW.AmpUnits = CType(AmpUnitsCode, ISI2010Lib.clsSpectrum.ScaleUnits)
             End If
 
 
@@ -314,8 +314,8 @@ Public Class clsSA2010
             FMRHDW.ReturnDataUnprocessed = gFMRSettings.SkipProcessing
 
             ' Properties here hold frequencies 1000 times coarser than the hardware uses, so
-            ' they are multiplied going in and the returned Freq3 values are divided by 1000.
-            FMRHDW.GetTrace((StartFrequency * 1000), (StopFrequency * 1000), FreqInc, Averages, Freq3, Amp, MRRes)
+            ' they are multiplied going in and the returned CoarseFreq values are divided by 1000.
+            FMRHDW.GetTrace((StartFrequency * 1000), (StopFrequency * 1000), FreqInc, Averages, CoarseFreq, Amp, MRRes)
 
             If gFMRSettings.SubtractOffset Then
                 Offset = FMRHDW.BaseLineOffset
@@ -325,22 +325,22 @@ Public Class clsSA2010
 
             If gFMRSettings.FineScanPeak Then
 
-                Dim S_Offset As Integer = 0
+                Dim PeakIdx As Integer = 0
 
                 ' Find Peak Frequency Amplitude
 
-                For k = 0 To UBound(Freq3)
+                For k = 0 To UBound(CoarseFreq)
                     ' Only row 0 of Amp is searched, and the strict comparison keeps the first
                     ' index when several points share the peak value.
-                    If Amp(0, k) > Amp(0, S_Offset) Then S_Offset = k
+                    If Amp(0, k) > Amp(0, PeakIdx) Then PeakIdx = k
                 Next
 
                 ' Re-Capture High Resolution Trace
-                FMRHDW.GetTrace(CSng(Freq3(S_Offset) - gFMRSettings.FineScanRangeMhz), CSng(Freq3(S_Offset) + gFMRSettings.FineScanRangeMhz), 0.5, Averages, FB, FC, MRRes)
+                FMRHDW.GetTrace(CSng(CoarseFreq(PeakIdx) - gFMRSettings.FineScanRangeMhz), CSng(CoarseFreq(PeakIdx) + gFMRSettings.FineScanRangeMhz), 0.5, Averages, FineFreq, FineAmp, MRRes)
 
                 ' Sets size of New Merged Data Array
 
-                ReDim FreqData(UBound(Freq3) + 1 + UBound(FB) + 20)
+                ReDim FreqData(UBound(CoarseFreq) + 1 + UBound(FineFreq) + 20)
                 ReDim AmpData(UBound(FreqData))
 
                 ' Loads First Part of Coarse Data Into New Merged Array
@@ -350,31 +350,31 @@ Public Class clsSA2010
                 ' points below the first fine frequency come first, then all fine points, then
                 ' the coarse points above the last fine frequency, so the overlap is not
                 ' duplicated.
-                While Freq3(k) < FB(0)
+                While CoarseFreq(k) < FineFreq(0)
                     l = l + 1
-                    FreqData(l) = Freq3(k) / 1000
+                    FreqData(l) = CoarseFreq(k) / 1000
                     AmpData(l) = Amp(0, k)
                     k = k + 1
                 End While
                 ' Loads High Resolution Fine Data Into New Merged Array
-                For k = 0 To UBound(FB)
+                For k = 0 To UBound(FineFreq)
                     l = l + 1
-                    FreqData(l) = FB(k) / 1000
-                    AmpData(l) = FC(0, k)
+                    FreqData(l) = FineFreq(k) / 1000
+                    AmpData(l) = FineAmp(0, k)
                 Next
 
                 ' Loads Last Part of Coarse Data Into New Merged Array
                 k = 0
-                ' Skips the coarse points that the fine segment already covers. Freq3 is
+                ' Skips the coarse points that the fine segment already covers. CoarseFreq is
                 ' divided by 1000 here because FreqData already holds scaled values.
-                While (Freq3(k) / 1000) < FreqData(l)
+                While (CoarseFreq(k) / 1000) < FreqData(l)
                     k = k + 1
-                    If k > UBound(Freq3) Then Exit While
+                    If k > UBound(CoarseFreq) Then Exit While
                 End While
 
-                While k <= UBound(Freq3)
+                While k <= UBound(CoarseFreq)
                     l = l + 1
-                    FreqData(l) = Freq3(k) / 1000
+                    FreqData(l) = CoarseFreq(k) / 1000
                     AmpData(l) = Amp(0, k)
                     k = k + 1
                 End While
@@ -384,15 +384,15 @@ Public Class clsSA2010
 
             Else
 
-                ReDim AmpData(UBound(Freq3))
-                ReDim FreqData(UBound(Freq3))
+                ReDim AmpData(UBound(CoarseFreq))
+                ReDim FreqData(UBound(CoarseFreq))
 
                 For k = 0 To UBound(FreqData)
                     AmpData(k) = Amp(0, k)
                     ' Negative amplitudes are clamped to 0 only on this non-fine-scan path and
                     ' only when processing is enabled.
                     If AmpData(k) < 0 And gFMRSettings.SkipProcessing = False Then AmpData(k) = 0
-                    FreqData(k) = Freq3(k) / 1000
+                    FreqData(k) = CoarseFreq(k) / 1000
                 Next
             End If
             ' End Inserted Code
@@ -400,9 +400,9 @@ Public Class clsSA2010
                 ModifyDataForAmpUnits(AmpData, Offset)
             End If
 
-            ' Only restored when the units were changed above, since px1 is -1 for
+            ' Only restored when the units were changed above, since AmpUnitsCode is -1 for
             ' unrecognized unit strings.
-            If (px1 <> -1) Then
+            If (AmpUnitsCode <> -1) Then
                 'restore preset value
                 FMRHDW.AmpUnits = CType(OrigAmpUnits, ISI2010Lib.clsSpectrum.ScaleUnits)
             End If
@@ -467,7 +467,7 @@ Public Class clsSA2010
         Try
 
             Dim i As Short
-            Dim S1 As Object
+            Dim Devices As Object
             Dim Freq3() As Double
             Dim CalMatrix(,) As Double
             Dim ResponseRead As Boolean
@@ -478,14 +478,14 @@ Public Class clsSA2010
             ReDim Freq3(0)
             ReDim CalMatrix(0, 0)
 
-            Dim temp1 As Object = qst.HOptionManager.GetPointerByFunction("FMR")
+            Dim HWOption As Object = qst.HOptionManager.GetPointerByFunction("FMR")
 
 
-            S1 = temp1.GetHandle().Hardware.Devices
+            Devices = HWOption.GetHandle().Hardware.Devices
 
-            For i = 1 To S1.count
-                If (TypeName(S1(i)) = "clsSpectrum") Then
-                    FMRHDW = S1(i)
+            For i = 1 To Devices.count
+                If (TypeName(Devices(i)) = "clsSpectrum") Then
+                    FMRHDW = Devices(i)
                     Exit For
                 End If
             Next i
@@ -512,9 +512,9 @@ Public Class clsSA2010
                     ' external hardware instead.
                     ResponseRead = FMRHDW.GetAmpFreqResponse(CalMatrix)
 
-                    temp1 = qst.HOptionManager.GetPointerByFunction("FMR2")
+                    HWOption = qst.HOptionManager.GetPointerByFunction("FMR2")
 
-                    FMRHDW = temp1.GetHandle().Hardware
+                    FMRHDW = HWOption.GetHandle().Hardware
 
                     With FMRHDW
                         .ApplyFrequencyResponse = ResponseRead
@@ -540,25 +540,25 @@ Public Class clsSA2010
     Public Sub CheckSetAnalyzer(ByRef SelAnalyzer As Short)
 
         Dim i As Short
-        Dim demo2, myhDemo2 As Object
+        Dim Devices, FMROption As Object
         Dim s As Object = Nothing
 
         Try
             ' Begin Inserted Code for Mini USB
-            myhDemo2 = qst.HOptionManager.GetPointerByFunction("FMR")
-            If Not myhDemo2 Is Nothing Then
-                If myhDemo2.gethandle() Is Nothing Then Exit Sub
-                If myhDemo2.gethandle().hardware Is Nothing Then Exit Sub
+            FMROption = qst.HOptionManager.GetPointerByFunction("FMR")
+            If Not FMROption Is Nothing Then
+                If FMROption.gethandle() Is Nothing Then Exit Sub
+                If FMROption.gethandle().hardware Is Nothing Then Exit Sub
             Else
                 Exit Sub
             End If
             ' Sets Object = Hardware Devices
-            demo2 = myhDemo2.GetHandle().Hardware.Devices
+            Devices = FMROption.GetHandle().Hardware.Devices
 
             ' Loops throuth devices looking for Spectrum
-            For i = 1 To demo2.count
-                If (TypeName(demo2(i)) = "clsSpectrum") Then
-                    s = demo2(i)
+            For i = 1 To Devices.count
+                If (TypeName(Devices(i)) = "clsSpectrum") Then
+                    s = Devices(i)
                     ' SelAnalyzer is left unchanged when the FMR option, its handle, its
                     ' hardware or a spectrum device is missing.
                     SelAnalyzer = s.SelectedAnalyzer
@@ -578,24 +578,24 @@ Public Class clsSA2010
     Public Sub SkipProcessingCheck(ByRef SkipProcessing As Short)
 
         Dim i As Short
-        Dim demo2, myhDemo2 As Object
+        Dim Devices, FMROption As Object
         Dim s As Object = Nothing
 
         Try
-            myhDemo2 = qst.HOptionManager.GetPointerByFunction("FMR")
-            If Not myhDemo2 Is Nothing Then
-                If myhDemo2.gethandle() Is Nothing Then Exit Sub
-                If myhDemo2.gethandle().hardware Is Nothing Then Exit Sub
+            FMROption = qst.HOptionManager.GetPointerByFunction("FMR")
+            If Not FMROption Is Nothing Then
+                If FMROption.gethandle() Is Nothing Then Exit Sub
+                If FMROption.gethandle().hardware Is Nothing Then Exit Sub
             Else
                 Exit Sub
             End If
             ' Sets Object = Hardware Devices
-            demo2 = myhDemo2.GetHandle().Hardware.Devices
+            Devices = FMROption.GetHandle().Hardware.Devices
 
             ' Loops throuth devices looking for Spectrum
-            For i = 1 To demo2.count
-                If (TypeName(demo2(i)) = "clsSpectrum") Then
-                    s = demo2(i)
+            For i = 1 To Devices.count
+                If (TypeName(Devices(i)) = "clsSpectrum") Then
+                    s = Devices(i)
                     Exit For
                 End If
             Next i

@@ -490,8 +490,8 @@ Module fmrCalc
                                  ByRef MaxPeakAmp As Double, ByRef MaxFreq As Double, ByRef maxpw50 As Double, ByRef Fitteddata() As Double) As Short
         Dim slopes(1) As Double
         Dim intercepts(1) As Double
-        Dim rsltrigths(1) As Int32
-        Dim rsltlifths(1) As Int32
+        Dim RightFitRange(1) As Int32
+        Dim LeftFitRange(1) As Int32
         StripPeakdF = -1
         Try
             'For dF we use slopes over neighboring points on either side to find the left and right 1/2 point
@@ -588,7 +588,7 @@ Module fmrCalc
             halfmaxfreq_right = 0
             nPts = 0
             ' The window holds the crossing sample and its neighbours, at most spreadFactor
-            ' points, and never passes MaxLoc or rightEdge. rsltrigths keeps its first and last
+            ' points, and never passes MaxLoc or rightEdge. RightFitRange keeps its first and last
             ' index so the fitted line can be written back later.
             If HalfMaxright < rightEdge Then
                 iter = HalfMaxright
@@ -598,7 +598,7 @@ Module fmrCalc
                     iter -= 1
                     nPts += CShort(1)
                 Loop Until nPts > spreadFactor \ 2 Or iter < MaxLoc
-                rsltrigths(0) = (iter + 1)
+                RightFitRange(0) = (iter + 1)
                 iter = HalfMaxright
                 Do
                     regPoints(nPts) = (FreqData(iter))
@@ -606,7 +606,7 @@ Module fmrCalc
                     iter += 1
                     nPts += CShort(1)
                 Loop Until nPts >= spreadFactor Or iter > rightEdge
-                rsltrigths(1) = (iter - 1)
+                RightFitRange(1) = (iter - 1)
                 If nPts > 2 Then
                     RegressionLin(regPoints(0), regAmps(0), nPts, intercepts(0), slopes(0), r)
                     ' The crossing frequency solves amplitude = HalfMaxVal on the fitted line and
@@ -631,7 +631,7 @@ Module fmrCalc
                     iter += 1
                     nPts += CShort(1)
                 Loop Until nPts > spreadFactor \ 2 Or iter > MaxLoc
-                rsltlifths(1) = (iter - 1)
+                LeftFitRange(1) = (iter - 1)
                 iter = HalfMaxLeft
                 Do
                     regPoints(nPts) = (FreqData(iter))
@@ -639,7 +639,7 @@ Module fmrCalc
                     iter -= 1
                     nPts += CShort(1)
                 Loop Until nPts >= spreadFactor Or iter < leftEdge
-                rsltlifths(0) = (iter + 1)
+                LeftFitRange(0) = (iter + 1)
                 If nPts > 2 Then
                     RegressionLin(regPoints(0), regAmps(0), nPts - 1, intercepts(1), slopes(1), r)
                     If r * r > 0.5 And slopes(1) <> 0 Then halfmaxfreq_left = (HalfMaxVal - intercepts(1)) / slopes(1)
@@ -706,12 +706,12 @@ Module fmrCalc
 
             ' The fitted lines written into Fitteddata here are what ShowOption 3 displays.
             If halfmaxfreq_right <> 0 Then
-                For iter = rsltrigths(0) To rsltrigths(1)
+                For iter = RightFitRange(0) To RightFitRange(1)
                     Fitteddata(iter) = FreqData(iter) * slopes(0) + intercepts(0)
                 Next
             End If
             If halfmaxfreq_left <> 0 Then
-                For iter = rsltlifths(0) To rsltlifths(1)
+                For iter = LeftFitRange(0) To LeftFitRange(1)
                     Fitteddata(iter) = FreqData(iter) * slopes(1) + intercepts(1)
                 Next
             End If
@@ -808,9 +808,9 @@ Module fmrCalc
             Dim Line As String
             co = 0
             'First read to find the number of lines
-            Using RSC As New StreamReader(fileReader)
-                While Not RSC.EndOfStream
-                    Line = RSC.ReadLine()
+            Using Reader As New StreamReader(fileReader)
+                While Not Reader.EndOfStream
+                    Line = Reader.ReadLine()
                     co += 1
                 End While
             End Using
@@ -821,9 +821,9 @@ Module fmrCalc
             ReDim AmpData(co - 1)
             Dim strsplit() As String
             co = 0
-            Using RSC As New StreamReader(fileReader)
-                While Not RSC.EndOfStream
-                    Line = RSC.ReadLine()
+            Using Reader As New StreamReader(fileReader)
+                While Not Reader.EndOfStream
+                    Line = Reader.ReadLine()
                     ' Each line must be "frequency,amplitude". A blank or single-field line throws
                     ' at strsplit(1) and leaves the remaining entries 0. CDbl follows the current
                     ' culture's decimal separator.

@@ -511,10 +511,9 @@ Module modMain
             End If
 
 
-            ' tnd holds the X null value and tndx holds the Y null value.
-            Dim tnd, tndx As Double
-            tnd = .PeData.NullDataValueX
-            tndx = .PeData.NullDataValue
+            Dim NullX, NullY As Double
+            NullX = .PeData.NullDataValueX
+            NullY = .PeData.NullDataValue
 
             Dim updtpts As Integer = 0
             ' Points only ever grows here. A curve with fewer points keeps the current Points and
@@ -537,8 +536,8 @@ Module modMain
                     .PeData.Points = 1 + UBound(XData)
                     ' The whole enlarged buffer is filled with null values first, so the gap after
                     ' each moved subset stays blank rather than holding old data.
-                    Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2135, 0, .PeData.Points * .PeData.Subsets, 0, tnd)
-                    Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2140, 0, .PeData.Points * .PeData.Subsets, 0, tndx)
+                    Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2135, 0, .PeData.Points * .PeData.Subsets, 0, NullX)
+                    Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2140, 0, .PeData.Points * .PeData.Subsets, 0, NullY)
 
                     Dim tX(.PeData.Points - 1), tY(UBound(tX)) As Single
                     For j = 0 To .PeData.Subsets - 1
@@ -573,8 +572,8 @@ Module modMain
 
             'update none null values/data for subset
             If updtpts > 0 Then
-                Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2135, .PeData.Points * CurSubsNum + XData.Length, updtpts, 0, tnd)
-                Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2140, .PeData.Points * CurSubsNum + YData.Length, updtpts, 0, tndx)
+                Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2135, .PeData.Points * CurSubsNum + XData.Length, updtpts, 0, NullX)
+                Gigasoft.ProEssentials.Api.PEvsetEx(.PeSpecial.HObject, 2140, .PeData.Points * CurSubsNum + YData.Length, updtpts, 0, NullY)
             End If
         End With
     End Sub
