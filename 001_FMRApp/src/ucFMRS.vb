@@ -14,25 +14,25 @@ Friend Class ucFMRS
 #Region "Form Handlers"
     Private Sub CustomizeResults(sender As Object, e As EventArgs)
         'add a control for specifying detail
-        Dim tabpages = Me.tbResults.TabPages.Item(0).Controls
+        Dim pageControls = Me.tbResults.TabPages.Item(0).Controls
         ' When the first tab holds only one control, a result definition editor is added over it.
         ' With any other count, the control at index 0 (the editor) is disposed instead.
-        If tabpages.Count = 1 Then
+        If pageControls.Count = 1 Then
             Dim resultDef As New ucResultDefinition()
             resultDef.ownerObj = OwnerTest.ResultDefs
-            tabpages.Add(resultDef)
+            pageControls.Add(resultDef)
             ' Fill and BringToFront make the new editor cover the control that was already on the
             ' tab.
-            tabpages.Item(1).Dock = Windows.Forms.DockStyle.Fill
-            tabpages.Item(1).BringToFront()
+            pageControls.Item(1).Dock = Windows.Forms.DockStyle.Fill
+            pageControls.Item(1).BringToFront()
             Me._customresultsshown = True
             ' Closing the editor disposes it, and that is the signal to refresh the button state
             ' and re-register the result names.
             AddHandler resultDef.Disposed, AddressOf CustResultsUpdated
         Else
-            tabpages.Item(0).Dispose()
+            pageControls.Item(0).Dispose()
         End If
-        tabpages = Nothing
+        pageControls = Nothing
     End Sub
 
     Sub CustResultsUpdated(sender As Object, e As EventArgs)

@@ -209,7 +209,7 @@ Friend Class ucFMRSweep
         Dim xColumns As Integer
         Dim k As Integer
         Dim colname As String
-        Dim timestr As String
+        Dim xText As String
         Dim split_str As String()
 
         With rslt.Results
@@ -224,7 +224,7 @@ Friend Class ucFMRSweep
             For k = 8 To .Columns.Count - 1
                 colname = .Columns(k).ColumnName
                 split_str = colname.Split(New Char() {"/"c})
-                timestr = split_str(0)
+                xText = split_str(0)
                 If subsList.Count = 0 OrElse subsList(subsList.Count - 1) <> split_str(1) Then
                     If subsList.Count > 0 Then YVals.Add(yList.ToArray)
                     subsList.Add(split_str(1))
@@ -232,7 +232,7 @@ Friend Class ucFMRSweep
                 End If
                 ' X values are taken only from the first subset, so every later subset is assumed
                 ' to use the same x points in the same order.
-                If subsList.Count < 2 Then xList.Add(Single.Parse(timestr))
+                If subsList.Count < 2 Then xList.Add(Single.Parse(xText))
                 yList.Add(.Rows(rowIDX).Item(k))
             Next
         End With
@@ -242,7 +242,7 @@ Friend Class ucFMRSweep
         Return subsList.ToArray
     End Function
     Public Overrides Sub AddStatSubset(ByVal ColResultsCount As Integer, ByVal RowIDX As Integer, ByVal CycleIDX As Integer, ByVal Subsnum As Integer, ByVal subsLabel As String)
-        Dim flagLastSubset As Integer
+        Dim plottedSubset As Integer
         Dim redrawscreen As Boolean
         Dim xArray As Single() = Nothing
         Dim yArrayList As New List(Of Single())
@@ -265,11 +265,11 @@ Friend Class ucFMRSweep
                 ' subset then takes the next consecutive number.
                 If Subsnum < 0 Then Subsnum = CShort(RowIDX - 1)
                 For subsindex = 0 To yArrayList.Count - 1
-                    PlotSubset(grfResults, Subsnum, rsltnet, xArray, yArrayList(subsindex), (OwnerTest.colResults.Count > 1), flagLastSubset, redrawscreen, SubsetRsltCrossRef2)
+                    PlotSubset(grfResults, Subsnum, rsltnet, xArray, yArrayList(subsindex), (OwnerTest.colResults.Count > 1), plottedSubset, redrawscreen, SubsetRsltCrossRef2)
                     subsLabel = labels(subsindex)
                     ' rsltNum_0 is 0 for the newest result and rises for older ones, so the newest
                     ' result picks the first vivid color.
-                    DecorateSubset(grfResults, OwnerTest.colResults.Count - (1 + rsltIDX), RowIDX, flagLastSubset, Subsnum, subsLabel)
+                    DecorateSubset(grfResults, OwnerTest.colResults.Count - (1 + rsltIDX), RowIDX, plottedSubset, Subsnum, subsLabel)
                     Subsnum += 1
                 Next
                 .PeString.YAxisLabel = rsltnet.Results.Rows(RowIDX)(0).ToString
@@ -345,7 +345,7 @@ Friend Class ucFMRSweep
         Try
             If dgv.CurrentCell.OwningColumn Is colSwParameter Then
                 Dim cmb As dgvEditControl = e.Control
-                Dim idx As Short, smptr As String
+                Dim idx As Short, paramName As String
                 ' The suggestion list is rebuilt on every edit, so it follows the current stress
                 ' parameter settings.
                 cmb.Items.Clear()
@@ -353,10 +353,10 @@ Friend Class ucFMRSweep
                 cmb.Items.Add("Read Bias (mA/mV)")
                 For idx = 0 To qst.CustomStressParameters.CountStress()
                     If qst.CustomStressParameters.IsExternal(idx) Then
-                        smptr = qst.CustomStressParameters.GetName(idx)
+                        paramName = qst.CustomStressParameters.GetName(idx)
                         ' Disabled external stress parameters are still listed, but in brackets.
-                        If Not qst.CustomStressParameters.IsEnabled(idx) Then smptr = "[" & smptr & "]"
-                        cmb.Items.Add(smptr)
+                        If Not qst.CustomStressParameters.IsEnabled(idx) Then paramName = "[" & paramName & "]"
+                        cmb.Items.Add(paramName)
                     End If
                 Next
                 cmb = Nothing
@@ -372,27 +372,27 @@ Friend Class ucFMRSweep
     End Sub
 
     Private Sub showrowhint(ByVal i As Integer)
-        Dim csvtext As String
-        csvtext = "-"
+        Dim hintText As String
+        hintText = "-"
         ' Once results exist, the hint is the first column of row i in the first result. Before
         ' that, fixed names describe the seven rows.
         If OwnerTest.colResults.Count > 0 Then
             If i < OwnerTest.colResults(0).Results.Rows.Count Then
-                csvtext = OwnerTest.colResults(0).Results.Rows(i)(0).ToString
+                hintText = OwnerTest.colResults(0).Results.Rows(i)(0).ToString
             End If
         ElseIf i < cmbPlotOpt.Items.Count Then
             Select Case i
-                Case 0 : csvtext = "Max Peak Frequency (GHZ)"
-                Case 1 : csvtext = "Max Peak Amplitude"
-                Case 2 : csvtext = "Max Peak Resonance Width"
-                Case 3 : csvtext = "2nd Peak Frequency (GHZ)"
-                Case 4 : csvtext = "2nd Peak Amplitude"
-                Case 5 : csvtext = "2nd Peak Resonance Width"
-                Case 6 : csvtext = "MR Resistance"
-                Case Else : csvtext = "---"
+                Case 0 : hintText = "Max Peak Frequency (GHZ)"
+                Case 1 : hintText = "Max Peak Amplitude"
+                Case 2 : hintText = "Max Peak Resonance Width"
+                Case 3 : hintText = "2nd Peak Frequency (GHZ)"
+                Case 4 : hintText = "2nd Peak Amplitude"
+                Case 5 : hintText = "2nd Peak Resonance Width"
+                Case 6 : hintText = "MR Resistance"
+                Case Else : hintText = "---"
             End Select
         End If
-        lblPlotColumn.Text = csvtext
+        lblPlotColumn.Text = hintText
     End Sub
 
     ''' <summary>
@@ -410,12 +410,12 @@ Friend Class ucFMRSweep
         With grf
             .PeString.SubsetLabels(OverallSubset) = subsLabel
             If grf Is grfResults Then
-                Dim skip As Integer
+                Dim colorSteps As Integer
                 ' This reads the second sweep row, so Sweep must hold at least two rows here. Its
                 ' run count sets the color gradient span, and the span is kept at 1 or more.
-                skip = OwnerTest.Sweep(1).RunSequence.Count
-                If skip <= 0 Then skip = 1
-                subsetColor = ColorTransform.CreateSubsetColor(VividColors(rsltNum_0 Mod VividColors.Length), skip, PlottedSubset, False)
+                colorSteps = OwnerTest.Sweep(1).RunSequence.Count
+                If colorSteps <= 0 Then colorSteps = 1
+                subsetColor = ColorTransform.CreateSubsetColor(VividColors(rsltNum_0 Mod VividColors.Length), colorSteps, PlottedSubset, False)
                 .PePlot.SubsetLineTypes(OverallSubset) = Gigasoft.ProEssentials.Enums.LineType.MediumSolid
             Else
                 ' shouldn't need this...
@@ -430,13 +430,13 @@ Friend Class ucFMRSweep
                 .PePlot.Methods(OverallSubset) = GetPlottingMethod(1 + rsltNum_0, ColumnSelection)
             End If
 
-            Dim subsetIDX As Integer
-            subsetIDX = PlottedSubset
+            Dim legendSlot As Integer
+            legendSlot = PlottedSubset
             ' Legend slots are capped at 0..5. Subsets above 5 alternate into slots 4 and 5 by
             ' parity, so 6 goes to 4, 7 to 5 and 8 to 4. Later subsets overwrite earlier ones in
             ' those two slots.
-            If subsetIDX > 5 Then subsetIDX = 4 + (PlottedSubset And 1)
-            .PeLegend.SubsetsToLegend(subsetIDX) = OverallSubset
+            If legendSlot > 5 Then legendSlot = 4 + (PlottedSubset And 1)
+            .PeLegend.SubsetsToLegend(legendSlot) = OverallSubset
             .PeData.RandomSubsetsToGraph(PlottedSubset) = OverallSubset
         End With
 

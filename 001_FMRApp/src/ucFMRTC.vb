@@ -263,21 +263,21 @@ Friend Class ucFMRTC
 
     Protected Overrides Function LookUpSelResultHighlight(ByVal r As Integer, ByVal dtcol As Integer) As PointF()
         Dim ptlist As List(Of PointF) = New List(Of PointF)
-        Dim rowIDX As Integer, subIDX As Integer, y As Integer
-        y = SubsetPoints(r)
+        Dim subsetIDX As Integer, pointIDX As Integer, pointCount As Integer
+        pointCount = SubsetPoints(r)
         ' Columns past the point count belong to the reverse sweep, which sits in the next row
         ' with its points mirrored. With 10 points, column 11 maps to row r+1, index 9, and column
         ' 20 to index 0. Forward columns 1 to 10 map to indexes 0 to 9 of row r.
-        If dtcol > y Then
+        If dtcol > pointCount Then
             'is reverse 
-            rowIDX = r + 1
-            subIDX = 2 * y - dtcol
+            subsetIDX = r + 1
+            pointIDX = 2 * pointCount - dtcol
         Else
-            rowIDX = r
-            subIDX = dtcol - 1
+            subsetIDX = r
+            pointIDX = dtcol - 1
         End If
 
-        ptlist.Add(New PointF(grfResults.PeData.X(rowIDX, subIDX), grfResults.PeData.Y(rowIDX, subIDX)))
+        ptlist.Add(New PointF(grfResults.PeData.X(subsetIDX, pointIDX), grfResults.PeData.Y(subsetIDX, pointIDX)))
         If ptlist.Count = 0 Then Return Nothing
         Return ptlist.ToArray
     End Function
@@ -290,15 +290,15 @@ Friend Class ucFMRTC
             If grf Is grfdata Then
                 OwnerTest.GetSeriesColor(rsltNum_0 + 1, ColumnSelection, c, lTyp)
             Else
-                Dim BgColors As Color() = New Color() {Color.Red, Color.Maroon, Color.Purple, Color.DeepPink}
-                Dim FgColors As Color() = New Color() {Color.Lime, Color.Green, Color.LightGreen, Color.GreenYellow}
+                Dim ForwardColors As Color() = New Color() {Color.Red, Color.Maroon, Color.Purple, Color.DeepPink}
+                Dim ReverseColors As Color() = New Color() {Color.Lime, Color.Green, Color.LightGreen, Color.GreenYellow}
                 ' Selections below 3 get red shades and later ones get green, matching the Forward
                 ' (red) and Reverse (lime) legend entries set in RunTimeInit. The result number
                 ' cycles through four shades, so zero-based result 4 reuses the shade of result 0.
                 If ColumnSelection < 3 Then
-                    c = BgColors(rsltNum_0 Mod BgColors.Length)
+                    c = ForwardColors(rsltNum_0 Mod ForwardColors.Length)
                 Else
-                    c = FgColors(rsltNum_0 Mod FgColors.Length)
+                    c = ReverseColors(rsltNum_0 Mod ReverseColors.Length)
                 End If
                 lTyp = 9
             End If
@@ -323,7 +323,7 @@ Friend Class ucFMRTC
 
     Public Overrides Sub AddStatSubset(ByVal ColResultsCount As Integer, ByVal RowIDX As Integer, ByVal CycleIDX As Integer, ByVal Subsnum As Integer, ByVal subsLabel As String)
         Dim subsidx As Integer
-        Dim plotRawFlag As Boolean
+        Dim redrawscreen As Boolean
         Dim XVals As Single() = Nothing
         Dim YVals As Single() = Nothing
         Try
@@ -347,7 +347,7 @@ Friend Class ucFMRTC
                 End If
                 ' A negative Subsnum takes the row position, so row 1 becomes subset 0.
                 If Subsnum < 0 Then Subsnum = CShort(RowIDX - 1)
-                PlotSubset(grfResults, Subsnum, aResult, XVals, YVals, OwnerTest.colResults.Count > 1, subsidx, plotRawFlag, SubsetRsltCrossRef2)
+                PlotSubset(grfResults, Subsnum, aResult, XVals, YVals, OwnerTest.colResults.Count > 1, subsidx, redrawscreen, SubsetRsltCrossRef2)
 
 
                 .PeString.SubsetLabels(subsidx) = subsLabel
@@ -369,8 +369,8 @@ Friend Class ucFMRTC
                 ' This passes ColResultsCount - 1 as the zero-based result number, so the colours
                 ' follow the list box order rather than the colResults order.
                 DecorateSubset(grfResults, OwnerTest.colResults.Count - 1 - resultcalcIDX, RowIDX, subsidx, Subsnum, subsLabel)
-                plotRawFlag = True
-                If plotRawFlag Then
+                redrawscreen = True
+                If redrawscreen Then
                     With .PeFunction
                         .ReinitializeResetImage()
                     End With

@@ -436,28 +436,28 @@ Friend Class ucRPLStab
         Dim noFreqs = noofcolumns - extraColumns - 1
         Dim dataColIdx As Integer
         Dim colname As String
-        Dim fieldPart As String ' frequency part
+        Dim xPart As String
         ' Split the string if it contains space
         Dim strs() As String
-        Dim vals As New List(Of Single)
+        Dim xValues As New List(Of Single)
         Dim YVals1 As New List(Of Single)
         ' The X value is the number before the first space in each data column name. A name
         ' starting "2.4 " gives X = 2.4.
         For dataColIdx = 8 To rslt.Results.Columns.Count - 1
             colname = rsltTbl.Columns.Item(dataColIdx).ColumnName
             strs = colname.Split(CChar(" "))
-            fieldPart = strs(0)
+            xPart = strs(0)
             ' A DBNull ends the loop before its X is added, so xVals and YVals stay the same length.
             If IsDBNull(rsltTbl.Rows(rowIDX).Item(dataColIdx)) Then
                 Exit For
             Else
-                vals.Add(Single.Parse(fieldPart))
+                xValues.Add(Single.Parse(xPart))
                 YVals1.Add(CSng(rsltTbl.Rows(rowIDX).Item(dataColIdx)))
             End If
         Next
 
 
-        xVals = vals.ToArray
+        xVals = xValues.ToArray
         YVals = YVals1.ToArray
         ' The row header is returned as the subset name.
         Return rsltTbl.Rows(rowIDX).Item(0).ToString

@@ -330,7 +330,7 @@ Friend Class ucSFT
         ByVal subsLabel As String)
 
         Dim outcolor As Color
-        Dim outltype As Integer, tempcode As Integer
+        Dim outltype As Integer, legendSlot As Integer
         With grf
             .PeString.SubsetLabels(OverallSubset) = subsLabel
             ' GetSeriesColor takes a 1-based result number, while rsltNum_0 is 0-based.
@@ -347,14 +347,14 @@ Friend Class ucSFT
                 .PePlot.Option.SortPlotMethods = False
                 .PePlot.Methods(OverallSubset) = GetPlottingMethod(1 + rsltNum_0, ColumnSelection)
             End If
-            tempcode = PlottedSubset
+            legendSlot = PlottedSubset
             ' Only legend slots 0 to 5 are used. Past 5, even plotted subsets go to slot 4 and odd
             ' ones to slot 5 (6 gives 4, 7 gives 5, 8 gives 4), so later subsets overwrite those
             ' two slots.
-            If tempcode > 5 Then
-                tempcode = 4 + (PlottedSubset And 1)
+            If legendSlot > 5 Then
+                legendSlot = 4 + (PlottedSubset And 1)
             End If
-            .PeLegend.SubsetsToLegend(tempcode) = OverallSubset
+            .PeLegend.SubsetsToLegend(legendSlot) = OverallSubset
             .PeData.RandomSubsetsToGraph(PlottedSubset) = OverallSubset
         End With
     End Sub
