@@ -58,7 +58,6 @@ Public Class clsFieldControl
         Dim SavedFieldSetting As FieldSetting
         Dim savedXY As Single
         Dim savedXZ As Single
-        Dim retval As FieldSetting
         ' Without hardware the default FieldSetting is returned, with NotNull False, so
         ' RestoreFieldAngle ignores it.
         If (FC Is Nothing) Then Exit Function
@@ -90,8 +89,7 @@ Public Class clsFieldControl
         FldCntrl.UseLocalFieldOutput = True
         FC.SetFieldandAngle(fscale * FieldMagn, XYAngle, XZAngle)
         CheckField(FieldMagn, testID)
-        retval = SavedFieldSetting
-        Return retval
+        Return SavedFieldSetting
     End Function
     Public Sub RestoreFieldAngle(ByRef savedFS As FieldSetting)
         Dim fscale As Int16
@@ -167,12 +165,12 @@ Public Class clsFieldControl
     End Property
     ReadOnly Property MinAngle() As Single
         Get
-            Return CSng(FC.MinAngle)
+            Return FC.MinAngle
         End Get
     End Property
     ReadOnly Property MaxAngle() As Single
         Get
-            Return CSng(FC.MaxAngle)
+            Return FC.MaxAngle
         End Get
     End Property
     Public Function MaxField(ByRef XYAngle As Single, ByRef XZAngle As Single) As Single

@@ -103,11 +103,9 @@ Public Class ClsFilterSettings
     ''' </summary>
     Public Sub SetDBase(ByVal NewDBase As String, Optional ByVal rsPrefix As String = "")
         Dim pStr As OleDbConnectionStringBuilder
-        Dim cmd As OleDbCommand
         RecordSetPrefix = rsPrefix
         Try
             pStr = New OleDbConnectionStringBuilder
-            cmd = New OleDbCommand
 
             If (NewDBase = "") Then
                 dbPtr = Nothing
@@ -216,13 +214,13 @@ Public Class ClsFilterSettings
             ' Only the absolute value is kept, so a gain of -3 is saved as "3".
             Call SaveFMRSetting(RecordSetPrefix & "SA", "DefaultACGain", CStr(Math.Abs(DefACGain)))
             Call SaveFMRSetting(RecordSetPrefix & "SA", "ShownAmpUnit", AmpUnit)
-            Call SaveFMRSetting(RecordSetPrefix & "SA", "SubtractOffset", CStr(CShort(CBool(SubtractOffset))))
-            Call SaveFMRSetting(RecordSetPrefix & "SA", "FineScanPeak", CStr(CShort(CBool(FineScanPeak))))
+            Call SaveFMRSetting(RecordSetPrefix & "SA", "SubtractOffset", CStr(CShort(SubtractOffset)))
+            Call SaveFMRSetting(RecordSetPrefix & "SA", "FineScanPeak", CStr(CShort(FineScanPeak)))
             Call SaveFMRSetting(RecordSetPrefix & "SA", "FineScanRangeMHz", CStr(FineScanRangeMhz))
-            Call SaveFMRSetting(RecordSetPrefix & "SA", "SubtractBiasOFf", CStr(CShort(CBool(subtractbiasoff))))
+            Call SaveFMRSetting(RecordSetPrefix & "SA", "SubtractBiasOFf", CStr(CShort(subtractbiasoff)))
             Call SaveFMRSetting("SA", "AnalyzerToUse", CStr(SpectrumAnalyzer))
             Call SaveFMRSetting("SA", "AnalyzerSettingsToShow", CStr(SpectrumSettingsToShow))
-            Call SaveFMRSetting("Filtering", "SkipProcessing", CStr(CShort(CBool(SkipProcessing))))
+            Call SaveFMRSetting("Filtering", "SkipProcessing", CStr(CShort(SkipProcessing)))
 
         Catch ex As Exception
             Call ExceptionHandler(ex, ErrModID, "StoreSettings")

@@ -108,7 +108,6 @@ Public Class clsResultsDefinition
                             colResultNames.Add(New Quasi97.ResultName(UserResults(i).Prefix + " " + ResultName))
                         Next
                     Else
-                        ResultName = UserResults(i).ResultType
                         colResultNames.Add(New Quasi97.ResultName(UserResults(i).Prefix))
                     End If
                 End If
@@ -134,7 +133,6 @@ Public Class clsResultsDefinition
                                    ByVal RsltName As String, _
                                    ByVal rsltValue As String, _
                                    ByVal Cycle As Short) As Integer
-        Dim rtn As Integer = -1
         Dim nri As NatResultItem
         Dim rstname As String
 
@@ -150,7 +148,7 @@ Public Class clsResultsDefinition
             ' instead of being dropped. Only a disabled optional result returns -1 below.
             rstname = ""
         Else
-            Return rtn
+            Return -1
         End If
         Return rslt.AddResult(rstname, rsltValue, Cycle)
 
@@ -348,10 +346,8 @@ Public Class clsResultsDefinition
 
     Public Sub SetDBase(ByVal NewDBase As String)
         Dim OleDbConnStrBldr As OleDbConnectionStringBuilder
-        Dim cmd As OleDbCommand
         Try
             OleDbConnStrBldr = New OleDbConnectionStringBuilder
-            cmd = New OleDbCommand
             ' An empty path sets the connection to Nothing. Restore and Delete then do nothing,
             ' and Store shows a message instead.
             If NewDBase = "" Then

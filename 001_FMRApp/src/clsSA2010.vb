@@ -212,7 +212,7 @@ Public Class clsSA2010
 
     Public Sub Initialize(ByRef hopt As Quasi97.clsHardwareOption)
         ' مقدار دهی برای مینی سه و سایر حالت ها
-        Dim i, NumDevices As Short
+        Dim i As Short
         Dim tempdev As Object
 
         Try
@@ -468,14 +468,12 @@ Public Class clsSA2010
 
             Dim i As Short
             Dim Devices As Object
-            Dim Freq3() As Double
             Dim CalMatrix(,) As Double
             Dim ResponseRead As Boolean
 
             If (FMRHDW Is Nothing) Then Exit Sub
 
 
-            ReDim Freq3(0)
             ReDim CalMatrix(0, 0)
 
             Dim HWOption As Object = qst.HOptionManager.GetPointerByFunction("FMR")

@@ -38,14 +38,13 @@ Module fmrCalc
             Dim tmpar() As Double
             ArrayCopy(filteredData, tmpar)
 
-            Dim LastStripLoc As Short
             ' The three calls must run in this order. Each marks its section and all sections
             ' before it with -1 in PeakWeights, so the next call picks a later section. A call
             ' that finds no positive weight leaves its four outputs at 0. tmpar is a copy because
             ' each call overwrites fitted samples in it.
-            LastStripLoc = StripPeakdF(PeakWeights, PeakLocs, pkIDX, rslt.pkweight1, rslt.MaxPeakAmp, rslt.MaxFreq, rslt.maxpw50, tmpar)
-            LastStripLoc = StripPeakdF(PeakWeights, PeakLocs, pkIDX, rslt.pkweight2, rslt.Max2Amp, rslt.Max2Freq, rslt.max2pw50, tmpar)
-            LastStripLoc = StripPeakdF(PeakWeights, PeakLocs, pkIDX, rslt.pkweight3, rslt.Max3Amp, rslt.Max3Freq, rslt.max3pw50, tmpar)
+            StripPeakdF(PeakWeights, PeakLocs, pkIDX, rslt.pkweight1, rslt.MaxPeakAmp, rslt.MaxFreq, rslt.maxpw50, tmpar)
+            StripPeakdF(PeakWeights, PeakLocs, pkIDX, rslt.pkweight2, rslt.Max2Amp, rslt.Max2Freq, rslt.max2pw50, tmpar)
+            StripPeakdF(PeakWeights, PeakLocs, pkIDX, rslt.pkweight3, rslt.Max3Amp, rslt.Max3Freq, rslt.max3pw50, tmpar)
 
             ' Options 1 to 3 replace the module's AmpData with filtered, derivative or fitted
             ' data, so later readers of AmpData no longer see the raw spectrum. Any other value
@@ -68,7 +67,7 @@ Module fmrCalc
         CalcMarker = 0
         Try
             'Get the index corresponding to rsltParameter
-            Dim targetValue As Double = CDbl(Val(rsltParameter))
+            Dim targetValue As Double = Val(rsltParameter)
             'Use binary search as the array is sorted
             Dim leftVal As Integer = 0
             ' UBound of a 2-D array gives the last row. Column 0 must be in ascending frequency
@@ -156,7 +155,7 @@ Module fmrCalc
 
             ' The kernel is about 10 sigma long in samples and forced odd so it has a centre.
             ' Example: sigma 2 and spacing 0.5 give 40, made 41, with halfLen 20.
-            If npts Mod 2 = 0 Then npts += CShort(1)   ' always odd
+            If npts Mod 2 = 0 Then npts += 1   ' always odd
             Dim halfLen As Short = CShort((npts - 1) >> 1)
 
             Dim GCoeffs(npts - 1) As Double, SumOfCoeffs As Double = 0
@@ -180,7 +179,7 @@ Module fmrCalc
             Dim jj As Int16 = 1
             For ii = halfLen + 1 To UBound(a)
                 a(ii) = AData(jj)
-                jj += CShort(1)
+                jj += 1
             Next
 
             ReDim filteredar(UBound(AData))
@@ -192,7 +191,7 @@ Module fmrCalc
                 index = CShort(ii)
                 For kk = 0 To UBound(GCoeffs)
                     filteredar(ii) = filteredar(ii) + GCoeffs(kk) * a(index)
-                    index += CShort(1)
+                    index += 1
                 Next
                 filteredar(ii) = filteredar(ii) / SumOfCoeffs
             Next
@@ -204,7 +203,7 @@ Module fmrCalc
                 index = CShort(ii - halfLen)
                 For kk = 0 To UBound(GCoeffs)
                     filteredar(ii) = filteredar(ii) + GCoeffs(kk) * AData(index)
-                    index += CShort(1)
+                    index += 1
                 Next
                 filteredar(ii) = filteredar(ii) / SumOfCoeffs
             Next
@@ -218,14 +217,14 @@ Module fmrCalc
             index = CShort(UBound(AData) - 1)
             For ii = UBound(a) - halfLen - 1 To 0 Step -1
                 a(ii) = AData(index)
-                index -= CShort(1)
+                index -= 1
             Next
             For ii = UBound(filteredar) - halfLen + 1 To UBound(filteredar)
                 filteredar(ii) = 0
                 index = CShort(halfLen - (UBound(filteredar) - ii) + 1)
                 For kk = 0 To UBound(GCoeffs)
                     filteredar(ii) = filteredar(ii) + GCoeffs(kk) * a(index)
-                    index += CShort(1)
+                    index += 1
                 Next
                 filteredar(ii) = filteredar(ii) / SumOfCoeffs
             Next
@@ -260,7 +259,7 @@ Module fmrCalc
                         PeakLocs(pkIDX) = MiniLoc
                         PeakWeights(pkIDX) = MiniWeight
                     End If
-                    pkIDX += CShort(1)
+                    pkIDX += 1
                     MiniWeight = 0
                     MiniLoc = CShort(iter)
                 End If
@@ -315,11 +314,11 @@ Module fmrCalc
             Dim fqAr(1) As Double
             HalfMaxright = MaxLoc - 1
             Do
-                HalfMaxright += CShort(1)
+                HalfMaxright += 1
             Loop Until Fitteddata(HalfMaxright) < HalfMaxVal Or HalfMaxright >= rightEdge
             HalfMaxLeft = MaxLoc + 1
             Do
-                HalfMaxLeft -= CShort(1)
+                HalfMaxLeft -= 1
             Loop Until Fitteddata(HalfMaxLeft) < HalfMaxVal Or HalfMaxLeft <= leftEdge
             'fit a Gaussian between the half max points
             Dim rsltIDX As Short = 0
@@ -331,7 +330,7 @@ Module fmrCalc
                 For jjj = HalfMaxLeft To HalfMaxright
                     myAr(rsltIDX) = FreqData(jjj)
                     fqAr(rsltIDX) = Fitteddata(jjj)
-                    rsltIDX += CShort(1)
+                    rsltIDX += 1
                 Next
                 Dim solnt(2) As Double
                 solnt(0) = Fitteddata(MaxLoc)
@@ -399,7 +398,7 @@ Module fmrCalc
             Dim fqAr(1) As Double
             HalfMaxright = MaxLoc - 1
             Do
-                HalfMaxright += CShort(1)
+                HalfMaxright += 1
             Loop Until Fitteddata(HalfMaxright) < HalfMaxVal Or HalfMaxright >= rightEdge
             halfmaxfreq_right = 0
             'make sure there is a point before and after HalfMaxright
@@ -415,7 +414,7 @@ Module fmrCalc
             End If
             HalfMaxLeft = MaxLoc + 1
             Do
-                HalfMaxLeft -= CShort(1)
+                HalfMaxLeft -= 1
             Loop Until Fitteddata(HalfMaxLeft) < HalfMaxVal Or HalfMaxLeft <= leftEdge
             halfmaxfreq_left = 0
             'make sure there is a point after HalfMaxLeft
@@ -436,7 +435,7 @@ Module fmrCalc
                 For iter = MaxLoc To HalfMaxright
                     myAr(jjj) = FreqData(iter)
                     fqAr(jjj) = Fitteddata(iter)
-                    jjj += CShort(1)
+                    jjj += 1
                 Next
                 RegressionLin(myAr(0), fqAr(0), jjj, xdi, xdt, r)
                 ReDim myAr(MaxLoc - HalfMaxLeft)
@@ -445,7 +444,7 @@ Module fmrCalc
                 For iter = HalfMaxLeft To MaxLoc
                     myAr(jjj) = FreqData(iter)
                     fqAr(jjj) = Fitteddata(iter)
-                    jjj += CShort(1)
+                    jjj += 1
                 Next
                 RegressionLin(myAr(0), fqAr(0), jjj, Intrcpt1, slope1, r)
                 If xdt - slope1 <> 0 And slope1 > 0 And xdt < 0 Then
@@ -499,7 +498,7 @@ Module fmrCalc
             Dim halfvaluefactor As Single
             Select Case gFMRSettings.AmpUnit
                 Case "nV", "nV^2"
-                    halfvaluefactor = CSng(0.5)
+                    halfvaluefactor = 0.5
                 Case "dB"
                     ' 10*|log10(0.5)| is about 3.0103, the dB drop of half power. For any other
                     ' AmpUnit the factor stays 0 and HalfMaxVal falls to the section minimum.
@@ -596,7 +595,7 @@ Module fmrCalc
                     regPoints(nPts) = (FreqData(iter))
                     regAmps(nPts) = (Fitteddata(iter))
                     iter -= 1
-                    nPts += CShort(1)
+                    nPts += 1
                 Loop Until nPts > spreadFactor \ 2 Or iter < MaxLoc
                 RightFitRange(0) = (iter + 1)
                 iter = HalfMaxright
@@ -604,7 +603,7 @@ Module fmrCalc
                     regPoints(nPts) = (FreqData(iter))
                     regAmps(nPts) = (Fitteddata(iter))
                     iter += 1
-                    nPts += CShort(1)
+                    nPts += 1
                 Loop Until nPts >= spreadFactor Or iter > rightEdge
                 RightFitRange(1) = (iter - 1)
                 If nPts > 2 Then
@@ -629,7 +628,7 @@ Module fmrCalc
                     regPoints(nPts) = (FreqData(iter))
                     regAmps(nPts) = (Fitteddata(iter))
                     iter += 1
-                    nPts += CShort(1)
+                    nPts += 1
                 Loop Until nPts > spreadFactor \ 2 Or iter > MaxLoc
                 LeftFitRange(1) = (iter - 1)
                 iter = HalfMaxLeft
@@ -637,7 +636,7 @@ Module fmrCalc
                     regPoints(nPts) = (FreqData(iter))
                     regAmps(nPts) = (Fitteddata(iter))
                     iter -= 1
-                    nPts += CShort(1)
+                    nPts += 1
                 Loop Until nPts >= spreadFactor Or iter < leftEdge
                 LeftFitRange(0) = (iter + 1)
                 If nPts > 2 Then
@@ -649,9 +648,9 @@ Module fmrCalc
             If HalfMaxright - HalfMaxLeft > 3 Then
                 ReDim regPoints(HalfMaxright - HalfMaxLeft)
                 ReDim regAmps(UBound(regPoints))
-                nPts = CShort(-1)
+                nPts = -1
                 For iter = HalfMaxLeft To HalfMaxright
-                    nPts += CShort(1)
+                    nPts += 1
                     regPoints(nPts) = (FreqData(iter))
                     regAmps(nPts) = (Fitteddata(iter))
                 Next
@@ -803,25 +802,23 @@ Module fmrCalc
     End Sub
     Public Sub ImportData(ByRef FreqData() As Double, ByRef AmpData() As Double, ByRef FileName As String)
         Dim co As Int32
-        Dim fileReader As String = FileName
         Try
             Dim Line As String
             co = 0
             'First read to find the number of lines
-            Using Reader As New StreamReader(fileReader)
+            Using Reader As New StreamReader(FileName)
                 While Not Reader.EndOfStream
                     Line = Reader.ReadLine()
                     co += 1
                 End While
             End Using
 
-            ReDim FreqData(co)
             ReDim FreqData(co - 1)
             ' An empty file gives arrays with no elements (upper bound -1).
             ReDim AmpData(co - 1)
             Dim strsplit() As String
             co = 0
-            Using Reader As New StreamReader(fileReader)
+            Using Reader As New StreamReader(FileName)
                 While Not Reader.EndOfStream
                     Line = Reader.ReadLine()
                     ' Each line must be "frequency,amplitude". A blank or single-field line throws

@@ -194,11 +194,8 @@ Module modMain
 
         Dim i, maprow As Integer, indarr(), signalstr As String
         Dim minamp As Double
-        Dim PrevAmpSetting As String
         '***********************************************
-        PrevAmpSetting = gFMRSettings.AmpUnit
-
-        Select Case PrevAmpSetting
+        Select Case gFMRSettings.AmpUnit
             Case "nV"
             Case "dB"
                 ' minamp is compared in raw units before each value is converted. The dB value is
@@ -304,7 +301,7 @@ Module modMain
         Else
             delim = Left(sDelim, 1)
         End If
-        pos = CShort(InStr(sLine, delim))
+        pos = InStr(sLine, delim)
         If pos <> 0 Then
             token = Left(sLine, pos - 1)
             rest = Right(sLine, Len(sLine) - pos)
@@ -331,7 +328,7 @@ Module modMain
         Else
             ' The host's return value is cast back to MsgBoxResult, so callers can test it the
             ' same way on either path.
-            ret = CType(qst.UserMsgBox(Prompt, CInt(style), title, 0), MsgBoxResult)
+            ret = CType(qst.UserMsgBox(Prompt, style, title, 0), MsgBoxResult)
         End If
         Return ret
     End Function
@@ -387,7 +384,6 @@ Module modMain
 
     Public Function SetfromVariantArray(ByRef sourceAr(,) As Double, ByRef targetDT As DataTable) As Short
         Dim i, j As Integer
-        SetfromVariantArray = -1
 
         ' A missing table is left alone and still returns 0, the same as success.
         If targetDT Is Nothing Then Return 0
@@ -493,7 +489,6 @@ Module modMain
         Dim curSubset As Integer
         With grf
 
-            curSubset = -1
             ' Results are matched by reference, not by value. A result seen before reuses the
             ' subset index it got the first time.
             curSubset = SubsetRsltCrossRef.FindIndex(Function(r) r Is rslt)

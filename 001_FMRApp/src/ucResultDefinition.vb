@@ -146,8 +146,6 @@ Public Class ucResultDefinition
                 For Each typeItem In ownerObj.ResultTypes.Keys
                     cmb.Items.Add(typeItem)
                 Next
-
-                cmb = Nothing
             End If
 
         Catch ex As Exception
