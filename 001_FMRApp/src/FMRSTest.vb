@@ -193,15 +193,13 @@ Public Class FMRSTest
             rtn2.AddInfo(Me, swatch.ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
             If Not AbortTest Then
                 RaiseNewInfoAvailable()
-                Dim CycNum As Integer
-                RaiseNewResultsAvailable(New Integer() {CycNum})
+                RaiseNewResultsAvailable(New Integer() {0})
 
                 If Not qst.QuasiParameters.ProductionMode Then
                     qst.QuasiParameters.LogResults(Me, 1, 1, 1, True)
                 End If
             End If
 
-            Dim NumAvg As Integer = CInt(gFMRSettings.diagShowAll)
 
 
         Catch ex As Exception
@@ -212,9 +210,8 @@ Public Class FMRSTest
     End Sub
 
     Private Sub CalculateUserResults(ByRef rslt As ResultNet, ByRef cyclenum As Short)
-        Dim StartF As Double
+        Dim usrValue As Double
         Dim ExtraParms As String
-        Dim z As Double
         Dim i As Short
 
         Dim data(,) As Double = Nothing
@@ -227,7 +224,7 @@ Public Class FMRSTest
                 data(i, 1) = data(i, cyclenum)
             Next
 
-            For i = CType(0, Short) To CType(usrResults.Count - 1, Short)
+            For i = 0 To CType(usrResults.Count - 1, Short)
 
                 ' Disabled user results are skipped and add nothing for this cycle.
                 If usrResults.Item(i).Enable = False Then GoTo nextITEM
@@ -236,28 +233,22 @@ Public Class FMRSTest
                     Case myRsType.marker
                         With usrResults.Item(i)
                             ExtraParms = .ResultParameters
-                            z = fmrCalc.CalcMarker(data, ExtraParms)
+                            usrValue = fmrCalc.CalcMarker(data, ExtraParms)
                             ' Written back so that any change the calculation makes to the
                             ' parameter string is kept with the result definition.
                             .ResultParameters = ExtraParms
                         End With
-
-                        StartF = z
                     Case myRsType.intnoise
                         With usrResults.Item(i)
                             ExtraParms = .ResultParameters
-                            z = fmrCalc.CalcIntegralNoise(data, ExtraParms)
+                            usrValue = fmrCalc.CalcIntegralNoise(data, ExtraParms)
                             .ResultParameters = ExtraParms
                         End With
 
-                        StartF = z
-
                 End Select
-                rslt.AddResult(usrResults.Item(i).Prefix, StartF, cyclenum, False)
+                rslt.AddResult(usrResults.Item(i).Prefix, usrValue, cyclenum, False)
 nextITEM:
             Next
-
-            usrResults = Nothing
 
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "CalculateUserResults")
@@ -281,13 +272,12 @@ nextITEM:
         Dim reg_fI As Single
         Dim RsltSet As Quasi97.ResultNet
         Dim ModeSave As clsFieldControl.FieldSetting
-        Dim savedDualChanMode As Short
+        Dim savedDualChanMode As Boolean
         Dim swatch As New CStopWatchMM
-        Dim xmlSA As clsSA2010
 
         Try
             'ID#5051
-            savedDualChanMode = CShort(qst.Hardware.DualChanMode)
+            savedDualChanMode = qst.Hardware.DualChanMode
             ' Exits before touching the analyzer, field or stresses.
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
 
@@ -300,9 +290,7 @@ nextITEM:
             swatch.Reset()
 
             'Check if calibration file is loaded. If not try loading it.
-            xmlSA = SA
-
-            If xmlSA.CheckCalibration(0) <> 0 Then Exit Sub
+            If SA.CheckCalibration(0) <> 0 Then Exit Sub
 
             If qst.OptionsParameters.AutoClearResults Then Me.ClearResults(False)
 
@@ -454,8 +442,7 @@ nextITEM:
 
             If Not AbortTest Then
                 RaiseNewInfoAvailable()
-                Dim CycNum As Integer
-                RaiseNewResultsAvailable(New Integer() {CycNum})
+                RaiseNewResultsAvailable(New Integer() {0})
 
                 If Not qst.QuasiParameters.ProductionMode Then
                     qst.QuasiParameters.LogResults(Me, 1, 1, 1, True)
@@ -467,7 +454,7 @@ nextITEM:
         Finally
             ' Runs even after an exception, so the dual-channel mode, field, angle and
             ' preconditioning stresses are put back whether or not the sweep finished.
-            qst.Hardware.DualChanMode = CBool(savedDualChanMode)
+            qst.Hardware.DualChanMode = savedDualChanMode
             FldCntrl.RestoreFieldAngle(ModeSave)
             'Remove preconditioning stresses
             If wasPreconditioned Then

@@ -117,13 +117,12 @@ Public Class clsFMRSweep
         Try
             With qst.Hardware
 
-                Dim FldMRR As Short = 10
                 Dim b0 As Single
                 Dim b01 As Single
                 Dim b02 As Single
                 Dim b03 As Single
                 Dim b04 As Single
-                Dim resist As Single = .HReadRes(qst.Hardware.MRChannel, FldMRR, b0, b01, b02, b03, b04)
+                Dim resist As Single = .HReadRes(qst.Hardware.MRChannel, 10, b0, b01, b02, b03, b04)
 
                 Dim locFreqFrom As Single
                 ' The saved range is clamped to the analyzer's limits for this scan only; the
@@ -175,12 +174,6 @@ Public Class clsFMRSweep
 
                 'results column
                 AddNonUnique(rslt.Results.Columns, ResultTag, GetType(System.Single))
-                Dim minmax As Integer = 0
-                For intA As Integer = 0 To UBound(fmrCalc.AmpData)
-                    If fmrCalc.AmpData(minmax) < fmrCalc.AmpData(intA) Then
-                        minmax = intA
-                    End If
-                Next
                 ResultDefs.AddNativeResult(rslt, myNV.MaxF, FMRPts.MaxFreq.ToString("F4"), TotalFlds)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxA, FMRPts.MaxPeakAmp.ToString("F4"), TotalFlds)
                 ResultDefs.AddNativeResult(rslt, myNV.MaxW, FMRPts.maxpw50.ToString("F4"), TotalFlds)

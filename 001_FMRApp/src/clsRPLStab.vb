@@ -266,7 +266,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 ' field after the loop and in Finally.
                 FSett = FldCntrl.SetFieldAndAngle(TestID, mvarfield, mvarXYAngle, 1000000.0F)
                 Dim count As Short
-                count = CShort(0)
+                count = 0
                 For cyc = 1 To mvarcycles
                     If AbortTest Then Exit For
                     ' Each cycle ends at negative field, so every cycle after the first sets the
@@ -459,7 +459,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
             ' Integral noise needs at least two numeric values split by ";". Values past the
             ' second are not checked, so "1;2;3" passes. Invalid input becomes "1;2".
             Case myRsType.IntNoiseN, myRsType.IntNoiseP
-                vals = ParamValue.Split(CType(";", Char))
+                vals = ParamValue.Split(";"c)
                 If UBound(vals) = 0 Then
                     rtnValidFlag = False
                 ElseIf Not IsNumeric(vals(0)) Or Not IsNumeric(vals(1)) Then
@@ -495,7 +495,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                         ' be at least as long as fdata.
                         If DataSet Is Nothing Then
                             ReDim DataSet(UBound(fdata), 1), DataSetNeg(UBound(fdata), 1)
-                            For i = CShort(0) To CShort(UBound(fdata))
+                            For i = 0 To CShort(UBound(fdata))
                                 DataSet(i, 0) = fdata(i) : DataSetNeg(i, 0) = fdata(i)
                                 DataSet(i, 1) = posData(i) : DataSetNeg(i, 1) = negData(i)
                             Next i
@@ -581,7 +581,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 Cycles = CInt(Rdr("Cycles"))
                 ' PlotMode is stored 1-based and held 0-based, and StoreParameters adds the 1
                 ' back. A stored 0 gives -1, which is raised to 0 below.
-                PlotMode = CShort(CShort(Rdr("PlotMode")) - 1S)
+                PlotMode = CShort(Rdr("PlotMode")) - 1S
                 TopPlotPercent = CShort(Rdr("TopPlotPercent"))
 
             End If

@@ -155,8 +155,6 @@ Public Class clsRPLT
 
     Public Overrides Sub RunTest()
         Dim k As Short
-        Dim fstr As String
-        Dim explan As String
         Dim sweepNoise As Double
         Dim dNoise As Double
         Dim posResult As FMRBasicResult(Of Double)
@@ -177,8 +175,7 @@ Public Class clsRPLT
             ' With no head selected the test exits silently with no results.
             If qst.QuasiParameters.CurrentHead = -1 Then Exit Sub
             If Not (SAPresent And FSBPresent) Or LicenseProblemAbort Then
-                explan = "Can Not Run Test, because hardware is not present"
-                MyMesgBox(explan, MsgBoxStyle.OkOnly, "FMRApp")
+                MyMesgBox("Can Not Run Test, because hardware is not present", MsgBoxStyle.OkOnly, "FMRApp")
                 Exit Sub
             End If
             myStopper.Reset()
@@ -192,8 +189,7 @@ Public Class clsRPLT
             qst.Normalization.InitTest(Me.TestID, -1)
             qst.Normalization.GetAdaptParam(TestID, Setup, "", 0)
 
-            fstr = "Running " & TestID
-            SetStatusMessage(fstr)
+            SetStatusMessage("Running " & TestID)
 
             res = New ResultNet
 
@@ -205,7 +201,6 @@ Public Class clsRPLT
             colres.Add("Freq (GHz)", GetType(Single))
             colres.Add("Amp-POS" & Unit, GetType(Single))
             colres.Add("Amp-NEG" & Unit, GetType(Single))
-            colres = Nothing
             If mvarFreqFrom < SA.MinFrequency Then
                 AdjFromFreq = SA.MinFrequency
             Else
@@ -356,7 +351,6 @@ Public Class clsRPLT
                     rslt.AddResult(WrkLst(qx).Prefix, rsltValue, cyclenum, False)
                 End If
             Next
-            WrkLst = Nothing
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "CalculateUserResults")
         End Try

@@ -233,7 +233,6 @@ Public Class clsSFTTest
     Public Overrides Sub RunTest()
         Dim myStpWtch As New Quasi97.CStopWatchMM
         Dim sweepNoise As Double
-        Dim ErrorCode As Short
         Dim mrres As Single
         Dim StartFreq, EndFreq, StepFreq As Single
         Dim j As Short
@@ -319,15 +318,13 @@ Public Class clsSFTTest
             mrres = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
 
             Dim peakResult As FMRBasicResult(Of Double)
-            Dim maxfreqid As FMRBasicResult(Of Integer)
 
             peakResult = New FMRBasicResult(Of Double)
 
-            maxfreqid = New FMRBasicResult(Of Integer)
 
-            maxfreqid.MaxFreq = ResultDefs.AddNativeResult(locresult, myNV.MaxPeakF, 0, 1)
-            maxfreqid.MaxPeakAmp = ResultDefs.AddNativeResult(locresult, myNV.MaxPeakA, 0, 1)
-            maxfreqid.maxpw50 = ResultDefs.AddNativeResult(locresult, myNV.MaxPeakW, 0, 1)
+            ResultDefs.AddNativeResult(locresult, myNV.MaxPeakF, 0, 1)
+            ResultDefs.AddNativeResult(locresult, myNV.MaxPeakA, 0, 1)
+            ResultDefs.AddNativeResult(locresult, myNV.MaxPeakW, 0, 1)
 
 
             ' The setting returned here is restored after the sweep and again in Finally, so the
@@ -335,12 +332,10 @@ Public Class clsSFTTest
             SavedFSet = FldCntrl.SetFieldAndAngle(TestID, 1000000.0F, 1000000.0F, 1000000.0F)
 
             Dim baseline_noise As Double = 0
-            Dim noisect As Integer = 7
 
             ReDim myPts(UBound(genfields))
 
             For j = 0 To UBound(genfields)
-                noisect += 1
                 FldCntrl.SetFieldAndAngle(TestID, genfields(j), mvarXYAngle, 1000000.0F)
                 RunFMRSTest(StartFreq, EndFreq, StepFreq, mvarAverages, mrres, sweepNoise)
                 baseline_noise += sweepNoise
