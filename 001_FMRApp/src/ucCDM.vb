@@ -198,7 +198,7 @@ Friend Class ucCDM
             ' StatsToHide must be set before RefreshStatColumns reads it.
             OwnerTestptr.StatsToHide = qst.OptionsParameters.ExportStatsFromOptions
 
-            InitDefaultTestForm(CType(Me, ucGenericTestForm), pnlMain, Me.pnlParamResult, pnlParams)
+            InitDefaultTestForm(Me, pnlMain, Me.pnlParamResult, pnlParams)
             ' The menu entry and the Result Definition button share the same toggle.
             contextMenuParams.Items.Add("Customize Results", Nothing, AddressOf CustomizeResults)
 

@@ -32,7 +32,6 @@ Friend Class ucFMRS
         Else
             pageControls.Item(0).Dispose()
         End If
-        pageControls = Nothing
     End Sub
 
     Sub CustResultsUpdated(sender As Object, e As EventArgs)

@@ -46,7 +46,6 @@ Friend Class ucFMRSweep
         Else
             ctls.Item(0).Dispose()
         End If
-        ctls = Nothing
     End Sub
     Private _customresultsshown As Boolean = False
     Public Sub CustResultsUpdated(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -206,7 +205,6 @@ Friend Class ucFMRSweep
         Dim xList As List(Of Single)
         Dim yList As List(Of Single)
         Dim subsList As List(Of String)
-        Dim xColumns As Integer
         Dim k As Integer
         Dim colname As String
         Dim xText As String
@@ -214,7 +212,6 @@ Friend Class ucFMRSweep
 
         With rslt.Results
 
-            xColumns = rslt.Results.Columns.Count - 7 - 1
             xList = New List(Of Single)
             yList = New List(Of Single)
             subsList = New List(Of String)
@@ -359,7 +356,6 @@ Friend Class ucFMRSweep
                         cmb.Items.Add(paramName)
                     End If
                 Next
-                cmb = Nothing
             End If
         Catch exc As Exception
             ExceptionHandler(exc, ErrModID, "EditControlShowing")

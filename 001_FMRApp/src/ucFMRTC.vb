@@ -39,7 +39,6 @@ Friend Class ucFMRTC
         Else
             Ctls.Item(0).Dispose()
         End If
-        Ctls = Nothing
     End Sub
 
     Public Sub CustResultsUpdated(ByVal sender As Object, ByVal e As System.EventArgs)
@@ -309,11 +308,6 @@ Friend Class ucFMRTC
                 .PePlot.Methods(OverallSubset) = GetPlottingMethod(rsltNum_0 + 1, ColumnSelection)
             End If
 
-            Dim legendsset As Integer = PlottedSubset
-            If legendsset > 5 Then
-                legendsset = 4 + (PlottedSubset And 1)
-            End If
-
             .PeLegend.SubsetsToLegend(0) = -1
 
             .PeData.RandomSubsetsToGraph(PlottedSubset) = OverallSubset
@@ -398,10 +392,7 @@ Friend Class ucFMRTC
         Dim AxisText As String
         Dim values As String()
         Dim p As Integer
-        Dim cols As Integer
-        Dim colnm As String
         With rslt.Results
-            cols = rslt.Results.Columns.Count - 7 - 1 'this does not count col=0 twice.
             Dim xValues As New List(Of Single)
             Dim yValues As New List(Of Single)
             ' Data columns start at index 8. The first space-separated word of each column name is
@@ -409,8 +400,7 @@ Friend Class ucFMRTC
             ' Reading stops at the first empty cell in the row.
             For p = 8 To .Columns.Count - 1
                 CurCol = .Columns(p).ColumnName 'Number without braces or asterisk.
-                colnm = CStr(CurCol)
-                values = colnm.Split(New [Char]() {" "c})
+                values = CurCol.Split(New [Char]() {" "c})
                 AxisText = values(0)
                 If IsDBNull(.Rows(rowIDX)(p)) Then Exit For
                 xValues.Add(Single.Parse(AxisText))

@@ -290,7 +290,6 @@ Friend Class ucRPLStab
     Protected Overrides Function LookUpSelResultHighlight(r As Integer, dtcol As Integer) As System.Drawing.PointF()
         Dim pch As New List(Of PointF)
         With grfResults
-            Dim rowIDX As Integer = .PeData.Points
             ' Each result column pair maps to one point: odd dtcol gives subset 0 and even gives
             ' subset 1. For example, dtcol 5 gives subset 0, point 2.
             Dim subsetIDX As Integer = (dtcol - 1) Mod 2
@@ -340,10 +339,6 @@ Friend Class ucRPLStab
                 .PePlot.Methods(OverallSubset) = GetPlottingMethod(1 + rsltNum0, ColumnSelection)
             End If
 
-            Dim pointsym As Integer = PlottedSubset
-            'set up the subset to use a configured symbol
-            If pointsym > 5 Then pointsym = 4 + (PlottedSubset Mod 2)
-
             'include this subset in the list for rendering
             grf.PeData.RandomSubsetsToGraph(PlottedSubset) = OverallSubset
         End With
@@ -385,10 +380,8 @@ Friend Class ucRPLStab
                 ' Only the first subset sets the Y axis label from its row header, so later rows
                 ' do not overwrite it.
                 If Subsnum = 0 Then 'only parse and encode the y axis for the first subset
-                    Dim dlm As String = "-"
-                    Dim name0 As String = ParseNext(name, dlm)
-                    dlm = "("
-                    ParseNext(name, dlm)
+                    Dim name0 As String = ParseNext(name, "-")
+                    ParseNext(name, "(")
 
                     If name <> "" Then
                         .PeString.YAxisLabel = name0 & " (" & name
@@ -431,9 +424,6 @@ Friend Class ucRPLStab
 
         ' Column 0 holds the row header and columns 1 to 7 are fixed, so per-frequency data starts
         ' at column 8.
-        Dim noofcolumns As Integer = rslt.Results.Columns.Count
-        Dim extraColumns As Integer = 7 'fixed number of coulmns at the end
-        Dim noFreqs = noofcolumns - extraColumns - 1
         Dim dataColIdx As Integer
         Dim colname As String
         Dim xPart As String
@@ -445,7 +435,7 @@ Friend Class ucRPLStab
         ' starting "2.4 " gives X = 2.4.
         For dataColIdx = 8 To rslt.Results.Columns.Count - 1
             colname = rsltTbl.Columns.Item(dataColIdx).ColumnName
-            strs = colname.Split(CChar(" "))
+            strs = colname.Split(" "c)
             xPart = strs(0)
             ' A DBNull ends the loop before its X is added, so xVals and YVals stay the same length.
             If IsDBNull(rsltTbl.Rows(rowIDX).Item(dataColIdx)) Then

@@ -37,7 +37,6 @@ Friend Class ucRPLT2
         Else
             c.Item(0).Dispose()
         End If
-        c = Nothing 'to conserve memory
     End Sub
 
     ''' <summary> This is called when the window closes after a user has edited the result definitions.
