@@ -306,8 +306,8 @@ nextITEM:
             'Apply preconditioning stresses
             If PreConditioning.HasEnabledStressItems = True Then
                 RsltSet.AddStressParameters(PreConditioning, PreConditioning.ID)
-                PreConditioning.RunStress(1)
-                PreConditioning.RunStress(3)
+                PreConditioning.RunStress(StressMode.strStoreParams)
+                PreConditioning.RunStress(StressMode.strRunStress)
                 wasPreconditioned = True
             End If
 
@@ -424,7 +424,7 @@ nextITEM:
 
             'Remove preconditioning stresses
             If wasPreconditioned Then
-                PreConditioning.RunStress(2)
+                PreConditioning.RunStress(StressMode.strrestoreparams)
                 ' Cleared so the Finally block does not run RunStress(2) a second time; the field
                 ' restore there runs again on the normal path as well.
                 wasPreconditioned = False
@@ -458,7 +458,7 @@ nextITEM:
             FldCntrl.RestoreFieldAngle(ModeSave)
             'Remove preconditioning stresses
             If wasPreconditioned Then
-                PreConditioning.RunStress(2)
+                PreConditioning.RunStress(StressMode.strrestoreparams)
             End If
         End Try
 
@@ -748,7 +748,7 @@ nextITEM:
 
     Overrides ReadOnly Property FeatureVector() As UInteger
         Get
-            Return 115UI
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
 
     End Property

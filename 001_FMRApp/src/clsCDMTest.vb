@@ -675,7 +675,7 @@ Public Class clsCDMTest
 
     Public Overrides ReadOnly Property FeatureVector() As UInteger
         Get
-            Return 1 + 2 + 16 + 32 + 64
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
     End Property
 

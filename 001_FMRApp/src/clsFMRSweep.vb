@@ -405,8 +405,8 @@ Public Class clsFMRSweep
 
             stress_present = PreConditioning.HasEnabledStressItems()
             If stress_present Then
-                PreConditioning.RunStress(1)       'load condition
-                PreConditioning.RunStress(3)
+                PreConditioning.RunStress(StressMode.strStoreParams)       'load condition
+                PreConditioning.RunStress(StressMode.strRunStress)
             End If
 
             SA.CheckSetAnalyzer(curAnalyzer)
@@ -473,7 +473,7 @@ Public Class clsFMRSweep
 
 
             If stress_present Then
-                PreConditioning.RunStress(2)       'run cycles
+                PreConditioning.RunStress(StressMode.strrestoreparams)       'run cycles
                 ' Cleared so the Finally block does not run the cycles a second time. If an
                 ' exception comes before this point, Finally still runs them.
                 stress_present = False
@@ -556,7 +556,7 @@ Public Class clsFMRSweep
                 SetStatusMessage("")
             End If
             If stress_present Then
-                PreConditioning.RunStress(2)       'run cycles
+                PreConditioning.RunStress(StressMode.strrestoreparams)       'run cycles
             End If
 
         End Try
@@ -737,7 +737,7 @@ Public Class clsFMRSweep
                 ' SweepType is stored as two flags. OFF gives Enable false, FIXED_STEP gives
                 ' Enable true only, and DISCRETE gives both true. RestoreParameters maps them back
                 ' the same way.
-                rs.Rows(0).Item(inm(as_field) & "Enable") = (Sweep.Item(as_field).SweepType > 0)
+                rs.Rows(0).Item(inm(as_field) & "Enable") = (Sweep.Item(as_field).SweepType > SweepFields.swTypes.OFF)
                 rs.Rows(0).Item(inm(as_field) & "DiscreteEnable") = (Sweep.Item(as_field).SweepType = SweepFields.swTypes.DISCRETE)
             Next
         Catch ex As Exception
@@ -873,7 +873,7 @@ Public Class clsFMRSweep
 
     Public Overrides ReadOnly Property FeatureVector() As UInteger
         Get
-            Return &H73UI
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
     End Property
 

@@ -191,8 +191,8 @@ Public Class clsFMRTransfer
             UseStressFlag = PreConditioning.HasEnabledStressItems
 
             If UseStressFlag Then
-                Call PreConditioning.RunStress(1)
-                Call PreConditioning.RunStress(3)
+                Call PreConditioning.RunStress(StressMode.strStoreParams)
+                Call PreConditioning.RunStress(StressMode.strRunStress)
             End If
 
             Dim curAnalyzer As Short
@@ -385,7 +385,7 @@ Public Class clsFMRTransfer
             FldCntrl.RestoreFieldAngle(OldField)
 
 
-            If UseStressFlag Then PreConditioning.RunStress(2) : UseStressFlag = False
+            If UseStressFlag Then PreConditioning.RunStress(StressMode.strrestoreparams) : UseStressFlag = False
 
             'Set the Analyzer back, mark inactive
             SA.CheckSetAnalyzer(curAnalyzer)
@@ -421,7 +421,7 @@ Public Class clsFMRTransfer
         Finally
             qst.Hardware.DualChanMode = savedDualChanMode
             FldCntrl.RestoreFieldAngle(OldField)
-            If UseStressFlag Then PreConditioning.RunStress(2)
+            If UseStressFlag Then PreConditioning.RunStress(StressMode.strrestoreparams)
         End Try
     End Sub
 
@@ -731,7 +731,7 @@ Public Class clsFMRTransfer
 
     Public Overrides ReadOnly Property FeatureVector() As UInteger
         Get
-            Return 3 Or 16 Or 32 Or 64
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
     End Property
 

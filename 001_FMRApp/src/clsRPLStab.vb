@@ -185,8 +185,8 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 ' Stress steps 1 and 3 run before the sweeps, and step 2 runs after them.
                 StressOn = PreConditioning.HasEnabledStressItems
                 If StressOn Then
-                    PreConditioning.RunStress(1)
-                    PreConditioning.RunStress(3)
+                    PreConditioning.RunStress(StressMode.strStoreParams)
+                    PreConditioning.RunStress(StressMode.strRunStress)
                 End If
 
                 Dim curAnalyzer As Short
@@ -350,7 +350,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 FldCntrl.RestoreFieldAngle(FSett)
 
                 If StressOn Then
-                    PreConditioning.RunStress(2)
+                    PreConditioning.RunStress(StressMode.strrestoreparams)
                     ' Clearing the flag stops Finally from running stress step 2 a second time
                     ' after a normal finish.
                     StressOn = False
@@ -385,7 +385,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
             ' sweep throws.
             qst.Hardware.DualChanMode = DualChanPreviousState
             FldCntrl.RestoreFieldAngle(FSett)
-            If StressOn Then PreConditioning.RunStress(2)
+            If StressOn Then PreConditioning.RunStress(StressMode.strrestoreparams)
         End Try
     End Sub
 
@@ -671,7 +671,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
 
     Public Overrides ReadOnly Property FeatureVector() As UInt32
         Get
-            Return 115UI
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
     End Property
 

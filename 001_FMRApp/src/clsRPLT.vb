@@ -550,8 +550,7 @@ Public Class clsRPLT
 
     Public Overrides ReadOnly Property FeatureVector() As UInteger
         Get
-            ' The combined value is 64+32+16+2+1 = 115.
-            Return 64 Or 32 Or 16 Or 2 Or 1
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
     End Property
 

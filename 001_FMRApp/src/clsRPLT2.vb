@@ -433,8 +433,7 @@ Public Class clsRPLT2
 
     Public Overrides ReadOnly Property FeatureVector As UInteger
         Get
-            ' Bits 0, 1, 4, 5 and 6, which sum to 115.
-            Return 2 ^ 0 + 2 ^ 1 + 2 ^ 4 + 2 ^ 5 + 2 ^ 6
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
     End Property
 

@@ -662,7 +662,7 @@ Public Class clsSFTTest
     End Property
     Public Overrides ReadOnly Property FeatureVector As UInteger
         Get
-            Return &H1 + &H2 + &H10 + &H20 + &H40
+            Return TestFeatures.SweepEnab Or TestFeatures.SweepBiasEnab Or TestFeatures.AdaptiveParameters Or TestFeatures.parametersregistered Or TestFeatures.localAbort
         End Get
     End Property
     Public Overrides ReadOnly Property TestID As String
