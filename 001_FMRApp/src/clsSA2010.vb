@@ -476,7 +476,7 @@ Public Class clsSA2010
 
             ReDim CalMatrix(0, 0)
 
-            Dim HWOption As Object = qst.HOptionManager.GetPointerByFunction("FMR")
+            Dim HWOption As Object = qst.HOptionManager.GetPointerByFunction(Application.InternalAnalyzerOption)
 
 
             Devices = HWOption.GetHandle().Hardware.Devices
@@ -510,7 +510,7 @@ Public Class clsSA2010
                     ' external hardware instead.
                     ResponseRead = FMRHDW.GetAmpFreqResponse(CalMatrix)
 
-                    HWOption = qst.HOptionManager.GetPointerByFunction("FMR2")
+                    HWOption = qst.HOptionManager.GetPointerByFunction(Application.ExternalAnalyzerOption)
 
                     FMRHDW = HWOption.GetHandle().Hardware
 
@@ -543,7 +543,7 @@ Public Class clsSA2010
 
         Try
             ' Begin Inserted Code for Mini USB
-            FMROption = qst.HOptionManager.GetPointerByFunction("FMR")
+            FMROption = qst.HOptionManager.GetPointerByFunction(Application.InternalAnalyzerOption)
             If Not FMROption Is Nothing Then
                 If FMROption.gethandle() Is Nothing Then Exit Sub
                 If FMROption.gethandle().hardware Is Nothing Then Exit Sub
@@ -580,7 +580,7 @@ Public Class clsSA2010
         Dim s As Object = Nothing
 
         Try
-            FMROption = qst.HOptionManager.GetPointerByFunction("FMR")
+            FMROption = qst.HOptionManager.GetPointerByFunction(Application.InternalAnalyzerOption)
             If Not FMROption Is Nothing Then
                 If FMROption.gethandle() Is Nothing Then Exit Sub
                 If FMROption.gethandle().hardware Is Nothing Then Exit Sub

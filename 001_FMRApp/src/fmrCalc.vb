@@ -50,11 +50,11 @@ Module fmrCalc
             ' data, so later readers of AmpData no longer see the raw spectrum. Any other value
             ' leaves it untouched.
             Select Case gFMRSettings.ShowOption
-                Case 1
+                Case FMRShowOpts.Filtered
                     ArrayCopy(filteredData, AmpData)
-                Case 2
+                Case FMRShowOpts.peakdet
                     ArrayCopy(df_fDeriv, AmpData)
-                Case 3
+                Case FMRShowOpts.peakdet2
                     ArrayCopy(tmpar, AmpData)
             End Select
         Catch ex As Exception

@@ -218,8 +218,8 @@ Friend Class ucCDM
         'call the base class to add the data
         MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, subsnum)
         'make sure that the top of the graph (Y point) is at least 3
-        If grfdata.PeGrid.Configure.ManualMaxY < 3 Then
-            grfdata.PeGrid.Configure.ManualMaxY = 3
+        If grfdata.PeGrid.Configure.ManualMaxY < MINFMRMax Then
+            grfdata.PeGrid.Configure.ManualMaxY = MINFMRMax
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.Max
         Else
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None

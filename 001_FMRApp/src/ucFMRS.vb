@@ -58,9 +58,9 @@ Friend Class ucFMRS
         If grdInfo.CurrentCell Is Nothing Then Exit Sub
 
         Dim savedShowOption As Short = gFMRSettings.ShowOption
-        ' ShowOption is switched to 2 only for this RunFilter call, and the saved value is put
-        ' back right after.
-        gFMRSettings.ShowOption = 2
+        ' ShowOption is switched to peak detect only for this RunFilter call, and the saved value
+        ' is put back right after.
+        gFMRSettings.ShowOption = FMRShowOpts.peakdet
         OwnerTest.RunFilter(True, grdInfo.CurrentCell.RowIndex)
         gFMRSettings.ShowOption = savedShowOption
     End Sub
@@ -204,8 +204,8 @@ Friend Class ucFMRS
         MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, subsnum)
         ' If the Y maximum comes out below 3, the axis top is pinned at 3. For example, a maximum
         ' of 1.2 is shown up to 3.
-        If grfdata.PeGrid.Configure.ManualMaxY < 3 Then
-            grfdata.PeGrid.Configure.ManualMaxY = 3
+        If grfdata.PeGrid.Configure.ManualMaxY < MINFMRMax Then
+            grfdata.PeGrid.Configure.ManualMaxY = MINFMRMax
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.Max
         Else
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None

@@ -443,8 +443,8 @@ Friend Class ucFMRSweep
         ' below 3, the top of the axis is pinned at 3. Otherwise the axis stays automatic.
         grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None
         MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, subsnum)
-        If grfdata.PeGrid.Configure.ManualMaxY < 3 Then
-            grfdata.PeGrid.Configure.ManualMaxY = 3
+        If grfdata.PeGrid.Configure.ManualMaxY < MINFMRMax Then
+            grfdata.PeGrid.Configure.ManualMaxY = MINFMRMax
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.Max
         Else
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None

@@ -420,8 +420,8 @@ Friend Class ucFMRTC
         MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, subsnum)
         ' If the Y maximum comes out under 3, it is pinned at 3, so the axis always reaches at
         ' least 3.
-        If grfdata.PeGrid.Configure.ManualMaxY < 3 Then
-            grfdata.PeGrid.Configure.ManualMaxY = 3
+        If grfdata.PeGrid.Configure.ManualMaxY < MINFMRMax Then
+            grfdata.PeGrid.Configure.ManualMaxY = MINFMRMax
             grfdata.PeGrid.Configure.ManualScaleControlY = ManualScaleControl.Max
         Else
             grfdata.PeGrid.Configure.ManualScaleControlY = ManualScaleControl.None

@@ -499,8 +499,8 @@ Friend Class ucRPLStab
         With grfdata.PeGrid.Configure
             ' After the base class autoscales, a Y maximum below 3 is pinned at 3. A larger
             ' maximum keeps autoscaling.
-            If .ManualMaxY < 3 Then
-                .ManualMaxY = 3
+            If .ManualMaxY < MINFMRMax Then
+                .ManualMaxY = MINFMRMax
                 .ManualScaleControlY = ManualScaleControl.Max
             Else
                 .ManualScaleControlY = ManualScaleControl.None

@@ -188,8 +188,8 @@ Friend Class ucRPLT
 			MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, subsnum)
 			' The Y axis reaches at least 3: a computed maximum of 1.2 is raised to a fixed 3,
 			' while 5 is left to autoscale.
-			If .ManualMaxY < 3.0# Then
-				.ManualMaxY = 3.0#
+			If .ManualMaxY < MINFMRMax Then
+				.ManualMaxY = MINFMRMax
 				.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.Max
 			Else
 				.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None

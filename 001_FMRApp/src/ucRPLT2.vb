@@ -223,8 +223,8 @@ Friend Class ucRPLT2
         MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, subsnum)
 
         ' The Y axis upper limit is kept at 3 or more; above that the chart scales itself.
-        If grfdata.PeGrid.Configure.ManualMaxY < 3 Then
-            grfdata.PeGrid.Configure.ManualMaxY = 3
+        If grfdata.PeGrid.Configure.ManualMaxY < MINFMRMax Then
+            grfdata.PeGrid.Configure.ManualMaxY = MINFMRMax
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.Max
         Else
             grfdata.PeGrid.Configure.ManualScaleControlY = Gigasoft.ProEssentials.Enums.ManualScaleControl.None

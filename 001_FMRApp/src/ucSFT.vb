@@ -367,9 +367,9 @@ Friend Class ucSFT
         grfdata.PeGrid.Configure.ManualScaleControlY = _
             Gigasoft.ProEssentials.Enums.ManualScaleControl.None
         MyBase.AddSubset(ColResultsCount, colIDX, DataPointNum, subsnum)
-        If grfdata.PeGrid.Configure.ManualMaxY < 3 Then
+        If grfdata.PeGrid.Configure.ManualMaxY < MINFMRMax Then
             With grfdata.PeGrid.Configure
-                .ManualMaxY = 3
+                .ManualMaxY = MINFMRMax
                 .ManualScaleControlY = _
                     Gigasoft.ProEssentials.Enums.ManualScaleControl.Max
             End With
