@@ -138,15 +138,15 @@ Public Class FMRSTest
             RsltSet = colResults(rsltNum)
             ' One filtered curve for each curve of the selected run, whatever Cycles is now.
             Dim curves As Integer = RsltSet.Data.Columns.Count - 1
-            Dim rtn2 As New ResultNet
+            Dim filtered As New ResultNet
             For c = 2 To curves
-                rtn2.Results.Columns.Add("C" & c.ToString, GetType(Single))
+                filtered.Results.Columns.Add("C" & c.ToString, GetType(Single))
             Next
 
             For c = 1 To curves
-                rtn2.Data.Columns.Add("C" & c.ToString, GetType(Single))
+                filtered.Data.Columns.Add("C" & c.ToString, GetType(Single))
             Next
-            rtn2.AddParameters(colParameters)
+            filtered.AddParameters(colParameters)
 
             ' fmrCalc works on its shared FreqData and AmpData arrays. FreqData is set once for
             ' all cycles, and AmpData must be refilled before each CalcFMRSResults call.
@@ -155,10 +155,10 @@ Public Class FMRSTest
             ' Row counts must stay within Short range; CType throws OverflowException past 32767.
             For i = 0 To CType(RsltSet.Data.Rows.Count - 1, Short)
                 fmrCalc.FreqData(i) = CDbl(RsltSet.Data.Rows(i)(0))
-                rtn2.Data.Rows.Add(fmrCalc.FreqData(i))
+                filtered.Data.Rows.Add(fmrCalc.FreqData(i))
             Next
-            colResults.Insert(0, rtn2)
-            LastFiltered = rtn2
+            colResults.Insert(0, filtered)
+            LastFiltered = filtered
 
 
 
@@ -172,25 +172,25 @@ Public Class FMRSTest
                 Dim rsltD As New FMRBasicResult(Of Double)
                 fmrCalc.CalcFMRSResults(rsltD)
 
-                ResultDefs.AddNativeResult(rtn2, myNV.MaxPeakW, rsltD.maxpw50.ToString("F4"), k)
-                ResultDefs.AddNativeResult(rtn2, myNV.MaxPeakF, rsltD.MaxFreq.ToString("F4"), k)
-                ResultDefs.AddNativeResult(rtn2, myNV.MaxPeakA, rsltD.MaxPeakAmp.ToString("F4"), k)
-                ResultDefs.AddNativeResult(rtn2, myNV.Peak2F, rsltD.Max2Freq.ToString("F4"), k)
-                ResultDefs.AddNativeResult(rtn2, myNV.Peak2A, rsltD.Max2Amp.ToString("F4"), k)
+                ResultDefs.AddNativeResult(filtered, myNV.MaxPeakW, rsltD.maxpw50.ToString("F4"), k)
+                ResultDefs.AddNativeResult(filtered, myNV.MaxPeakF, rsltD.MaxFreq.ToString("F4"), k)
+                ResultDefs.AddNativeResult(filtered, myNV.MaxPeakA, rsltD.MaxPeakAmp.ToString("F4"), k)
+                ResultDefs.AddNativeResult(filtered, myNV.Peak2F, rsltD.Max2Freq.ToString("F4"), k)
+                ResultDefs.AddNativeResult(filtered, myNV.Peak2A, rsltD.Max2Amp.ToString("F4"), k)
 
                 ' Copied back after the calculation, so the stored curve is AmpData as
                 ' CalcFMRSResults leaves it.
                 For i = 0 To CType(UBound(fmrCalc.AmpData), Short)
-                    rtn2.Data.Rows(i)(k) = fmrCalc.AmpData(i)
+                    filtered.Data.Rows(i)(k) = fmrCalc.AmpData(i)
                 Next
 
                 RaiseNewDataAvailable(colResults.Count, k, -1, k - 1)
             Next
 
-            rtn2.CalcStats("RESULT", 1)
+            filtered.CalcStats("RESULT", 1)
             qst.GradingParameters.GradeTestNet(Me, 0)
 
-            rtn2.AddInfo(Me, swatch.ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
+            filtered.AddInfo(Me, swatch.ElapsedTimems / 1000, qst.QuasiParameters.CurInfo)
             If Not AbortTest Then
                 RaiseNewInfoAvailable()
                 RaiseNewResultsAvailable(New Integer() {0})
@@ -269,7 +269,7 @@ nextITEM:
         Dim cycle As Short
         Dim fromfreq As Single
         Dim tofreq As Single
-        Dim reg_fI As Single
+        Dim locFreqInc As Single
         Dim RsltSet As Quasi97.ResultNet
         Dim ModeSave As clsFieldControl.FieldSetting
         Dim savedDualChanMode As Boolean
@@ -344,11 +344,11 @@ nextITEM:
             End If
 
             If mvarFreqInc < SA.MinFreqInc Then
-                reg_fI = SA.MinFreqInc
+                locFreqInc = SA.MinFreqInc
             ElseIf mvarFreqInc > SA.MaxFreqInc Then
-                reg_fI = SA.MaxFreqInc
+                locFreqInc = SA.MaxFreqInc
             Else
-                reg_fI = mvarFreqInc
+                locFreqInc = mvarFreqInc
             End If
 
 
@@ -375,7 +375,7 @@ nextITEM:
 
             For cycle = 1 To CType(Cycles, Short)
                 'Measure the baseline noise of the head.
-                fmrCalc.RunFMRSTest(fromfreq, tofreq, reg_fI, Me.mvarAverages, mrRes, baselineNoise)
+                fmrCalc.RunFMRSTest(fromfreq, tofreq, locFreqInc, Me.mvarAverages, mrRes, baselineNoise)
 
                 fmrCalc.CalcFMRSResults(rsltD)
                 ResultDefs.AddNativeResult(RsltSet, myNV.MaxPeakF, rsltD.MaxFreq.ToString("F4"), cycle)

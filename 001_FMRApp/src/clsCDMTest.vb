@@ -206,7 +206,7 @@ Public Class clsCDMTest
 
         Dim StartB As Single
         Dim StopB As Single
-        Dim FreqInc As Single
+        Dim locFreqInc As Single
 
         Dim NewRes As ResultNet
         Dim presetState As clsFieldControl.FieldSetting
@@ -267,11 +267,11 @@ Public Class clsCDMTest
 
 
             If mvarFreqInc < SA.MinFreqInc Then
-                FreqInc = SA.MinFreqInc
+                locFreqInc = SA.MinFreqInc
             ElseIf mvarFreqInc > SA.MaxFreqInc Then
-                FreqInc = SA.MaxFreqInc
+                locFreqInc = SA.MaxFreqInc
             Else
-                FreqInc = mvarFreqInc
+                locFreqInc = mvarFreqInc
             End If
 
 
@@ -302,7 +302,7 @@ Public Class clsCDMTest
             ' sweep and reported as MR Resistance.
             mrRes = qst.Hardware.HReadRes(qst.Hardware.MRChannel, 10, 0, 0, 0, 0, 0)
 
-            RunFMRSTest(StartB, StopB, FreqInc, mvarAverages, mrRes, baselineNoise)
+            RunFMRSTest(StartB, StopB, locFreqInc, mvarAverages, mrRes, baselineNoise)
 
             CalcFMRSResults(zRes)
 
@@ -577,16 +577,16 @@ Public Class clsCDMTest
     End Sub
 
     Public Overrides Sub StoreParameters()
-        Dim DBComm As OleDbDataAdapter
-        Dim DBComm2 As OleDbCommandBuilder
+        Dim DBadapter As OleDbDataAdapter
+        Dim DBCommandBuilder As OleDbCommandBuilder
         Dim DBTable As DataTable
 
         If DBPtr Is Nothing Then Exit Sub
 
         DBTable = New DataTable
-        DBComm = New OleDbDataAdapter("SELECT * FROM CDM WHERE Setup=" & Setup, DBPtr)
-        DBComm2 = New OleDbCommandBuilder(DBComm)
-        With DBComm2
+        DBadapter = New OleDbDataAdapter("SELECT * FROM CDM WHERE Setup=" & Setup, DBPtr)
+        DBCommandBuilder = New OleDbCommandBuilder(DBadapter)
+        With DBCommandBuilder
             ' Brackets quote the column names in the commands the builder generates.
             .QuotePrefix = "["
             .QuoteSuffix = "]"
@@ -594,8 +594,8 @@ Public Class clsCDMTest
         Try
             DBPtr.Open()
 
-            With DBComm
-                .UpdateCommand = DBComm2.GetUpdateCommand
+            With DBadapter
+                .UpdateCommand = DBCommandBuilder.GetUpdateCommand
                 ' If no row exists for this setup, a new one is added. Update then inserts it
                 ' instead of updating it.
                 If .Fill(DBTable) = 0 Then
@@ -622,7 +622,7 @@ Public Class clsCDMTest
         Try
             ' This runs even if filling the row failed. In that case the table may be empty and
             ' nothing is written.
-            DBComm.Update(DBTable)
+            DBadapter.Update(DBTable)
             ResultDefs.StoreParameters()
         Catch ex As Exception
             ExceptionHandler(ex, ErrModID, "StoreParameters2")

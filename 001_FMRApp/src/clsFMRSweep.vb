@@ -240,14 +240,14 @@ Public Class clsFMRSweep
             End If
 
             SetStatusMessage("Sweeping " & Sweep(SwpIdx).Parameter)
-            ' ReadBias holds whichever value this row changes (the bias, or the field for a field
+            ' savedValue holds whichever value this row changes (the bias, or the field for a field
             ' row) so it can be put back after the loop.
-            Dim ReadBias As Single
+            Dim savedValue As Single
             Select Case Sweep(SwpIdx).Parameter
                 Case SwpReadBias
-                    ReadBias = qst.Hardware.GetReadBias(qst.Hardware.MRChannel)
+                    savedValue = qst.Hardware.GetReadBias(qst.Hardware.MRChannel)
                 Case SwpField
-                    ReadBias = qst.QSTHardware.GetField(qst.QSTHardware.FieldChannel)
+                    savedValue = qst.QSTHardware.GetField(qst.QSTHardware.FieldChannel)
                 Case Else
                     ' Custom parameters are saved here and restored once the row has finished.
                     qst.CustomStressParameters.StoreCustomStressParameters(lStressParamLayer)
@@ -283,9 +283,9 @@ Public Class clsFMRSweep
 
             Select Case Sweep(SwpIdx).Parameter
                 Case SwpReadBias
-                    qst.Hardware.SetBias(qst.QSTHardware.MRChannel, ReadBias)
+                    qst.Hardware.SetBias(qst.QSTHardware.MRChannel, savedValue)
                 Case SwpField
-                    qst.QSTHardware.SetField(qst.QSTHardware.FieldChannel, ReadBias)
+                    qst.QSTHardware.SetField(qst.QSTHardware.FieldChannel, savedValue)
                 Case Else
                     qst.CustomStressParameters.RestoreCustomStressParameters(lStressParamLayer)
             End Select
@@ -369,8 +369,8 @@ Public Class clsFMRSweep
         Dim curAnalyzer As Short
         Dim savedAnalyzer As Short
         Dim stpw As New CStopWatchMM
-        Dim SavedSkipProcessing As Short
-        Dim SavedSkipProcessingFlag As Boolean
+        Dim analyzerSkipProcessing As Short
+        Dim savedSkipProcessing As Boolean
 
         Dim updateStatusMsgs As Boolean = True
 
@@ -417,9 +417,9 @@ Public Class clsFMRSweep
 
             ' The flag is saved before the analyzer's setting overwrites it, and it is put back
             ' after the sweep.
-            SavedSkipProcessingFlag = gFMRSettings.SkipProcessing
-            SA.SkipProcessingCheck(SavedSkipProcessing)
-            gFMRSettings.SkipProcessing = (SavedSkipProcessing <> 0)
+            savedSkipProcessing = gFMRSettings.SkipProcessing
+            SA.SkipProcessingCheck(analyzerSkipProcessing)
+            gFMRSettings.SkipProcessing = (analyzerSkipProcessing <> 0)
 
 
             Dim locFreqFrom As Single
@@ -486,7 +486,7 @@ Public Class clsFMRSweep
             End If
 
             'set skip processing flag back to what it was
-            gFMRSettings.SkipProcessing = SavedSkipProcessingFlag
+            gFMRSettings.SkipProcessing = savedSkipProcessing
 
             SingleRslt.CalcStats("RESULT", 1)
 

@@ -158,9 +158,9 @@ Public Class clsFMRTransfer
     End Sub
 
     Public Overrides Sub RunTest()
-        Const SweepDirection As Short = 1
+        Const FirstDataColumn As Short = 1
         Dim InitialResult As New FMRBasicResult(Of Double)
-        Dim i As Short, TotalFields As Short, j As Short, ReadingNumber As Short
+        Dim i As Short, PointNum As Short, j As Short, ReadingNumber As Short
         Dim stopwatchGUI As New CStopWatchMM
         Dim StopFreq As Single, StartFreq As Single, Finc As Single
         Dim rslt As ResultNet
@@ -207,8 +207,8 @@ Public Class clsFMRTransfer
             ' The current SkipProcessing setting is saved here so it can be put back after the
             ' sweeps. DualChanMode, saved at the start, is forced off because this test reports
             ' DualChannelCapable False, and Finally restores it.
-            Dim skipSaveProcessing As Boolean ' This variable controls whether the processing of every measurement cycle should be skipped or not.
-            skipSaveProcessing = gFMRSettings.SkipProcessing
+            Dim savedSkipProcessing As Boolean
+            savedSkipProcessing = gFMRSettings.SkipProcessing
             Dim skipProc As Short
             SA.SkipProcessingCheck(skipProc)
             gFMRSettings.SkipProcessing = skipProc <> 0
@@ -300,9 +300,9 @@ Public Class clsFMRTransfer
             End With
             ' ReadingNumber starts at column 1 and keeps counting through the reverse loop, so the
             ' reverse spectra land in columns N+1..2N.
-            ReadingNumber = SweepDirection
+            ReadingNumber = FirstDataColumn
             For j = 0 To runSeq.Count - 1 Step 1
-                TotalFields = j + 1
+                PointNum = j + 1
                 If AbortTest Then Exit For
                 FldCntrl.SetFieldAndAngle(TestID, runSeq(j), mvarXYAngle, 10 ^ 6)
                 RunFMRSTest(StartFreq, StopFreq, Finc, mvarAverages, mrRes, CycleNoise)
@@ -310,9 +310,9 @@ Public Class clsFMRTransfer
 
                 CalcFMRSResults(InitialResult)
                 'Add the results here
-                ResultDefs.AddNativeResult(rslt, myNV.Afor, InitialResult.MaxPeakAmp.ToString("F4"), TotalFields)
-                ResultDefs.AddNativeResult(rslt, myNV.Ffor, InitialResult.MaxFreq.ToString("F4"), TotalFields)
-                ResultDefs.AddNativeResult(rslt, myNV.Wfor, InitialResult.maxpw50.ToString("F4"), TotalFields)
+                ResultDefs.AddNativeResult(rslt, myNV.Afor, InitialResult.MaxPeakAmp.ToString("F4"), PointNum)
+                ResultDefs.AddNativeResult(rslt, myNV.Ffor, InitialResult.MaxFreq.ToString("F4"), PointNum)
+                ResultDefs.AddNativeResult(rslt, myNV.Wfor, InitialResult.maxpw50.ToString("F4"), PointNum)
 
 
                 'Save Raw spectra, for j=0
@@ -351,7 +351,7 @@ Public Class clsFMRTransfer
             AvgBaseLineOffset /= runSeq.Count
             For j = runSeq.Count - 1 To 0 Step -1
                 If AbortTest Then Exit For
-                TotalFields = j + 1
+                PointNum = j + 1
                 FldCntrl.SetFieldAndAngle(TestID, runSeq(j), mvarXYAngle, 10 ^ 6)
                 RunFMRSTest(StartFreq, StopFreq, Finc, mvarAverages, mrRes, CycleNoise)
                 AvgBaseLineOffset += CycleNoise
@@ -360,9 +360,9 @@ Public Class clsFMRTransfer
                 For i = 0 To UBound(ampdata, 1) Step 1
                     rslt.Data.Rows(i).Item(ReadingNumber) = ampdata(i)
                 Next
-                ResultDefs.AddNativeResult(rslt, myNV.Arev, InitialResult.MaxPeakAmp.ToString("F4"), TotalFields)
-                ResultDefs.AddNativeResult(rslt, myNV.Frev, InitialResult.maxFreq.ToString("F4"), TotalFields)
-                ResultDefs.AddNativeResult(rslt, myNV.Wrev, InitialResult.maxpw50.ToString("F4"), TotalFields)
+                ResultDefs.AddNativeResult(rslt, myNV.Arev, InitialResult.MaxPeakAmp.ToString("F4"), PointNum)
+                ResultDefs.AddNativeResult(rslt, myNV.Frev, InitialResult.maxFreq.ToString("F4"), PointNum)
+                ResultDefs.AddNativeResult(rslt, myNV.Wrev, InitialResult.maxpw50.ToString("F4"), PointNum)
 
                 ' columnNum is j+1 in both sweeps, so a reverse user result sits at the same
                 ' position as the forward result for the same field.
@@ -393,7 +393,7 @@ Public Class clsFMRTransfer
                 SA.SetAnalyzer(savedAnalyzer)
             End If
             'Set the state of the SA Processing back
-            gFMRSettings.SkipProcessing = skipSaveProcessing
+            gFMRSettings.SkipProcessing = savedSkipProcessing
 
             ' Statistics are skipped for an aborted run, because some steps have no values.
             If Not AbortTest Then
@@ -518,7 +518,7 @@ Public Class clsFMRTransfer
     ''' The frequency/amplitude array is built once per call, and only if at least one user result
     ''' is enabled. It takes its length from freq, so AmpData must have at least as many points.
     ''' </summary>
-    Private Sub CalculateUserResults(ByRef rslt As ResultNet, ByRef columnNum As Short, ByRef RawSpectraColumn As Short, ByRef FirstUsrColumn As Short, freq As Double(), AmpData As Double())
+    Private Sub CalculateUserResults(ByRef rslt As ResultNet, ByRef columnNum As Short, ByRef RawSpectraColumn As Short, ByRef SweepDirection As Short, freq As Double(), AmpData As Double())
         Dim i As Short, k As Short
         Dim siUsrResult As Double
         Dim data As Double(,) = Nothing
@@ -542,7 +542,7 @@ Public Class clsFMRTransfer
                                 siUsrResult = CalcIntegralNoise(data, .Item(i).ResultParameters)
                         End Select
 
-                        If FirstUsrColumn = 0 Then
+                        If SweepDirection = 0 Then
                             rslt.AddResult(.Item(i).Prefix & "-FOR", siUsrResult, columnNum, True)
                         Else
                             rslt.AddResult(.Item(i).Prefix & "-REV", siUsrResult, columnNum, True)
@@ -580,18 +580,18 @@ Public Class clsFMRTransfer
 
     Public Overrides Sub GetSeriesColor(ByVal ridx1 As Integer, ByVal dataColIDX As Integer, ByRef cl As Color, ByRef LineType As Integer)
         Try
-            ' RightColor is N, the number of field points, because the data table has one
+            ' PointCount is N, the number of field points, because the data table has one
             ' frequency column plus 2N spectrum columns.
-            Dim RightColor As Integer = (colResults(colResults.Count - ridx1).Data.Columns.Count - 1) \ 2
-            If dataColIDX > RightColor Then
+            Dim PointCount As Integer = (colResults(colResults.Count - ridx1).Data.Columns.Count - 1) \ 2
+            If dataColIDX > PointCount Then
                 ' This maps reverse column k to 2N-k, so the same field gets the same shade in
                 ' both sweeps. With N=3, reverse column 4 holds the last field point and maps to
                 ' 2, the same index forward column 3 gets below.
-                dataColIDX = (RightColor << 1) - dataColIDX
-                cl = Quasi97.ColorTransform.CreateSubsetColor(Color.Lime, RightColor, dataColIDX, False)
+                dataColIDX = (PointCount << 1) - dataColIDX
+                cl = Quasi97.ColorTransform.CreateSubsetColor(Color.Lime, PointCount, dataColIDX, False)
             Else
                 dataColIDX -= 1
-                cl = Quasi97.ColorTransform.CreateSubsetColor(Color.Red, RightColor, dataColIDX, False)
+                cl = Quasi97.ColorTransform.CreateSubsetColor(Color.Red, PointCount, dataColIDX, False)
             End If
             LineType = 0
         Catch ex As Exception

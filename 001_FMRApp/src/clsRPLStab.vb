@@ -150,7 +150,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
 
     Public Overrides Sub RunTest()
         Dim sweepNoise As Double
-        Dim Info As New CStopWatchMM
+        Dim swatch As New CStopWatchMM
         Dim posResult As New FMRBasicResult(Of Double)
         Dim negResult As New FMRBasicResult(Of Double)
         Dim PlotWatch As New CStopWatchMM
@@ -175,7 +175,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
 
             End If
 
-            Info.Reset()
+            swatch.Reset()
             ' The test runs only when CheckCalibration(0) returns 0; otherwise it returns without
             ' a message.
             If Not (SA.CheckCalibration(0) <> 0) Then
@@ -256,7 +256,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 ' The new result set goes at index 0, ahead of earlier ones in colResults.
                 colResults.Insert(0, FreqSwResults)
 
-                FreqSwResults.AddInfo(Me, Info.ElapsedTimems / 1000.0F, qst.QuasiParameters.CurInfo)
+                FreqSwResults.AddInfo(Me, swatch.ElapsedTimems / 1000.0F, qst.QuasiParameters.CurInfo)
                 Dim mrRes As Single
                 ' Resistance is read once, before any sweep, and the same value is reported for
                 ' every cycle.
@@ -364,7 +364,7 @@ Public Class clsRPLStab : Inherits FMRSuiteTest
                 qst.GradingParameters.GradeTestNet(Me, 0)
                 qst.Normalization.AddResultforRecordNET(TestID, Setup, "", FreqSwResults)
 
-                FreqSwResults.AddInfo(Me, Info.ElapsedTimems / 1000.0F, qst.QuasiParameters.CurInfo)
+                FreqSwResults.AddInfo(Me, swatch.ElapsedTimems / 1000.0F, qst.QuasiParameters.CurInfo)
 
                 ' On abort, stats, grading and normalization still run, but the results are not
                 ' announced or logged.
